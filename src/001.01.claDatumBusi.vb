@@ -774,19 +774,4 @@ Partial Public Class claDatumBusi
 
     End Function
 
-    Private Structure struLjwjJ
-        Public cBmc As String
-        Public cRqsj As String
-        Public cFileName As String
-    End Structure
-
-    ''' <summary>
-    ''' cUrlDatumFile is empty for stores reached by a local path; z_RestorFj relies on this.
-    ''' </summary>
-    Private Structure struXxkLj
-        Public cXxkPath As String
-        Public cUrlDatumFile As String
-        Public cUrl As String
-    End Structure
-
 End Class

@@ -4,8 +4,8 @@ Option Explicit On
 Imports System.Threading
 Imports System.IO
 Imports Microsoft.Win32
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports dllCommon_cj
 
 Public Class MainMdiForm
@@ -57,10 +57,10 @@ Public Class MainMdiForm
     End Sub
 
     Private Sub MainMdiForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        dllEvrerel_cj2.modGloba2.shaInsideVersion = dllEvrerel_cj.Enums.InsideVersion.stud
+        dllLihe_cj2.modGloba2.shaInsideVersion = dllLihe_cj.Enums.InsideVersion.stud
 
         ' This value is compared with 110 in z_CtrlsBuju_bc.
-        dllEvrerel_cj.modGlobal.shaSysSizeLarge = z_SysSizeLarge(butClose, 30)
+        dllLihe_cj.modGlobal.shaSysSizeLarge = z_SysSizeLarge(butClose, 30)
 
         ' zo_WaitMess is first set in z_Shown, so a close here skips the exit prompt and the
         ' backups in FormClosing.
@@ -90,15 +90,15 @@ Public Class MainMdiForm
     ''' InitPropValue must run first, because every later step reads the claPubuni2 values it loads.
     ''' </summary>
     Public Sub z_Load()
-        dllEvrerel_cj2.claPubuni2.InitPropValue()
+        dllLihe_cj2.claPubuni2.InitPropValue()
         z_XxkFl_mc()
-        Me.Text = dllEvrerel_cj2.claPubuni2.MainCaption & " - [" & dllEvrerel_cj.modGlobal.shaDataConllName & "]"
+        Me.Text = dllLihe_cj2.claPubuni2.MainCaption & " - [" & dllLihe_cj.modGlobal.shaDataConllName & "]"
 
-        ToolStripSet1(ToolStrip1, dllEvrerel_cj2.claPubuni2.MainToolStrip)
+        ToolStripSet1(ToolStrip1, dllLihe_cj2.claPubuni2.MainToolStrip)
 
-        If dllEvrerel_cj2.claPubuni2.MainWindowState = FormWindowState.Normal Then
-            Me.Width = dllEvrerel_cj2.claPubuni2.MainWidth
-            Me.Height = dllEvrerel_cj2.claPubuni2.MainHeight
+        If dllLihe_cj2.claPubuni2.MainWindowState = FormWindowState.Normal Then
+            Me.Width = dllLihe_cj2.claPubuni2.MainWidth
+            Me.Height = dllLihe_cj2.claPubuni2.MainHeight
 
             ' Centres the window on the working area of the screen containing (0,0). For example,
             ' a 1920x1040 area and a 752x526 form give Left 584 and Top 257. A form larger than
@@ -121,17 +121,17 @@ Public Class MainMdiForm
 
         ' Falls back to bjta.jpg in the default path. If that file is missing too, the panel gets
         ' no background.
-        If dllEvrerel_cj2.claPubuni2.MainPicFile = "" OrElse IO.File.Exists(dllEvrerel_cj2.claPubuni2.MainPicFile) = False Then
-            dllEvrerel_cj2.claPubuni2.MainPicFile = dllEvrerel_cj.modGlobal.shaDefaultPath & "\bjta.jpg"
+        If dllLihe_cj2.claPubuni2.MainPicFile = "" OrElse IO.File.Exists(dllLihe_cj2.claPubuni2.MainPicFile) = False Then
+            dllLihe_cj2.claPubuni2.MainPicFile = dllLihe_cj.modGlobal.shaDefaultPath & "\bjta.jpg"
         End If
 
-        If IO.File.Exists(dllEvrerel_cj2.claPubuni2.MainPicFile) Then
+        If IO.File.Exists(dllLihe_cj2.claPubuni2.MainPicFile) Then
             ' Image.FromFile keeps the file locked while the image is in use.
-            Panel1.BackgroundImage = System.Drawing.Image.FromFile(dllEvrerel_cj2.claPubuni2.MainPicFile)
+            Panel1.BackgroundImage = System.Drawing.Image.FromFile(dllLihe_cj2.claPubuni2.MainPicFile)
         End If
 
         Dim lnPublXxkbh As Integer = 180
-        dllEvrerel_cj2.modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(lnPublXxkbh, dllEvrerel_cj.claPubunit.cjFontSize)
+        dllLihe_cj2.modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(lnPublXxkbh, dllLihe_cj.claPubunit.cjFontSize)
     End Sub
 
     Private Sub MainMdiForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -156,20 +156,20 @@ Public Class MainMdiForm
     ''' Timer1.
     ''' </summary>
     Public Sub z_Shown()
-        zo_WaitMess = dllEvrerel_cj.modNoWaitMess.ShowMess("初始化 ... ", Me.Panel1)
+        zo_WaitMess = dllLihe_cj.modNoWaitMess.ShowMess("初始化 ... ", Me.Panel1)
 
         Try
             ' An exception here means SQL Server Compact cannot be used, so the window closes
             ' without repair.
-            dllEvrerel_cj2.modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
+            dllLihe_cj2.modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
         Catch ex As Exception
             MessageBox.Show("调用 SQL Server Compact 有误！，请重新安装软件。" & vbCrLf & vbCrLf & ex.Message.ToString, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
             Exit Sub
         End Try
 
-        If dllEvrerel_cj2.modGloba2.shaWJ8_v Is Nothing Then
-            Dim lsSqlCe As String = dllEvrerel_cj.modGlobal.shaDataConllPath & "\JL.sdf"
+        If dllLihe_cj2.modGloba2.shaWJ8_v Is Nothing Then
+            Dim lsSqlCe As String = dllLihe_cj.modGlobal.shaDataConllPath & "\JL.sdf"
             Dim lsMess As String = forXxkTools.z_RepareSjk_sdf(lsSqlCe)
 
             ' z_RepareSjk_sdf reports success with an empty message, and only then is wj8
@@ -177,8 +177,8 @@ Public Class MainMdiForm
             If lsMess <> "" Then
                 lsMess = lsMess & vbCrLf & vbCrLf & "可能原因如下：1.当前操作系统的用户不是具有完全操作权限的‘管理员组’用户，没有调用 SQL Server Compact 数据库的权限。2.请检查操作系统是否已经安装了 SQL Server Compact 数据库。"
             Else
-                dllEvrerel_cj2.modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
-                If dllEvrerel_cj2.modGloba2.shaWJ8_v Is Nothing Then
+                dllLihe_cj2.modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
+                If dllLihe_cj2.modGloba2.shaWJ8_v Is Nothing Then
                     lsMess = "调用当前‘数据集’的数据表 wj8 有误，将关闭本软件！" & vbCrLf & vbCrLf & "可能需重建‘数据集’！。"
                 End If
             End If
@@ -190,17 +190,17 @@ Public Class MainMdiForm
             End If
         End If
 
-        Dim loZchm As New dllEvrerel_cj.claZchm()
+        Dim loZchm As New dllLihe_cj.claZchm()
         loZchm.z_GetZchm(False, 4)
-        Dim lsZCHM1 As String = dllEvrerel_cj.claZchm.GetZCHM1()
+        Dim lsZCHM1 As String = dllLihe_cj.claZchm.GetZCHM1()
         If lsZCHM1 Is Nothing OrElse lsZCHM1.Length = 0 Then
             MessageBox.Show("软件已经损坏，请重新安装后再使用。", "意外错误！")
             Me.Close()
             Exit Sub
         End If
 
-        dllEvrerel_cj.modNoWaitMess.ShowMess("正在核查并更新数据库 ...", zo_WaitMess)
-        For Each ldRowView As DataRowView In dllEvrerel_cj2.modGloba2.shaWJ8_v
+        dllLihe_cj.modNoWaitMess.ShowMess("正在核查并更新数据库 ...", zo_WaitMess)
+        For Each ldRowView As DataRowView In dllLihe_cj2.modGloba2.shaWJ8_v
             ' The stored name and AccessMm are read before the row fields are overwritten, because
             ' z_CreaYhz1 needs the original values.
             Dim lsNameBase As String = ldRowView("YhName").Trim()
@@ -212,7 +212,7 @@ Public Class MainMdiForm
             Call AddBmc_p(ldRowView)
             Call z_CreaYhz1(ldRowView, lsNameBase, lsMmBase)
         Next
-        dllEvrerel_cj.modNoWaitMess.NoShow(zo_WaitMess)
+        dllLihe_cj.modNoWaitMess.NoShow(zo_WaitMess)
 
         Try
             Call z_ShowXxkNew()
@@ -220,7 +220,7 @@ Public Class MainMdiForm
 
             ' Randomize reseeds VB's Rnd from the system timer before the Tsbh table is built.
             Randomize()
-            dllEvrerel_cj2.modMsgBox.zo_TsbhTable = z_NewTsbhTable()
+            dllLihe_cj2.modMsgBox.zo_TsbhTable = z_NewTsbhTable()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "MainMdiForm.z_Shown")
         End Try
@@ -242,21 +242,21 @@ Public Class MainMdiForm
     ''' holds a library, and it closes just that window.
     ''' </summary>
     Private Sub MainMdiForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If dllEvrerel_cj2.modGloba2.shaWJ8_v Is Nothing Then Exit Sub
+        If dllLihe_cj2.modGloba2.shaWJ8_v Is Nothing Then Exit Sub
 
         If zo_WaitMess Is Nothing Then Exit Sub
 
         Dim lsSelect() As String
         If forFileManager.Wj8RowV IsNot Nothing Then
             ReDim lsSelect(1)
-            lsSelect(0) = "退出‘" & dllEvrerel_cj2.claPubuni2.MainCaption & "’"
+            lsSelect(0) = "退出‘" & dllLihe_cj2.claPubuni2.MainCaption & "’"
             lsSelect(1) = "关闭‘数据管理器’"
         Else
             ReDim lsSelect(0)
-            lsSelect(0) = "退出‘" & dllEvrerel_cj2.claPubuni2.MainCaption & "’"
+            lsSelect(0) = "退出‘" & dllLihe_cj2.claPubuni2.MainCaption & "’"
         End If
 
-        Dim loTypeChg As New dllEvrerel_cj2.forCommRadio(lsSelect, "提示", "", 0)
+        Dim loTypeChg As New dllLihe_cj2.forCommRadio(lsSelect, "提示", "", 0)
         Dim ldRes As DialogResult = loTypeChg.ShowDialog()
 
         ' A negative zn_Index means nothing was chosen, so the close is cancelled.
@@ -271,25 +271,25 @@ Public Class MainMdiForm
             Exit Sub
         End If
 
-        dllEvrerel_cj.modNoWaitMess.ShowMess("正在关闭本软件 ...", zo_WaitMess)
+        dllLihe_cj.modNoWaitMess.ShowMess("正在关闭本软件 ...", zo_WaitMess)
 
         ' A minimized state is never saved. Size is saved only in Normal state, so a maximized
         ' exit keeps the earlier normal size.
         If Me.WindowState <> FormWindowState.Minimized Then
-            dllEvrerel_cj2.claPubuni2.MainWindowState = Me.WindowState
+            dllLihe_cj2.claPubuni2.MainWindowState = Me.WindowState
             If Me.WindowState = FormWindowState.Normal Then
-                dllEvrerel_cj2.claPubuni2.MainWidth = Me.Width
-                dllEvrerel_cj2.claPubuni2.MainHeight = Me.Height
+                dllLihe_cj2.claPubuni2.MainWidth = Me.Width
+                dllLihe_cj2.claPubuni2.MainHeight = Me.Height
             End If
         End If
-        dllEvrerel_cj2.claPubuni2.SavePubunit()
+        dllLihe_cj2.claPubuni2.SavePubunit()
 
         Call claDatumBusi.DeleSearRecno()
         Call z_SaveTsbhTable()
 
         Me.WindowState = FormWindowState.Minimized
 
-        If dllEvrerel_cj2.modGloba2.shaWJ8_v IsNot Nothing Then
+        If dllLihe_cj2.modGloba2.shaWJ8_v IsNot Nothing Then
             CheckOpenFj()
 
             Dim lsBackPath As String
@@ -297,14 +297,14 @@ Public Class MainMdiForm
 
             ' z_AutoBackUp returns text only on failure. All messages are gathered and shown once
             ' in a topmost dialog.
-            For Each ldRowView As DataRowView In dllEvrerel_cj2.modGloba2.shaWJ8_v
+            For Each ldRowView As DataRowView In dllLihe_cj2.modGloba2.shaWJ8_v
                 lsBackPath = z_AutoBackUp(ldRowView)
                 If lsBackPath IsNot Nothing AndAlso lsBackPath <> "" Then lsTotalMs = lsTotalMs & lsBackPath & vbCrLf & vbCrLf
             Next
 
             If lsTotalMs <> "" Then
                 lsTotalMs = "自动备份过程有误！" & vbCrLf & vbCrLf & lsTotalMs
-                Dim loCommMess As New dllEvrerel_cj2.forCommMess(dllEvrerel_cj2.claPubuni2.MainCaption & " --提示", lsTotalMs, 1)
+                Dim loCommMess As New dllLihe_cj2.forCommMess(dllLihe_cj2.claPubuni2.MainCaption & " --提示", lsTotalMs, 1)
                 loCommMess.TopMost = True
                 loCommMess.ShowDialog()
             End If
@@ -312,13 +312,13 @@ Public Class MainMdiForm
 
         ' The database connection is closed only after settings, search-record cleanup and backups
         ' have run.
-        If dllEvrerel_cj.modGlobal.zo_JLConnObj IsNot Nothing Then dllEvrerel_cj.modGlobal.zo_JLConnObj.Close()
+        If dllLihe_cj.modGlobal.zo_JLConnObj IsNot Nothing Then dllLihe_cj.modGlobal.zo_JLConnObj.Close()
     End Sub
 
     Private Sub MainMdiForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         My.Settings.Save()
 
-        dllEvrerel_cj2.claExtractTex.ReleaseApp()
+        dllLihe_cj2.claExtractTex.ReleaseApp()
     End Sub
 
     ''' <summary>
@@ -412,7 +412,7 @@ Public Class MainMdiForm
     Private Sub M1XXKXD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M1XXKXD.Click, TB1XXKXD.Click
         Dim loForm As forXxkXd
         If forFileManager.Wj8RowV Is Nothing OrElse forFileManager.wj5RowV Is Nothing Then
-            loForm = New forXxkXd(dllEvrerel_cj2.claPubuni2.CurXxkbh, dllEvrerel_cj2.claPubuni2.CurBmc, dllEvrerel_cj2.claPubuni2.Curwjfl)
+            loForm = New forXxkXd(dllLihe_cj2.claPubuni2.CurXxkbh, dllLihe_cj2.claPubuni2.CurBmc, dllLihe_cj2.claPubuni2.Curwjfl)
         Else
             loForm = New forXxkXd(forFileManager.Wj8RowV.Item("xxkbh"), forFileManager.wj5RowV("bmc").Trim, forFileManager.zc_Wjfl)
         End If
@@ -422,7 +422,7 @@ Public Class MainMdiForm
     Public Sub M1WJJS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M1WJJS.Click, TB1WJJS.Click
         Dim loForm As forSearchFile
         If forFileManager.Wj8RowV Is Nothing OrElse forFileManager.wj5RowV Is Nothing Then
-            loForm = New forSearchFile(dllEvrerel_cj2.claPubuni2.CurXxkbh, dllEvrerel_cj2.claPubuni2.CurBmc, dllEvrerel_cj2.claPubuni2.Curwjfl, 0)
+            loForm = New forSearchFile(dllLihe_cj2.claPubuni2.CurXxkbh, dllLihe_cj2.claPubuni2.CurBmc, dllLihe_cj2.claPubuni2.Curwjfl, 0)
         Else
             loForm = New forSearchFile(forFileManager.Wj8RowV.Item("xxkbh"), forFileManager.wj5RowV("bmc").Trim, forFileManager.zc_Wjfl, 0)
         End If
@@ -444,7 +444,7 @@ Public Class MainMdiForm
         End If
 
         If loSubMenu.DropDown Is Nothing OrElse loSubMenu.DropDownItems.Count = 0 Then
-            dllEvrerel_cj2.modGloba2.shaSearUnique = "--NO"
+            dllLihe_cj2.modGloba2.shaSearUnique = "--NO"
 
             OpenWjglq()
         ElseIf loSubMenu.DropDownItems.Count = 1 Then
@@ -455,7 +455,7 @@ Public Class MainMdiForm
                 loSubMenu.HideDropDown()
             End If
 
-            dllEvrerel_cj2.modGloba2.shaSearUnique = loSubMenu.DropDownItems.Item(0).Name
+            dllLihe_cj2.modGloba2.shaSearUnique = loSubMenu.DropDownItems.Item(0).Name
 
             OpenWjglq()
         End If
@@ -631,15 +631,15 @@ Public Class MainMdiForm
     End Sub
 
     Private Sub z_XxkFl_mc()
-        M1XXKXD.Text = dllEvrerel_cj2.claPubuni2.cMc_Xxk & "向导"
-        M3PackTable.Text = "清理" & dllEvrerel_cj2.claPubuni2.cMc_Xxk
-        M3XxkTools.Text = dllEvrerel_cj2.claPubuni2.cMc_Xxk & "工具"
+        M1XXKXD.Text = dllLihe_cj2.claPubuni2.cMc_Xxk & "向导"
+        M3PackTable.Text = "清理" & dllLihe_cj2.claPubuni2.cMc_Xxk
+        M3XxkTools.Text = dllLihe_cj2.claPubuni2.cMc_Xxk & "工具"
 
-        TB1XXKXD.Text = dllEvrerel_cj2.claPubuni2.cMc_Xxk
-        TB1XXKXD.ToolTipText = dllEvrerel_cj2.claPubuni2.cMc_Xxk & "向导"
+        TB1XXKXD.Text = dllLihe_cj2.claPubuni2.cMc_Xxk
+        TB1XXKXD.ToolTipText = dllLihe_cj2.claPubuni2.cMc_Xxk & "向导"
 
-        TB3PackTable.ToolTipText = "清理" & dllEvrerel_cj2.claPubuni2.cMc_Xxk
-        TB3XxkTools.ToolTipText = dllEvrerel_cj2.claPubuni2.cMc_Xxk & "工具"
+        TB3PackTable.ToolTipText = "清理" & dllLihe_cj2.claPubuni2.cMc_Xxk
+        TB3XxkTools.ToolTipText = dllLihe_cj2.claPubuni2.cMc_Xxk & "工具"
 
     End Sub
 
@@ -648,7 +648,7 @@ Public Class MainMdiForm
     ''' old. Files lying directly in the folder are kept.
     ''' </summary>
     Private Sub z_ClearTmp()
-        Dim lsTmpPath As String = dllEvrerel_cj.modGlobal.shaDataConllPath & "\_TempFjPreview"
+        Dim lsTmpPath As String = dllLihe_cj.modGlobal.shaDataConllPath & "\_TempFjPreview"
         If Directory.Exists(lsTmpPath) = False Then Exit Sub
 
         Dim lsDirecy() As String = Directory.GetDirectories(lsTmpPath, "*.*", SearchOption.TopDirectoryOnly)
@@ -679,7 +679,7 @@ Public Class MainMdiForm
     Private Sub z_CtrlsBuju_bc()
         ' Applies only when shaSysSizeLarge is 110 or more. The toolbar font then shrinks by one
         ' point, for example 9 becomes 8.
-        If dllEvrerel_cj.modGlobal.shaSysSizeLarge < 110 Then Exit Sub
+        If dllLihe_cj.modGlobal.shaSysSizeLarge < 110 Then Exit Sub
 
         Dim lnFontPo As Integer
         Dim lsFontName As String
@@ -729,7 +729,7 @@ Public Class MainMdiForm
                 loLabel_a = loControl
 
                 lnXxkbh = Val(loLabel_a.Name.Substring("MFormXxkList_".Length))
-                ldRowView = dllEvrerel_cj2.modGloba2.shaWJ8_v(lnXxkbh - 1)
+                ldRowView = dllLihe_cj2.modGloba2.shaWJ8_v(lnXxkbh - 1)
 
                 If lnJ = 0 AndAlso IsWebPath(ldRowView("xxklj").ToString.Trim) = False Then
                     llCheRg = True
@@ -782,19 +782,19 @@ Public Class MainMdiForm
         lnXxkbh = Val(oLabel_a.Name.Substring("MFormXxkList_".Length))
         ' The label suffix is a 1-based row position. For example, "MFormXxkList_3" maps to
         ' shaWJ8_v row 2 and to item 2 of shaXxkFlCMStrip, so both must keep the same order.
-        ldRowView = dllEvrerel_cj2.modGloba2.shaWJ8_v(lnXxkbh - 1)
+        ldRowView = dllLihe_cj2.modGloba2.shaWJ8_v(lnXxkbh - 1)
 
         Dim loXxkItem1 As ToolStripMenuItem
-        loXxkItem1 = dllEvrerel_cj2.modGloba2.shaXxkFlCMStrip.Items(lnXxkbh - 1)
+        loXxkItem1 = dllLihe_cj2.modGloba2.shaXxkFlCMStrip.Items(lnXxkbh - 1)
         ' The dropdown is detached and the item disabled first, so a failed connection leaves no
         ' stale menu behind.
         loXxkItem1.DropDown = Nothing
         loXxkItem1.Enabled = False
 
         If forFileMana_.zo_FileMana_cur IsNot Nothing Then
-            dllEvrerel_cj.modNoWaitMess.ShowMess("连接信息库‘" & ldRowView("xxkmc").Trim & "’...", forFileMana_.zo_FileMana_cur.zo_WaitMess)
+            dllLihe_cj.modNoWaitMess.ShowMess("连接信息库‘" & ldRowView("xxkmc").Trim & "’...", forFileMana_.zo_FileMana_cur.zo_WaitMess)
         Else
-            dllEvrerel_cj.modNoWaitMess.ShowMess("连接信息库‘" & ldRowView("xxkmc").Trim & "’...", zo_WaitMess)
+            dllLihe_cj.modNoWaitMess.ShowMess("连接信息库‘" & ldRowView("xxkmc").Trim & "’...", zo_WaitMess)
         End If
 
         ' With nFlag 2, a library whose last attempt failed (Tmp_nConn = 0) is left untouched. Its
@@ -814,10 +814,10 @@ Public Class MainMdiForm
                     oLabel_a.Label1.Font = New System.Drawing.Font(lsFontName, lnFontPo, FontStyle.Bold)
                 End If
 
-                Dim lnXxkIsFul As dllEvrerel_cj.Enums.XxkIsFull = dllEvrerel_cj.Enums.XxkIsFull.READY
+                Dim lnXxkIsFul As dllLihe_cj.Enums.XxkIsFull = dllLihe_cj.Enums.XxkIsFull.READY
 
                 Dim lsIdBhMes As String = ""
-                loXxkCMStri = CreaXmFl_CMStrip(lsIdBhMes, ldRowView, dllEvrerel_cj.claPubunit.cjFontSize, lnXxkIsFul)
+                loXxkCMStri = CreaXmFl_CMStrip(lsIdBhMes, ldRowView, dllLihe_cj.claPubunit.cjFontSize, lnXxkIsFul)
                 ' A positive Tmp_nXxkFull is recorded through RegiNote below.
                 ldRowView("Tmp_nXxkFull") = lnXxkIsFul
 
@@ -850,16 +850,16 @@ Public Class MainMdiForm
                 oLabel_a.Enabled = True
 
                 loXxkItem1.Enabled = True
-                loXxkItem1.Font = New System.Drawing.Font(loXxkItem1.Font.Name, dllEvrerel_cj.claPubunit.cjFontSize, FontStyle.Strikeout)
+                loXxkItem1.Font = New System.Drawing.Font(loXxkItem1.Font.Name, dllLihe_cj.claPubunit.cjFontSize, FontStyle.Strikeout)
             End If
         End If
 
         If forFileMana_.zo_FileMana_cur IsNot Nothing Then
-            dllEvrerel_cj.modNoWaitMess.NoShow(forFileMana_.zo_FileMana_cur.zo_WaitMess)
+            dllLihe_cj.modNoWaitMess.NoShow(forFileMana_.zo_FileMana_cur.zo_WaitMess)
         End If
 
         ' The main wait message is hidden even when the data manager's message was the one shown.
-        dllEvrerel_cj.modNoWaitMess.NoShow(zo_WaitMess)
+        dllLihe_cj.modNoWaitMess.NoShow(zo_WaitMess)
 
         Return loXxkCMStri
     End Function

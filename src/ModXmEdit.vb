@@ -17,7 +17,7 @@ Public Class modXmEdit
             Return Nothing
         End If
 
-        While dllEvreRel_cj.DataBase.z_FdValueExist(oDt, "bmc", cNewBh)
+        While dllLihe_cj.DataBase.z_FdValueExist(oDt, "bmc", cNewBh)
             nNewBhNo += 1
             ' Codes stop at 900, leaving 901 and above for z_GetNewBmc_chi.
             If nNewBhNo > Val("900") Then
@@ -50,7 +50,7 @@ Public Class modXmEdit
         End If
 
         ' Code 998 is never handed out, even when it is free.
-        While cNewBh = "998" OrElse dllEvreRel_cj.DataBase.z_FdValueExist(oDt, "bmc", cNewBh)
+        While cNewBh = "998" OrElse dllLihe_cj.DataBase.z_FdValueExist(oDt, "bmc", cNewBh)
             nNewBhNo += 1
             If nNewBhNo > 999 Then
                 cNewBh = Nothing
@@ -200,7 +200,7 @@ Public Class modXmEdit
             oRow.Item("xmsx") = z_GetXmsx_max(oWj5View) + 1
         End If
 
-        oRow.Item("bkey") = dllEvreRel_cj.modUniqueId.UniqueStr()
+        oRow.Item("bkey") = dllLihe_cj.modUniqueId.UniqueStr()
 
         oRow.Item("bpxzd") = ""
         oRow.Item("bylms") = 0
@@ -212,8 +212,8 @@ Public Class modXmEdit
         oRow.Item("bmc_c") = ""
 
         '权限
-        oRow.Item("XmQx_i") = dllEvreRel_cj.Enums.XmAccessQx.XmQx_Full
-        oRow.Item("WjdjAllow_i") = dllEvreRel_cj.Enums.Wjdj.质控
+        oRow.Item("XmQx_i") = dllLihe_cj.Enums.XmAccessQx.XmQx_Full
+        oRow.Item("WjdjAllow_i") = dllLihe_cj.Enums.Wjdj.质控
         oRow.Item("Zdfw_i") = 0
         oRow.Item("Zdfw_m") = ""
         oRow.Item("Fjgl_i") = 0

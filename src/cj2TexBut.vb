@@ -101,6 +101,8 @@ Public Class cj2TexBut
         Me.CjTextBox2.ForeColor = Color.FromArgb(nColor)
     End Sub
     Public Sub z_IsEnable(ByVal lEnable As Boolean)
+        CjButton1.Enabled = lEnable
+        CjTextBox1.ReadOnly = Not lEnable : CjTextBox2.ReadOnly = Not lEnable
     End Sub
     Public Sub z_SetWidth(ByVal nSxcd2 As Integer)
         If nSxcd2 > 10 Then

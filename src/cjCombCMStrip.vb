@@ -1,3 +1,4 @@
+Public Delegate Sub cjCombCMStrip_Deleg(ByVal cText As String, ByVal cName As String)
 Public Class cjCombCMStrip
     Private WithEvents zo_CMStrip As System.Windows.Forms.ContextMenuStrip
     Public zo_DelegDeliver As cjCombCMStrip_Deleg

@@ -1,5 +1,5 @@
-Imports dllEvrerel_cj.claPubunit
-Imports dllEvrerel_cj2.clabasw
+Imports dllLihe_cj.claPubunit
+Imports dllLihe_cj2.clabasw
 Imports dllCommon_cj.claPubuni3
 Imports dllCommon_cj.clafile
 Imports Microsoft.Win32
@@ -161,11 +161,11 @@ Partial Public Class cjLabel_a
 
     Private Sub z_OpenWjglq()
         '打开文件管理器
-        dllEvrerel_cj2.claPubuni2.CurXxkbh = Me.zn_Xxkbh
+        dllLihe_cj2.claPubuni2.CurXxkbh = Me.zn_Xxkbh
         ' All shared values must be set before OpenWjglq reads them.
-        dllEvrerel_cj2.claPubuni2.CurBmc = Me.zc_Bmc
-        dllEvrerel_cj2.claPubuni2.Curwjfl = Me.zc_wjfl
-        dllEvrerel_cj2.modGloba2.shaSearUnique = "--NO"
+        dllLihe_cj2.claPubuni2.CurBmc = Me.zc_Bmc
+        dllLihe_cj2.claPubuni2.Curwjfl = Me.zc_wjfl
+        dllLihe_cj2.modGloba2.shaSearUnique = "--NO"
         modSearCondi.OpenWjglq()
     End Sub
 
@@ -178,7 +178,7 @@ Partial Public Class cjLabel_a
         oDataView = modXxkCMStripAcce.GetWj2View(zo_XmFlCMStrip, zc_Bmc)
 
         '获得目录列表用字体
-        oFont = New Font(dllEvrerel_cj.claPubunit.cjFontType, dllEvrerel_cj.claPubunit.cjFontSize)
+        oFont = New Font(dllLihe_cj.claPubunit.cjFontType, dllLihe_cj.claPubunit.cjFontSize)
 
         ' An existing browse form is reused, and its tree font is set only when the form is
         ' created.
@@ -187,7 +187,7 @@ Partial Public Class cjLabel_a
             zo_forFlBrow_a.FlTreeView.Font = oFont
         End If
 
-        modFlBrowse.z_FlBrowseShow(zo_forFlBrow_a, oDataView, CInt(dllEvrerel_cj2.claPubuni2.nFlExpand), oFont, nX, nY, "", cTitle)
+        modFlBrowse.z_FlBrowseShow(zo_forFlBrow_a, oDataView, CInt(dllLihe_cj2.claPubuni2.nFlExpand), oFont, nX, nY, "", cTitle)
 
     End Sub
 

@@ -21,11 +21,11 @@ Partial Class cjSCondiShow
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.CjLabel3 = New dllEvrerel_cj.cjLabel
-        Me.CjTextBox2 = New dllEvrerel_cj.cjTextBox
-        Me.CjLabel2 = New dllEvrerel_cj.cjLabel
-        Me.CjTextBox1 = New dllEvrerel_cj.cjTextBox
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel3 = New dllLihe_cj.cjLabel
+        Me.CjTextBox2 = New dllLihe_cj.cjTextBox
+        Me.CjLabel2 = New dllLihe_cj.cjLabel
+        Me.CjTextBox1 = New dllLihe_cj.cjTextBox
+        Me.CjLabel1 = New dllLihe_cj.cjLabel
         Me.SuspendLayout()
         '
         'ContextMenuStrip1
@@ -98,10 +98,10 @@ Partial Class cjSCondiShow
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjTextBox1 As dllEvrerel_cj.cjTextBox
-    Friend WithEvents CjTextBox2 As dllEvrerel_cj.cjTextBox
-    Friend WithEvents CjLabel2 As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjLabel3 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents CjTextBox1 As dllLihe_cj.cjTextBox
+    Friend WithEvents CjTextBox2 As dllLihe_cj.cjTextBox
+    Friend WithEvents CjLabel2 As dllLihe_cj.cjLabel
+    Friend WithEvents CjLabel3 As dllLihe_cj.cjLabel
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
 End Class

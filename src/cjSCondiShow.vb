@@ -1,4 +1,4 @@
-Imports dllEvrerel_cj.claPubunit
+Imports dllLihe_cj.claPubunit
 
 Public Class cjSCondiShow
 

@@ -22,8 +22,8 @@ Partial Class cjSConditionShow
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
-        Me.CjTextBox1 = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel1 = New dllLihe_cj.cjLabel
+        Me.CjTextBox1 = New dllLihe_cj.cjTextBox
         Me.SuspendLayout()
         '
         'CjLabel1
@@ -58,7 +58,7 @@ Partial Class cjSConditionShow
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjTextBox1 As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents CjTextBox1 As dllLihe_cj.cjTextBox
 
 End Class

@@ -94,6 +94,8 @@ Public Class cjTexSxmcBut
         CjTextBox2.ForeColor = Color.FromArgb(nColor)
     End Sub
     Public Sub z_IsEnable(ByVal lEnable As Boolean)
+        CjButton2.Enabled = lEnable : CjComboBox1.Enabled = lEnable
+        CjTextBox2.ReadOnly = Not lEnable
     End Sub
     Public Sub z_SetWidth(ByVal nSxcd As Integer, ByVal nMaxWidth As Integer)
         Dim nWidth As Integer

@@ -2,7 +2,7 @@ Imports mshtml
 Imports System.IO
 Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.modWinApi
-Imports dllEvrerel_cj.modGlobal
+Imports dllLihe_cj.modGlobal
 ''' <summary>
 ''' Rich text area built on a WebBrowser. Type 2 (browse) switches off change tracking.
 ''' </summary>

@@ -19,8 +19,8 @@ Partial Class cjXxkCombo
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.labXxkmc = New dllEvrerel_cj.cjLabel()
-        Me.CjComboBox1 = New dllEvrerel_cj.cjComboBox()
+        Me.labXxkmc = New dllLihe_cj.cjLabel()
+        Me.CjComboBox1 = New dllLihe_cj.cjComboBox()
         Me.SuspendLayout()
         '
         'labXxkmc
@@ -56,6 +56,6 @@ Partial Class cjXxkCombo
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents labXxkmc As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjComboBox1 As dllEvrerel_cj.cjComboBox
+    Friend WithEvents labXxkmc As dllLihe_cj.cjLabel
+    Friend WithEvents CjComboBox1 As dllLihe_cj.cjComboBox
 End Class

@@ -1,6 +1,7 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 
+Public Delegate Sub cjXxkCombo_Deleg(ByVal nXxkbh As Integer)
 Partial Public Class cjXxkCombo
     Dim zl_Selected1 As Boolean = False
     Private WithEvents Xxk_CMStrip As ContextMenuStrip
@@ -125,7 +126,7 @@ Partial Public Class cjXxkCombo
         Dim aWebXxk() As Integer = Nothing
         Dim IndexA As Integer = -1
         For Each oDr As DataRowView In oWj8View
-            If modEvrerelJudge.IsWebPath(oDr("xxklj").ToString.Trim) = True Then
+            If modLiheJudge.IsWebPath(oDr("xxklj").ToString.Trim) = True Then
                 IndexA += 1
                 ReDim Preserve aWebXxk(IndexA)
                 aWebXxk(IndexA) = oDr("xxkbh")

@@ -21,6 +21,7 @@ Imports dllLihe_cj2.modGloba2
 Imports dllCommon_cj.claComTable
 Imports dllCommon_cj
 
+Public Delegate Sub cjXmFlCombo_Deleg(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cWjfl As String, ByVal nFlag As Integer)
 Partial Public Class cjXxkFlCombo
 
     Public Sub New()

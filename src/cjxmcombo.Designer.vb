@@ -19,8 +19,8 @@ Partial Class cjXmCombo
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CjComboBox1 = New dllEvrerel_cj.cjComboBox
-        Me.labXxmc = New dllEvrerel_cj.cjLabel
+        Me.CjComboBox1 = New dllLihe_cj.cjComboBox
+        Me.labXxmc = New dllLihe_cj.cjLabel
         Me.SuspendLayout()
         '
         'CjComboBox1
@@ -55,7 +55,7 @@ Partial Class cjXmCombo
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents CjComboBox1 As dllEvrerel_cj.cjComboBox
-    Friend WithEvents labXxmc As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjComboBox1 As dllLihe_cj.cjComboBox
+    Friend WithEvents labXxmc As dllLihe_cj.cjLabel
 
 End Class

@@ -1,7 +1,7 @@
-Imports dllEvrerel_cj2.claPubuni2
+Imports dllLihe_cj2.claPubuni2
 Imports dllCommon_cj
-Imports dllEvrerel_cj.cjToolStripMenuItem
-Imports dllEvrerel_cj.cjToolStripMenu
+Imports dllLihe_cj.cjToolStripMenuItem
+Imports dllLihe_cj.cjToolStripMenu
 
 Public Class cjXmCombo
     Dim zl_Selected As Boolean

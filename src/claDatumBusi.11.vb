@@ -366,7 +366,7 @@ Partial Public Class claDatumBusi
         iInt1 = ExeNonQuery(cConnPara_jh2, cSql1)
         ' The delete has already run, so when the add returns 0 or less the backup wj2 is left
         ' empty.
-        iInt1 = AddFromTable(cConnPara_jh2, cTableName, oTable1)
+        iInt1 = dllLihe_cj.DatumDea_s.AddFromTable(cConnPara_jh2, cTableName, oTable1)
         If iInt1 <= 0 Then
             Return "claDatumBusi.z_CopyWj2toBfk  --备份库有误！"
         End If
@@ -400,7 +400,7 @@ Partial Public Class claDatumBusi
                 End If
                 '先删除 Wj2 的原有部目数据。----20090219
                 DelXmTb_bmc(eConnect2, cTableName, cBmc)
-                iInt1 = AddFromTable(eConnect2, cTableName, oTable1)
+                iInt1 = dllLihe_cj.DatumDea_s.AddFromTable(eConnect2, cTableName, oTable1)
                 If iInt1 <= 0 Then
                     eConnect2.Close()
                     Return "z_CopyNewXm  --备份库的表" & cTableName & "有误！"
@@ -412,7 +412,7 @@ Partial Public Class claDatumBusi
                 If Not (oTable1 Is Nothing OrElse oTable1.Rows.Count = 0) Then
                     '先删除 Wj1d 的原有部目数据。----20090219
                     DelXmTb_bmc(eConnect2, cTableName, cBmc)
-                    iInt1 = AddFromTable(eConnect2, cTableName, oTable1)
+                    iInt1 = dllLihe_cj.DatumDea_s.AddFromTable(eConnect2, cTableName, oTable1)
                 End If
 
                 cTableName = "wj1b"
@@ -425,7 +425,7 @@ Partial Public Class claDatumBusi
                 End If
                 '先删除 Wj1b 的原有部目数据。----20090219
                 DelXmTb_bmc(eConnect2, cTableName, cBmc)
-                iInt1 = AddFromTable(eConnect2, cTableName, oTable2)
+                iInt1 = dllLihe_cj.DatumDea_s.AddFromTable(eConnect2, cTableName, oTable2)
                 If iInt1 <= 0 Then
                     eConnect2.Close()
                     Return "z_CopyNewXm  --备份库的表" & cTableName & "有误！"

@@ -1,7 +1,7 @@
-Imports dllEvrerel_cj
+Imports dllLihe_cj
 Imports dllCommon_Cj
 
-Imports dllEvrerel_cj2
+Imports dllLihe_cj2
 
 Imports Microsoft.mshtml
 

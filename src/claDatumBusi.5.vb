@@ -580,7 +580,7 @@ Partial Public Class claDatumBusi
             ' 2006年9月17日，改kd为sqlparameter
 
             If nSqlCount >= nConutLimit Then
-                cResult = ChangTabl_every(oWj8RowV, arrSqlComm, arrPara, dllLihe_cj.Enums.DatumOperDetail.删除上层单位以上各级单位)
+                cResult = ChangeTable(oWj8RowV, arrSqlComm, arrPara, dllLihe_cj.Enums.DatumOperDetail.删除上层单位以上各级单位)
                 If Not cResult Is Nothing AndAlso cResult <> "" Then
                     cResults &= cResult & vbNewLine
                 End If
@@ -590,7 +590,7 @@ Partial Public Class claDatumBusi
         Next
 
         If Not arrSqlComm Is Nothing AndAlso arrSqlComm.Length > 0 Then
-            cResult = ChangTabl_every(oWj8RowV, arrSqlComm, arrPara, dllLihe_cj.Enums.DatumOperDetail.删除上层单位以上各级单位)
+            cResult = ChangeTable(oWj8RowV, arrSqlComm, arrPara, dllLihe_cj.Enums.DatumOperDetail.删除上层单位以上各级单位)
             If Not cResult Is Nothing AndAlso cResult <> "" Then
                 cResults &= cResult & vbNewLine
             End If

@@ -1,7 +1,7 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports dllCommon_cj
-Imports dllEvrerel_cj.Enums
+Imports dllLihe_cj.Enums
 Imports dllCommon_cj.namDates
 Partial Public Class claDatumBusi
     Public Shared Function LocaConnPara_jh(ByVal cSjkFile As String) As String
@@ -35,7 +35,7 @@ Partial Public Class claDatumBusi
     Private Shared Function z_JLConn() As Boolean
         If zo_JLConnObj Is Nothing Then
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            zo_JLConnObj = dllEvrerel_cj.DatumDea_s.GetConnectObj(cConnPara)
+            zo_JLConnObj = dllLihe_cj.DatumDea_s.GetConnectObj(cConnPara)
         End If
         If zo_JLConnObj.State <> ConnectionState.Open Then
             ' Open works only from the Closed state, so Close first lets a broken connection be
@@ -52,18 +52,18 @@ Partial Public Class claDatumBusi
     ''' </summary>
     Public Shared Function ChangeJlTable(ByVal cCommandStr As String) As Integer
         If z_JLConn() Then
-            Return dllEvrerel_cj.DatumDea_s.ExeNonQuery(zo_JLConnObj, cCommandStr)
+            Return dllLihe_cj.DatumDea_s.ExeNonQuery(zo_JLConnObj, cCommandStr)
         Else
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            Return dllEvrerel_cj.DatumDea_s.ExeNonQuery(cConnPara, cCommandStr)
+            Return dllLihe_cj.DatumDea_s.ExeNonQuery(cConnPara, cCommandStr)
         End If
     End Function
     Public Shared Function ChangeJlTable(ByVal cCommandStr As String, ByVal cPara1 As String) As Integer
         If z_JLConn() Then
-            Return dllEvrerel_cj.DatumDea_s.ExeNonQPara(zo_JLConnObj, cCommandStr, cPara1)
+            Return dllLihe_cj.DatumDea_s.ExeNonQPara(zo_JLConnObj, cCommandStr, cPara1)
         Else
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            Return dllEvrerel_cj.DatumDea_s.ExeNonQPara(cConnPara, cCommandStr, cPara1)
+            Return dllLihe_cj.DatumDea_s.ExeNonQPara(cConnPara, cCommandStr, cPara1)
         End If
     End Function
     ''' <summary>
@@ -71,19 +71,19 @@ Partial Public Class claDatumBusi
     ''' </summary>
     Public Shared Function ChangeJlTable(ByVal arrCommandStr() As String) As String
         If z_JLConn() Then
-            Return dllEvrerel_cj.DatumDea_s.DatumExec_Tran(zo_JLConnObj, arrCommandStr)
+            Return dllLihe_cj.DatumDea_s.DatumExec_Tran(zo_JLConnObj, arrCommandStr)
         Else
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            Return dllEvrerel_cj.DatumDea_s.DatumExec_Tran(cConnPara, arrCommandStr)
+            Return dllLihe_cj.DatumDea_s.DatumExec_Tran(cConnPara, arrCommandStr)
         End If
     End Function
     Public Shared Function GetJlTable(ByVal cTbName As String, ByVal cSqlCommand As String) As DataTable
         Dim oDataTable As DataTable
         If z_JLConn() Then
-            oDataTable = dllEvrerel_cj.DatumDea_s.GetTable(zo_JLConnObj, cSqlCommand, cTbName)
+            oDataTable = dllLihe_cj.DatumDea_s.GetTable(zo_JLConnObj, cSqlCommand, cTbName)
         Else
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            oDataTable = dllEvrerel_cj.DatumDea_s.GetTable(cConnPara, cSqlCommand, cTbName)
+            oDataTable = dllLihe_cj.DatumDea_s.GetTable(cConnPara, cSqlCommand, cTbName)
         End If
         Return oDataTable
     End Function
@@ -133,10 +133,10 @@ Partial Public Class claDatumBusi
     End Function
     Public Shared Function GetJlScalar(ByVal cCommandStr As String) As Object
         If z_JLConn() Then
-            Return dllEvrerel_cj.DatumDea_s.ExeScalar(zo_JLConnObj, cCommandStr)
+            Return dllLihe_cj.DatumDea_s.ExeScalar(zo_JLConnObj, cCommandStr)
         Else
             Dim cConnPara As String = SjjConnPara_jh(shaDataConllPath)
-            Return dllEvrerel_cj.DatumDea_s.ExeScalar(cConnPara, cCommandStr)
+            Return dllLihe_cj.DatumDea_s.ExeScalar(cConnPara, cCommandStr)
         End If
     End Function
 #End Region
@@ -176,7 +176,7 @@ Partial Public Class claDatumBusi
                 oSearRow = oDataTable.Rows(0)
                 cSearKey = oSearRow("UniqueKey").ToString().Trim()
             Else
-                oSearRow = z_CreaSearRow(dllEvrerel_cj2.claPubuni2.CurXxkbh, dllEvrerel_cj2.claPubuni2.CurBmc, dllEvrerel_cj2.claPubuni2.Curwjfl)
+                oSearRow = z_CreaSearRow(dllLihe_cj2.claPubuni2.CurXxkbh, dllLihe_cj2.claPubuni2.CurBmc, dllLihe_cj2.claPubuni2.Curwjfl)
             End If
         End If
         If cSearKey IsNot Nothing Then
@@ -305,7 +305,7 @@ Partial Public Class claDatumBusi
             End If
             FrashJsjlStrip(cNewUnique, cJsfwms, cJstjms)
 
-            Dim cSearStripSear As String = dllEvrerel_cj.DataBase.InsertFdValExpe(oSearRow, "")
+            Dim cSearStripSear As String = dllLihe_cj.DataBase.InsertFdValExpe(oSearRow, "")
             cCommandStr = "Insert Into SearRecno " & cSearStripSear
             nEffeRowNu = ChangeJlTable(cCommandStr)
             ' Conditions and shaSearUnique are set only after the insert affected a row.
@@ -362,7 +362,7 @@ Partial Public Class claDatumBusi
     ''' </summary>
     Public Shared Function UpdateSortZd(ByVal oSearRow As DataRow) As Integer
         Dim nEffeRowNu As Integer = 0
-        Dim cParaSql As String = dllEvrerel_cj.DataBase.UpdateFdValExpe(oSearRow, ",uniquekey,")
+        Dim cParaSql As String = dllLihe_cj.DataBase.UpdateFdValExpe(oSearRow, ",uniquekey,")
         If cParaSql IsNot Nothing AndAlso cParaSql <> "" Then
             Dim cUniqueKey As String = oSearRow("uniquekey").Trim()
             Dim cCommandStr As String = "Update SearRecno Set " & cParaSql & " Where uniquekey='" & Replace(cUniqueKey, "'", "''") & "'"
@@ -388,7 +388,7 @@ Partial Public Class claDatumBusi
             ' in view order are not saved.
             If oRowView("jstj") <= 0 Then Exit For
 
-            Dim cSCondiStrip As String = dllEvrerel_cj.DataBase.InsertFdValExpe(oRowView.Row, "")
+            Dim cSCondiStrip As String = dllLihe_cj.DataBase.InsertFdValExpe(oRowView.Row, "")
             nIns = nIns + 1
             ReDim Preserve oSCondiStrip(nIns)
             oSCondiStrip(nIns) = "Insert Into SCondi " & cSCondiStrip
@@ -535,20 +535,20 @@ Partial Public Class claDatumBusi
             oTabl_wj1 = GetJlTable(cTbName, cCommandStr)
         End If
 
-        Dim oWjzyRow As DataRow = dllEvrerel_cj.DataBase.Wj1NewRow(oTabl_wj1, "")
+        Dim oWjzyRow As DataRow = dllLihe_cj.DataBase.Wj1NewRow(oTabl_wj1, "")
         Dim cWjzyFdSt As String = "WJZY,"
         Dim nViewCount As Integer = oWj1View.Count
         Dim cThisrqsj As String
         For nInd As Integer = 0 To nViewCount - 1
             Dim oWjzyRowView As DataRowView = oWj1View(nInd)
             ' One new row is reused for every entry. WJZY is left out of the copy.
-            dllEvrerel_cj.DataBase.RowDataCopy(oWjzyRow, oWjzyRowView.Row, cWjzyFdSt)
+            dllLihe_cj.DataBase.RowDataCopy(oWjzyRow, oWjzyRowView.Row, cWjzyFdSt)
             cThisrqsj = oWjzyRow("rqsj").ToString().Trim()
 
             Dim nFilenamesIsAloneCf As Object = ",wjzy,filenames,"
             ' wjzy and filenames are left out of the insert. filenames is written next through a ?
             ' parameter, to every row with the same rqsj.
-            cCommandStr = "Insert Into " & cTbName & " " & dllEvrerel_cj.DataBase.InsertFdValExpe(oWjzyRow, nFilenamesIsAloneCf)
+            cCommandStr = "Insert Into " & cTbName & " " & dllLihe_cj.DataBase.InsertFdValExpe(oWjzyRow, nFilenamesIsAloneCf)
             nEffeRowNu = ChangeJlTable(cCommandStr)
 
             If nEffeRowNu > 0 Then

@@ -5,6 +5,7 @@ Imports mshtml
 ''' separator and 7 is Select All. Opening and Closed rely on these positions, so inserting an item
 ''' shifts them all.
 ''' </summary>
+Public Delegate Sub claWebBrowsCMStrip_Deleg(ByVal nIndex As Integer)
 Public Class claWebBrowsCMStrip
     Inherits System.Windows.Forms.ContextMenuStrip
 

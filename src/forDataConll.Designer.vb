@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forDataConll
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -20,16 +20,16 @@ Partial Class forDataConll
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.CjEditBox1 = New dllEvrerel_cj.cjEditBox()
-        Me.CjPanel1 = New dllEvrerel_cj.cjPanel()
-        Me.butModiMm = New dllEvrerel_cj.cjButton()
-        Me.checSeleSjj = New dllEvrerel_cj.cjCheckBox()
+        Me.CjEditBox1 = New dllLihe_cj.cjEditBox()
+        Me.CjPanel1 = New dllLihe_cj.cjPanel()
+        Me.butModiMm = New dllLihe_cj.cjButton()
+        Me.checSeleSjj = New dllLihe_cj.cjCheckBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.combSjj = New dllEvrerel_cj.cjComboBox()
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel()
-        Me.butDelete = New dllEvrerel_cj.cjButton()
-        Me.butCreate = New dllEvrerel_cj.cjButton()
-        Me.butEdit = New dllEvrerel_cj.cjButton()
+        Me.combSjj = New dllLihe_cj.cjComboBox()
+        Me.CjLabel1 = New dllLihe_cj.cjLabel()
+        Me.butDelete = New dllLihe_cj.cjButton()
+        Me.butCreate = New dllLihe_cj.cjButton()
+        Me.butEdit = New dllLihe_cj.cjButton()
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.Panel2.SuspendLayout()
         Me.SpliForm.SuspendLayout()
@@ -179,15 +179,15 @@ Partial Class forDataConll
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents CjEditBox1 As dllEvrerel_cj.cjEditBox
-    Friend WithEvents CjPanel1 As dllEvrerel_cj.cjPanel
-    Friend WithEvents butModiMm As dllEvrerel_cj.cjButton
-    Friend WithEvents checSeleSjj As dllEvrerel_cj.cjCheckBox
+    Friend WithEvents CjEditBox1 As dllLihe_cj.cjEditBox
+    Friend WithEvents CjPanel1 As dllLihe_cj.cjPanel
+    Friend WithEvents butModiMm As dllLihe_cj.cjButton
+    Friend WithEvents checSeleSjj As dllLihe_cj.cjCheckBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents combSjj As dllEvrerel_cj.cjComboBox
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents butDelete As dllEvrerel_cj.cjButton
-    Friend WithEvents butCreate As dllEvrerel_cj.cjButton
-    Friend WithEvents butEdit As dllEvrerel_cj.cjButton
+    Friend WithEvents combSjj As dllLihe_cj.cjComboBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents butDelete As dllLihe_cj.cjButton
+    Friend WithEvents butCreate As dllLihe_cj.cjButton
+    Friend WithEvents butEdit As dllLihe_cj.cjButton
 
 End Class

@@ -1,12 +1,12 @@
 Imports dllCommon_cj
 Imports dllCommon_cj.cjControl
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports System.ComponentModel
 Imports VB = Microsoft.VisualBasic
 
 Public Class forDataConll
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     ''' <summary>
     ''' Each row is one data set: column 0 holds its name, column 1 its folder path.

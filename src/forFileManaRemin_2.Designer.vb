@@ -1,7 +1,7 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forFileManaRemin_2
 #Region "Windows 窗体设计器生成的代码 "
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -21,8 +21,8 @@ Partial Class forFileManaRemin_2
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Panel1 = New System.Windows.Forms.Panel
-        Me.comSxmc_rq = New dllEvrerel_cj.cjComboBox
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
+        Me.comSxmc_rq = New dllLihe_cj.cjComboBox
+        Me.CjLabel1 = New dllLihe_cj.cjLabel
         Me.CjXxkXmCombo1 = New StudFiles.cjXxkXmCombo
         Me.labTitle = New System.Windows.Forms.Label
         Me.Panel1.SuspendLayout()
@@ -116,8 +116,8 @@ Partial Class forFileManaRemin_2
     End Sub
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents CjXxkXmCombo1 As cjXxkXmCombo
-    Friend WithEvents comSxmc_rq As dllEvrerel_cj.cjComboBox
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
+    Friend WithEvents comSxmc_rq As dllLihe_cj.cjComboBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
     Friend WithEvents labTitle As System.Windows.Forms.Label
 
 #End Region

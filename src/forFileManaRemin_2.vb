@@ -1,5 +1,5 @@
 Public Class forFileManaRemin_2
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     Private za_Zdmc_rq() As String = Nothing
 
@@ -38,7 +38,7 @@ Public Class forFileManaRemin_2
     Private Sub z_XxkXmChange(ByVal nXxkbh As Integer, ByVal cBmc As String)
         Dim m_Wj1bView As System.Data.DataView = Nothing
         If nXxkbh >= 0 AndAlso cBmc <> "" Then
-            Dim drv As System.Data.DataRowView = claDatumBusi.GetWj8RowV(dllEvrerel_cj2.shaWJ8_V, nXxkbh)
+            Dim drv As System.Data.DataRowView = claDatumBusi.GetWj8RowV(dllLihe_cj2.shaWJ8_V, nXxkbh)
             ' Doubling single quotes keeps a name containing ' inside the SQL literal.
             Dim cFilter As String = "Select * From wj1b Where bmc='" & cBmc.Replace("'", "''") & "'"
             m_Wj1bView = claDatumBusi.GetWj1bView("wj1b", drv, cFilter, "")

@@ -11,7 +11,7 @@ Public Class forFileManaRemind
         If zn_Opera = 1 AndAlso Not wj1View Is Nothing AndAlso wj1View.Count > 0 Then
             Dim starr1 As String = "关闭‘近期信息窗’后，手动打开的方法是：" & vbNewLine & _
            "在‘帮助’下拉菜单中，选择‘近期信息窗’。"
-            z_ShowMsgBox(20, starr1, True)
+            modMsgBox.z_ShowMsgBox(20, starr1, True)
         End If
         ' zn_Opera is Shared, so it is reset here so the next window does not inherit this mode.
         ' The value -1, set by z_OperErr, skips saving the date.
@@ -204,7 +204,7 @@ Public Class forFileManaRemind
     ''' These rows define the grid columns. sx_sx gives their order, title first.
     ''' </summary>
     Private Function z_CreaWj1bView() As DataView
-        Dim table1 As DataTable = z_CreaWj1bTable()
+        Dim table1 As DataTable = DataBase2.z_CreaWj1bTable()
         Dim I As Integer
         Dim ROW1 As DataRow
         I = 0

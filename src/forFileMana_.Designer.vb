@@ -30,9 +30,9 @@ Partial Class forFileMana_
         Me.SplCont1 = New System.Windows.Forms.SplitContainer
         Me.SplCont12 = New System.Windows.Forms.SplitContainer
         Me.SplCont121 = New System.Windows.Forms.SplitContainer
-        Me.CjWj1Grid1 = New dllEvrerel_cj.cjGridView
+        Me.CjWj1Grid1 = New dllLihe_cj.cjGridView
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.CjPageOper1 = New dllEvrerel_cj2.cjPageOper
+        Me.CjPageOper1 = New dllLihe_cj2.cjPageOper
         Me.SplCont122 = New System.Windows.Forms.SplitContainer
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
         Me.StatusStrip1.SuspendLayout()
@@ -227,11 +227,11 @@ Partial Class forFileMana_
     Friend WithEvents tssLjwj As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents SplCont122 As System.Windows.Forms.SplitContainer
-    Friend WithEvents CjPageOper1 As dllEvrerel_cj2.cjPageOper
+    Friend WithEvents CjPageOper1 As dllLihe_cj2.cjPageOper
     Protected Friend WithEvents SplCont1 As System.Windows.Forms.SplitContainer
     Friend WithEvents SplCont121 As System.Windows.Forms.SplitContainer
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents CjWj1Grid1 As dllEvrerel_cj.cjGridView
+    Friend WithEvents CjWj1Grid1 As dllLihe_cj.cjGridView
     Public WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
 End Class

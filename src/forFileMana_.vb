@@ -3,9 +3,9 @@ Imports System.Windows.Forms
 Imports System.Windows.Forms.DataGridViewRow
 Imports System.Data
 Imports System.ComponentModel
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
-Imports dllEvrerel_cj.Enums
+Imports dllLihe_cj
+Imports dllLihe_cj2
+Imports dllLihe_cj.Enums
 
 Partial Public Class forFileMana_
 
@@ -50,7 +50,7 @@ Partial Public Class forFileMana_
     Public zc_Rqsj_p As String = ""      '父项目所打开的文件行号
     Private zn_AllRecCount As Integer = 0     '一个类别或一张文件夹表的总记录数
     Private zn_PageNu_cur As Integer = 0
-    Public zn_XxkPurpose As dllEvrerel_cj.Enums.XxkPurpose = -1       '"数据管理器"程序的目的
+    Public zn_XxkPurpose As dllLihe_cj.Enums.XxkPurpose = -1       '"数据管理器"程序的目的
 
     Protected zre_dragBoxFromMouseDown As Rectangle
 
@@ -573,7 +573,7 @@ Partial Public Class forFileMana_
                     cLjwjNames = oWj1RowV.Item("filenames")
                 End If
 
-                dStime = modEvrerelFunc.FilenamesToTime(cFjName, cLjwjNames)
+                dStime = modLiheFunc.FilenamesToTime(cFjName, cLjwjNames)
                 cReturn = modFileManager.z_GetPreviewFile(Wj8RowV, zo_WaitMess, oWj1RowV.Row, cFjName, dStime)
             Else                          '获取word文档附件文本
                 cReturn = modFileManager.z_GetFjText(Wj8RowV, zo_WaitMess, oWj1RowV.Row, zo_wj1cTable, cFjName)
@@ -641,7 +641,7 @@ Partial Public Class forFileMana_
 
             tssCount.Text = " " & nNowRecNu.ToString & "/" & nAllRecCount.ToString
             If LjwjNames.Length > 0 Then
-                tssLjwj.Text = "附件: " & modEvrerelFunc.FilenamesToNames(LjwjNames)
+                tssLjwj.Text = "附件: " & modLiheFunc.FilenamesToNames(LjwjNames)
             Else
                 tssLjwj.Text = ""
             End If
@@ -977,7 +977,7 @@ ChecSizeEnd:
     End Sub
 
     '检查当前wj1Row行能打开哪些项目。
-    Private Function z_OpenItems_i(ByVal oWj1Row As DataRow, ByVal hasDialog As Boolean) As dllEvrerel_cj.Enums.OpenItems
+    Private Function z_OpenItems_i(ByVal oWj1Row As DataRow, ByVal hasDialog As Boolean) As dllLihe_cj.Enums.OpenItems
         ' The result is a bit set: 1 the record may be opened, 2 it may also open its child
         ' category, 4 it has attachments and right 0; right 0 with a child category and
         ' attachments gives 7.
@@ -1225,9 +1225,9 @@ DeleNext:
         Else
             nXmQx_i = wj5RowV.Item("XmQx_i")
         End If
-        cWjmc_c = dllEvrerel_cj.DataBase.Wj1Title(oWj1RowV.Row, wj1bView)
+        cWjmc_c = dllLihe_cj.DataBase.Wj1Title(oWj1RowV.Row, wj1bView)
         ' Without modify rights the editor opens read only.
-        If modEvrerelJudge.IsCanModi(nXmQx_i, Wj8RowV, oWj1RowV.Row) Then
+        If modLiheJudge.IsCanModi(nXmQx_i, Wj8RowV, oWj1RowV.Row) Then
             lReadOnly = False
         Else
             lReadOnly = True
@@ -1533,6 +1533,15 @@ DeleNext:
         End If
     End Sub
 
+    Protected Sub CjWj1Grid1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' The drag starts once the mouse leaves a DragSize box centred where a row was pressed.
+        If CjWj1Grid1.HitTest(e.X, e.Y).RowIndex >= 0 Then
+            Dim oDragSize As Size = SystemInformation.DragSize
+            zre_dragBoxFromMouseDown = New Rectangle(New Point(e.X - oDragSize.Width \ 2, e.Y - oDragSize.Height \ 2), oDragSize)
+        Else
+            zre_dragBoxFromMouseDown = Rectangle.Empty
+        End If
+    End Sub
     Protected Sub CjWj1Grid1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CjWj1Grid1.MouseUp
         ' Clearing the box on release stops a later move from starting a drag.
         zre_dragBoxFromMouseDown = Rectangle.Empty

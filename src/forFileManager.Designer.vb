@@ -22,7 +22,7 @@ Partial Class forFileManager
 		Me.SplCont11 = New System.Windows.Forms.SplitContainer
 		Me.CjXxk_FlCombo1 = New StudFiles.cjXxkFlCombo
 		Me.SpliCont112 = New System.Windows.Forms.SplitContainer
-		Me.CjPanel1 = New dllEvrerel_cj.cjPanel
+		Me.CjPanel1 = New dllLihe_cj.cjPanel
 		Me.CjSConditionShow1 = New StudFiles.cjSConditionShow
 		Me.butClose = New System.Windows.Forms.Button
 		Me.SplCont1.Panel1.SuspendLayout()
@@ -149,6 +149,6 @@ Partial Class forFileManager
     Friend WithEvents CjXxk_FlCombo1 As StudFiles.cjXxkFlCombo
     Friend WithEvents SpliCont112 As System.Windows.Forms.SplitContainer
     Friend WithEvents butClose As System.Windows.Forms.Button
-    Friend WithEvents CjPanel1 As dllEvrerel_cj.cjPanel
+    Friend WithEvents CjPanel1 As dllLihe_cj.cjPanel
     Friend WithEvents CjSConditionShow1 As StudFiles.cjSConditionShow
 End Class

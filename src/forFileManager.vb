@@ -1,4 +1,4 @@
-Imports dllEvrerel_cj, dllEvrerel_cj.Enums, dllEvrerel_cj2, dllEvrerel_cj2.modGloba2, StudFiles.modXxkCMStripAcce, StudFiles.modXxkCMStripCrea
+Imports dllLihe_cj, dllLihe_cj.Enums, dllLihe_cj2, dllLihe_cj2.modGloba2, StudFiles.modXxkCMStripAcce, StudFiles.modXxkCMStripCrea
 Public Class forFileManager
     Inherits forFileMana_
 

@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports System.Windows.Forms
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports dllCommon_cj
 Imports System
 
@@ -128,7 +128,7 @@ Public Class forFileNew
   Private Sub butNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butNext.Click
     '求记录状态信息
     If wj8RowV.Item("Tmp_nXxkFull") IsNot DBNull.Value AndAlso wj8RowV.Item("Tmp_nXxkFull") >= Enums.XxkIsFull.小于1Y记录 Then
-      dllCommon_cj.claDatumBusi.RegiNote(wj8RowV, wj8RowV.Item("Tmp_nXxkFull"))
+      claDatumBusi.RegiNote(wj8RowV, wj8RowV.Item("Tmp_nXxkFull"))
       Exit Sub
     End If
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forKeyFdGrid
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -24,8 +24,8 @@ Partial Class forKeyFdGrid
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
         Me.SplCont1 = New System.Windows.Forms.SplitContainer
         Me.CjXxkFlCombo_b1 = New StudFiles.cjXxkFlCombo_b
-        Me.CjWj1Grid1 = New dllEvrerel_cj.cjGridView
-        Me.butNew = New dllEvrerel_cj.cjButton
+        Me.CjWj1Grid1 = New dllLihe_cj.cjGridView
+        Me.butNew = New dllLihe_cj.cjButton
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.Panel2.SuspendLayout()
         Me.SpliForm.SuspendLayout()
@@ -148,7 +148,7 @@ Partial Class forKeyFdGrid
 
     End Sub
     Protected Friend WithEvents SplCont1 As System.Windows.Forms.SplitContainer
-    Friend WithEvents CjWj1Grid1 As dllEvrerel_cj.cjGridView
+    Friend WithEvents CjWj1Grid1 As dllLihe_cj.cjGridView
     Friend WithEvents CjXxkFlCombo_b1 As StudFiles.cjXxkFlCombo_b
-    Friend WithEvents butNew As dllEvrerel_cj.cjButton
+    Friend WithEvents butNew As dllLihe_cj.cjButton
 End Class

@@ -1,10 +1,10 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj.DataBase
+Imports dllLihe_cj
+Imports dllLihe_cj.DataBase
 
 Imports dllCommon_cj
 Imports dllCommon_cj.namStrings
 
-Imports dllEvrerel_cj2
+Imports dllLihe_cj2
 
 
 ''' <summary>
@@ -189,7 +189,7 @@ Public Class forKeyFdGrid
         ' The comparisons here and below use the old zn_Xxkbh, zc_Bmc and zc_Wjfl, so they must
         ' run before these fields are updated further down.
         If nFlag = 0 OrElse Me.zn_Xxkbh <> nXxkbh Then
-            Me.Wj8RowV = claDatumBusi.GetWj8RowV(dllEvrerel_cj2.modGloba2.shaWJ8_v, nXxkbh)
+            Me.Wj8RowV = claDatumBusi.GetWj8RowV(dllLihe_cj2.modGloba2.shaWJ8_v, nXxkbh)
             If Me.Wj8RowV Is Nothing Then
                 Dim lc_Prompt As String = "", lc_Purpose As String = ""
                 If Not Me.za_Purpose Is Nothing AndAlso Me.za_Purpose.Length > 0 Then
@@ -427,7 +427,7 @@ Public Class forKeyFdGrid
             la_fldhotoversion(0, 2) = "39" '某些配置的sqlserveCE数据库显示的数据乱码
         End If
 
-        Return dllEvrerel_cj.DataBase.z_CreaWj1bView(la_fldhotoversion)
+        Return dllLihe_cj.DataBase.z_CreaWj1bView(la_fldhotoversion)
     End Function
 
     Private Function Wj1NewRow(ByVal cVal1 As String, ByVal cVal2 As String) As DataRow
@@ -449,12 +449,12 @@ Public Class forKeyFdGrid
         End If
 
         cUsername = Me.Wj8RowV.Item("Yhname").Trim
-        loWj1Row = dllEvrerel_cj.DataBase.Wj1NewRow(wj1bTable, cUsername)
+        loWj1Row = dllLihe_cj.DataBase.Wj1NewRow(wj1bTable, cUsername)
 
         loWj1Row.Item(za_Zdmc(0)) = cVal1
         If Me.za_Zdmc.Length > 1 Then loWj1Row.Item(za_Zdmc(1)) = cVal2
 
-        cCurrddtt = CDate(claDatumBusi.GetServPara(Me.Wj8RowV.Item("xxklj").ToString.Trim, dllEvrerel_cj.Enums.ServerPara.g台服务器系统时间))
+        cCurrddtt = CDate(claDatumBusi.GetServPara(Me.Wj8RowV.Item("xxklj").ToString.Trim, dllLihe_cj.Enums.ServerPara.g台服务器系统时间))
 
         If cCurrddtt Is Nothing Then
             MessageBox.Show("网络不通！", "forKeyFdGrid.Wj1NewRow --提示2", MessageBoxButtons.OK, MessageBoxIcon.Error)

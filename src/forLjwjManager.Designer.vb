@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forLjwjManager
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -23,30 +23,30 @@ Partial Class forLjwjManager
         Me.TabControl1 = New System.Windows.Forms.TabControl
         Me.TabPage1 = New System.Windows.Forms.TabPage
         Me.Panel11 = New System.Windows.Forms.Panel
-        Me.butCopyClip = New dllEvrerel_cj.cjButton
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
-        Me.texFjFile = New dllEvrerel_cj.cjTextBox
-        Me.butOpen = New dllEvrerel_cj.cjButton
-        Me.butRename = New dllEvrerel_cj.cjButton
+        Me.butCopyClip = New dllLihe_cj.cjButton
+        Me.CjLabel1 = New dllLihe_cj.cjLabel
+        Me.texFjFile = New dllLihe_cj.cjTextBox
+        Me.butOpen = New dllLihe_cj.cjButton
+        Me.butRename = New dllLihe_cj.cjButton
         Me.GridView1 = New System.Windows.Forms.DataGridView
-        Me.butCopyOut = New dllEvrerel_cj.cjButton
-        Me.butMoveOut = New dllEvrerel_cj.cjButton
-        Me.butDelete = New dllEvrerel_cj.cjButton
+        Me.butCopyOut = New dllLihe_cj.cjButton
+        Me.butMoveOut = New dllLihe_cj.cjButton
+        Me.butDelete = New dllLihe_cj.cjButton
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.radiPanel1 = New System.Windows.Forms.Panel
-        Me.radiMove = New dllEvrerel_cj.cjRadioButton
-        Me.radiCopy = New dllEvrerel_cj.cjRadioButton
-        Me.CjEditBox1 = New dllEvrerel_cj.cjEditBox
-        Me.butBrowse = New dllEvrerel_cj.cjButton
+        Me.radiMove = New dllLihe_cj.cjRadioButton
+        Me.radiCopy = New dllLihe_cj.cjRadioButton
+        Me.CjEditBox1 = New dllLihe_cj.cjEditBox
+        Me.butBrowse = New dllLihe_cj.cjButton
         Me.TabPage3 = New System.Windows.Forms.TabPage
         Me.Panel31 = New System.Windows.Forms.Panel
-        Me.combFjmc = New dllEvrerel_cj.cjComboBox
-        Me.butFjNew = New dllEvrerel_cj.cjButton
-        Me.labFjmc = New dllEvrerel_cj.cjLabel
-        Me.butYbSet = New dllEvrerel_cj.cjButton
-        Me.combFjyb = New dllEvrerel_cj.cjComboBox
-        Me.labFjyb = New dllEvrerel_cj.cjLabel
-        Me.cheChanYhmc = New dllEvrerel_cj.cjCheckBox
+        Me.combFjmc = New dllLihe_cj.cjComboBox
+        Me.butFjNew = New dllLihe_cj.cjButton
+        Me.labFjmc = New dllLihe_cj.cjLabel
+        Me.butYbSet = New dllLihe_cj.cjButton
+        Me.combFjyb = New dllLihe_cj.cjComboBox
+        Me.labFjyb = New dllLihe_cj.cjLabel
+        Me.cheChanYhmc = New dllLihe_cj.cjCheckBox
         Me.TabControl1.SuspendLayout()
         Me.TabPage1.SuspendLayout()
         Me.Panel11.SuspendLayout()
@@ -383,28 +383,28 @@ Partial Class forLjwjManager
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents butMoveOut As dllEvrerel_cj.cjButton
-    Friend WithEvents butDelete As dllEvrerel_cj.cjButton
-    Friend WithEvents butBrowse As dllEvrerel_cj.cjButton
+    Friend WithEvents butMoveOut As dllLihe_cj.cjButton
+    Friend WithEvents butDelete As dllLihe_cj.cjButton
+    Friend WithEvents butBrowse As dllLihe_cj.cjButton
     Friend WithEvents radiPanel1 As System.Windows.Forms.Panel
-    Friend WithEvents radiMove As dllEvrerel_cj.cjRadioButton
-    Friend WithEvents radiCopy As dllEvrerel_cj.cjRadioButton
-    Friend WithEvents CjEditBox1 As dllEvrerel_cj.cjEditBox
-    Friend WithEvents butCopyOut As dllEvrerel_cj.cjButton
+    Friend WithEvents radiMove As dllLihe_cj.cjRadioButton
+    Friend WithEvents radiCopy As dllLihe_cj.cjRadioButton
+    Friend WithEvents CjEditBox1 As dllLihe_cj.cjEditBox
+    Friend WithEvents butCopyOut As dllLihe_cj.cjButton
     Friend WithEvents GridView1 As System.Windows.Forms.DataGridView
-    Friend WithEvents butRename As dllEvrerel_cj.cjButton
-    Friend WithEvents butOpen As dllEvrerel_cj.cjButton
+    Friend WithEvents butRename As dllLihe_cj.cjButton
+    Friend WithEvents butOpen As dllLihe_cj.cjButton
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents Panel31 As System.Windows.Forms.Panel
-    Friend WithEvents butYbSet As dllEvrerel_cj.cjButton
-    Friend WithEvents combFjyb As dllEvrerel_cj.cjComboBox
-    Friend WithEvents labFjyb As dllEvrerel_cj.cjLabel
-    Friend WithEvents labFjmc As dllEvrerel_cj.cjLabel
-    Friend WithEvents butFjNew As dllEvrerel_cj.cjButton
-    Friend WithEvents combFjmc As dllEvrerel_cj.cjComboBox
-    Friend WithEvents texFjFile As dllEvrerel_cj.cjTextBox
+    Friend WithEvents butYbSet As dllLihe_cj.cjButton
+    Friend WithEvents combFjyb As dllLihe_cj.cjComboBox
+    Friend WithEvents labFjyb As dllLihe_cj.cjLabel
+    Friend WithEvents labFjmc As dllLihe_cj.cjLabel
+    Friend WithEvents butFjNew As dllLihe_cj.cjButton
+    Friend WithEvents combFjmc As dllLihe_cj.cjComboBox
+    Friend WithEvents texFjFile As dllLihe_cj.cjTextBox
     Friend WithEvents Panel11 As System.Windows.Forms.Panel
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents butCopyClip As dllEvrerel_cj.cjButton
-    Friend WithEvents cheChanYhmc As dllEvrerel_cj.cjCheckBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents butCopyClip As dllLihe_cj.cjButton
+    Friend WithEvents cheChanYhmc As dllLihe_cj.cjCheckBox
 End Class

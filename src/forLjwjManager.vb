@@ -1,9 +1,9 @@
-Imports dllEvrerel_cj
+Imports dllLihe_cj
 Imports dllCommon_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj2
 
 Public Class forLjwjManager
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     ''' <summary>
     ''' These names match the columns created in NewLjwjTable. DataTable column lookup ignores case
@@ -159,7 +159,7 @@ Public Class forLjwjManager
                 If xxkBh = 1 Then
                     cMessText = "没有‘管理附件’的权限！"
                 ElseIf zc_PareName <> "forFileNew".ToUpper AndAlso _
-                        Not modEvrerelJudge.IsCanModi(xxkQx, zo_Wj8RowV, zo_Wj1Row) Then
+                        Not modLiheJudge.IsCanModi(xxkQx, zo_Wj8RowV, zo_Wj1Row) Then
                     cMessText = "没有对当前文档的修改权限！"
                 End If
             End If
@@ -438,7 +438,7 @@ Public Class forLjwjManager
         cYdataPath = claDatumBusi.GetXmml_down(zo_Wj8RowV, cBmc)
 
         '文件分别附在副件中
-        If modEvrerelJudge.IsWebPath(cYdataPath) Then
+        If modLiheJudge.IsWebPath(cYdataPath) Then
             cFjFile = cYdataPath & "/" & cRqsj & "/" & cFileName
         Else
             cFjFile = cYdataPath & "\" & cRqsj & "\" & cFileName
@@ -605,7 +605,7 @@ Public Class forLjwjManager
             aIndex(n) = oRowv("idkey").ToString.Trim
         Next
 
-        Dim oForGetFName As New dllEvrerel_cj2.forGetFName(aFilename, "移出附件"), af As System.Windows.Forms.DialogResult
+        Dim oForGetFName As New dllLihe_cj2.forGetFName(aFilename, "移出附件"), af As System.Windows.Forms.DialogResult
 
         af = oForGetFName.ShowDialog()
 
@@ -664,7 +664,7 @@ Public Class forLjwjManager
 
         Next
 
-        Dim oForGetFName As New dllEvrerel_cj2.forGetFName(aFilename, "复制附件"), af As System.Windows.Forms.DialogResult
+        Dim oForGetFName As New dllLihe_cj2.forGetFName(aFilename, "复制附件"), af As System.Windows.Forms.DialogResult
 
         af = oForGetFName.ShowDialog()
 
@@ -688,7 +688,7 @@ Public Class forLjwjManager
     Private Sub butRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butRename.Click
 
         Dim cFileOld As String = Me.GridView1.CurrentRow.Cells("filename").Value.ToString.Trim
-        Dim oForGetFName2 As New dllEvrerel_cj2.forGetFName2(cFileOld, "改名"), af As System.Windows.Forms.DialogResult
+        Dim oForGetFName2 As New dllLihe_cj2.forGetFName2(cFileOld, "改名"), af As System.Windows.Forms.DialogResult
 
         af = oForGetFName2.ShowDialog()
 

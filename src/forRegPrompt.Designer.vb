@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forRegPrompt
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     '重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,10 +26,10 @@ Partial Class forRegPrompt
         Me.RichTextBox1 = New System.Windows.Forms.RichTextBox
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.butRegi = New System.Windows.Forms.Button
-        Me.butRegMess = New dllEvrerel_cj.cjButton
-        Me.CjTextBox1 = New dllEvrerel_cj.cjTextBox
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
-        Me.CjEditBox1 = New dllEvrerel_cj.cjEditBox
+        Me.butRegMess = New dllLihe_cj.cjButton
+        Me.CjTextBox1 = New dllLihe_cj.cjTextBox
+        Me.CjLabel1 = New dllLihe_cj.cjLabel
+        Me.CjEditBox1 = New dllLihe_cj.cjEditBox
         Me.TabControl1.SuspendLayout()
         Me.TabPage1.SuspendLayout()
         Me.TabPage2.SuspendLayout()
@@ -176,11 +176,11 @@ Partial Class forRegPrompt
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents CjTextBox1 As dllEvrerel_cj.cjTextBox
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjEditBox1 As dllEvrerel_cj.cjEditBox
+    Friend WithEvents CjTextBox1 As dllLihe_cj.cjTextBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents CjEditBox1 As dllLihe_cj.cjEditBox
     Friend WithEvents butRegi As System.Windows.Forms.Button
-    Friend WithEvents butRegMess As dllEvrerel_cj.cjButton
+    Friend WithEvents butRegMess As dllLihe_cj.cjButton
     Friend WithEvents RichTextBox1 As System.Windows.Forms.RichTextBox
 
 End Class

@@ -1,5 +1,5 @@
 Public Class forRegPrompt
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     Public Sub New(ByVal cRegNote As String, ByVal IsWebXxk As Boolean)
         MyBase.New()
@@ -15,7 +15,7 @@ Public Class forRegPrompt
             RichTextBox1.Text &= vbCrLf & "注册方法及费用，请访问本公司网站 http://www.softvendor.example"
         Else
             ' This box sits on the page that is kept only in this branch.
-            CjTextBox1.Text = dllEvrerel_cj.claZchm.GetZCHM1
+            CjTextBox1.Text = dllLihe_cj.claZchm.GetZCHM1
         End If
 
     End Sub

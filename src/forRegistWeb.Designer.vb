@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forRegistWeb
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,12 +19,12 @@ Partial Class forRegistWeb
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.texSbm = New dllEvrerel_cj.cjTextBox()
-        Me.CjLabel1 = New dllEvrerel_cj.cjLabel()
-        Me.texRjmm = New dllEvrerel_cj.cjTextBox()
-        Me.CjLabel2 = New dllEvrerel_cj.cjLabel()
-        Me.combZcwz = New dllEvrerel_cj.cjComboBox()
-        Me.CjLabel4 = New dllEvrerel_cj.cjLabel()
+        Me.texSbm = New dllLihe_cj.cjTextBox()
+        Me.CjLabel1 = New dllLihe_cj.cjLabel()
+        Me.texRjmm = New dllLihe_cj.cjTextBox()
+        Me.CjLabel2 = New dllLihe_cj.cjLabel()
+        Me.combZcwz = New dllLihe_cj.cjComboBox()
+        Me.CjLabel4 = New dllLihe_cj.cjLabel()
         Me.SuspendLayout()
         '
         'cjline1
@@ -121,10 +121,10 @@ Partial Class forRegistWeb
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents texSbm As dllEvrerel_cj.cjTextBox
-    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
-    Friend WithEvents texRjmm As dllEvrerel_cj.cjTextBox
-    Friend WithEvents CjLabel2 As dllEvrerel_cj.cjLabel
-    Friend WithEvents combZcwz As dllEvrerel_cj.cjComboBox
-    Friend WithEvents CjLabel4 As dllEvrerel_cj.cjLabel
+    Friend WithEvents texSbm As dllLihe_cj.cjTextBox
+    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents texRjmm As dllLihe_cj.cjTextBox
+    Friend WithEvents CjLabel2 As dllLihe_cj.cjLabel
+    Friend WithEvents combZcwz As dllLihe_cj.cjComboBox
+    Friend WithEvents CjLabel4 As dllLihe_cj.cjLabel
 End Class

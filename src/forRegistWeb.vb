@@ -1,5 +1,5 @@
 Public Class forRegistWeb
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     Public Sub New(ByVal cSbm As String)
         ' 此调用是设计器所必需的。
@@ -10,7 +10,7 @@ Public Class forRegistWeb
     Public zc_ZcResult As String = ""
     Private Sub forRegistWeb_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         za_Zcwz(0, 0) = "示例软件工作室"
-        za_Zcwz(0, 1) = dllEvrerel_cj.modGlobal.shaDefaultPath & "\RegistMm"
+        za_Zcwz(0, 1) = dllLihe_cj.modGlobal.shaDefaultPath & "\RegistMm"
         Dim y As Integer
         For y = 0 To za_Zcwz.GetLength(0) - 1
             combZcwz.Items.Add(za_Zcwz(y, 0))
@@ -30,7 +30,7 @@ Public Class forRegistWeb
         ' Whitespace-only passwords are rejected before anything is submitted.
         If texRjmm.Text.Trim = "" Then MessageBox.Show("没有输入‘软件密码’！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information) : Exit Sub
         Dim cZcwz As String = za_Zcwz(combZcwz.SelectedIndex, 1)
-        Dim cUserinfo As DataRowView = dllEvrerel_cj.DataBase.NewRowView(dllEvrerel_cj2.modGloba2.shaWJ8_v(0))
+        Dim cUserinfo As DataRowView = dllLihe_cj.DataBase.NewRowView(dllLihe_cj2.modGloba2.shaWJ8_v(0))
         cUserinfo("xxklj") = cZcwz : cUserinfo("Yhname") = "demo_user" : cUserinfo("AccessMm") = "ACCESS_PASSWORD_PLACEHOLDER"
         cUserinfo("ConnState_n") = 0 : cUserinfo("PageRecNu_n") = 100
         ' Public so the calling window can read the result after this dialog closes.

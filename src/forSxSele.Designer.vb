@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forSxSele
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,8 +19,8 @@ Partial Class forSxSele
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CjLabel6 = New dllEvrerel_cj.cjLabel
-        Me.CjCheckGrid1 = New dllEvrerel_cj2.cjCheckGrid
+        Me.CjLabel6 = New dllLihe_cj.cjLabel
+        Me.CjCheckGrid1 = New dllLihe_cj2.cjCheckGrid
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.Panel2.SuspendLayout()
         Me.SpliForm.SuspendLayout()
@@ -73,7 +73,7 @@ Partial Class forSxSele
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents CjLabel6 As dllEvrerel_cj.cjLabel
-    Friend WithEvents CjCheckGrid1 As dllEvrerel_cj2.cjCheckGrid
+    Friend WithEvents CjLabel6 As dllLihe_cj.cjLabel
+    Friend WithEvents CjCheckGrid1 As dllLihe_cj2.cjCheckGrid
 
 End Class

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forToolStrip
-    Inherits dllEvrerel_cj2.for_Model1
+    Inherits dllLihe_cj2.for_Model1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -20,9 +20,9 @@ Partial Class forToolStrip
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.CjRadioButton3 = New dllEvrerel_cj.cjRadioButton()
-        Me.CjRadioButton2 = New dllEvrerel_cj.cjRadioButton()
-        Me.CjRadioButton1 = New dllEvrerel_cj.cjRadioButton()
+        Me.CjRadioButton3 = New dllLihe_cj.cjRadioButton()
+        Me.CjRadioButton2 = New dllLihe_cj.cjRadioButton()
+        Me.CjRadioButton1 = New dllLihe_cj.cjRadioButton()
         Me.Panel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -87,7 +87,7 @@ Partial Class forToolStrip
 
     End Sub
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents CjRadioButton3 As dllEvrerel_cj.cjRadioButton
-    Friend WithEvents CjRadioButton2 As dllEvrerel_cj.cjRadioButton
-    Friend WithEvents CjRadioButton1 As dllEvrerel_cj.cjRadioButton
+    Friend WithEvents CjRadioButton3 As dllLihe_cj.cjRadioButton
+    Friend WithEvents CjRadioButton2 As dllLihe_cj.cjRadioButton
+    Friend WithEvents CjRadioButton1 As dllLihe_cj.cjRadioButton
 End Class

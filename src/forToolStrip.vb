@@ -1,4 +1,4 @@
-Imports dllEvrerel_cj, dllEvrerel_cj2
+Imports dllLihe_cj, dllLihe_cj2
 
 Public Class forToolStrip
     Inherits for_Model1

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Runtime.InteropServices
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports dllCommon_cj
 
 ''' <summary>

@@ -20,35 +20,35 @@ Partial Class forXmEdit
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Panel1 = New System.Windows.Forms.Panel
-        Me.butChiXm = New dllEvrerel_cj.cjButton
-        Me.butMove = New dllEvrerel_cj.cjButton
+        Me.butChiXm = New dllLihe_cj.cjButton
+        Me.butMove = New dllLihe_cj.cjButton
         Me.Pan1combChiXm = New StudFiles.cjCombCMStrip
         Me.Label1 = New System.Windows.Forms.Label
-        Me.labChiXm = New dllEvrerel_cj.cjLabel
-        Me.Pan1texXmId = New dllEvrerel_cj.cjTextBox
-        Me.labXmId = New dllEvrerel_cj.cjLabel
-        Me.Pan1combWjdj = New dllEvrerel_cj.cjComboBox
-        Me.labWjdj = New dllEvrerel_cj.cjLabel
+        Me.labChiXm = New dllLihe_cj.cjLabel
+        Me.Pan1texXmId = New dllLihe_cj.cjTextBox
+        Me.labXmId = New dllLihe_cj.cjLabel
+        Me.Pan1combWjdj = New dllLihe_cj.cjComboBox
+        Me.labWjdj = New dllLihe_cj.cjLabel
         Me.Label2 = New System.Windows.Forms.Label
-        Me.butCancel = New dllEvrerel_cj.cjButton
-        Me.butEdit = New dllEvrerel_cj.cjButton
-        Me.butNext = New dllEvrerel_cj.cjButton
-        Me.butPrevious = New dllEvrerel_cj.cjButton
-        Me.butWjsx = New dllEvrerel_cj.cjButton
-        Me.Pan1combXmsx = New dllEvrerel_cj.cjComboBox
-        Me.CjLabel7 = New dllEvrerel_cj.cjLabel
-        Me.Pan1texXmmc = New dllEvrerel_cj.cjTextBox
-        Me.labXmmc = New dllEvrerel_cj.cjLabel
-        Me.CjLabel5 = New dllEvrerel_cj.cjLabel
-        Me.butSave = New dllEvrerel_cj.cjButton
-        Me.butDelete = New dllEvrerel_cj.cjButton
-        Me.butAdd = New dllEvrerel_cj.cjButton
+        Me.butCancel = New dllLihe_cj.cjButton
+        Me.butEdit = New dllLihe_cj.cjButton
+        Me.butNext = New dllLihe_cj.cjButton
+        Me.butPrevious = New dllLihe_cj.cjButton
+        Me.butWjsx = New dllLihe_cj.cjButton
+        Me.Pan1combXmsx = New dllLihe_cj.cjComboBox
+        Me.CjLabel7 = New dllLihe_cj.cjLabel
+        Me.Pan1texXmmc = New dllLihe_cj.cjTextBox
+        Me.labXmmc = New dllLihe_cj.cjLabel
+        Me.CjLabel5 = New dllLihe_cj.cjLabel
+        Me.butSave = New dllLihe_cj.cjButton
+        Me.butDelete = New dllLihe_cj.cjButton
+        Me.butAdd = New dllLihe_cj.cjButton
         Me.DataGridView1 = New System.Windows.Forms.DataGridView
         Me.bxm = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.xmsx = New System.Windows.Forms.DataGridViewTextBoxColumn
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
-        Me.butClose = New dllEvrerel_cj.cjButton
-        Me.butSqsx = New dllEvrerel_cj.cjButton
+        Me.butClose = New dllLihe_cj.cjButton
+        Me.butSqsx = New dllLihe_cj.cjButton
         Me.Panel1.SuspendLayout()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -388,34 +388,34 @@ Partial Class forXmEdit
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents butClose As dllEvrerel_cj.cjButton
+    Friend WithEvents butClose As dllLihe_cj.cjButton
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents CjLabel5 As dllEvrerel_cj.cjLabel
-    Friend WithEvents butSave As dllEvrerel_cj.cjButton
-    Friend WithEvents butDelete As dllEvrerel_cj.cjButton
-    Friend WithEvents butAdd As dllEvrerel_cj.cjButton
+    Friend WithEvents CjLabel5 As dllLihe_cj.cjLabel
+    Friend WithEvents butSave As dllLihe_cj.cjButton
+    Friend WithEvents butDelete As dllLihe_cj.cjButton
+    Friend WithEvents butAdd As dllLihe_cj.cjButton
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
-    Friend WithEvents CjLabel7 As dllEvrerel_cj.cjLabel
-    Friend WithEvents Pan1texXmmc As dllEvrerel_cj.cjTextBox
-    Friend WithEvents labXmmc As dllEvrerel_cj.cjLabel
-    Friend WithEvents butWjsx As dllEvrerel_cj.cjButton
-    Friend WithEvents Pan1combXmsx As dllEvrerel_cj.cjComboBox
-    Friend WithEvents butCancel As dllEvrerel_cj.cjButton
-    Friend WithEvents butEdit As dllEvrerel_cj.cjButton
-    Friend WithEvents butNext As dllEvrerel_cj.cjButton
-    Friend WithEvents butPrevious As dllEvrerel_cj.cjButton
+    Friend WithEvents CjLabel7 As dllLihe_cj.cjLabel
+    Friend WithEvents Pan1texXmmc As dllLihe_cj.cjTextBox
+    Friend WithEvents labXmmc As dllLihe_cj.cjLabel
+    Friend WithEvents butWjsx As dllLihe_cj.cjButton
+    Friend WithEvents Pan1combXmsx As dllLihe_cj.cjComboBox
+    Friend WithEvents butCancel As dllLihe_cj.cjButton
+    Friend WithEvents butEdit As dllLihe_cj.cjButton
+    Friend WithEvents butNext As dllLihe_cj.cjButton
+    Friend WithEvents butPrevious As dllLihe_cj.cjButton
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents bxm As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents xmsx As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
-    Friend WithEvents Pan1combWjdj As dllEvrerel_cj.cjComboBox
-    Friend WithEvents labWjdj As dllEvrerel_cj.cjLabel
-    Friend WithEvents butSqsx As dllEvrerel_cj.cjButton
-    Friend WithEvents Pan1texXmId As dllEvrerel_cj.cjTextBox
-    Friend WithEvents labXmId As dllEvrerel_cj.cjLabel
-    Friend WithEvents labChiXm As dllEvrerel_cj.cjLabel
+    Friend WithEvents Pan1combWjdj As dllLihe_cj.cjComboBox
+    Friend WithEvents labWjdj As dllLihe_cj.cjLabel
+    Friend WithEvents butSqsx As dllLihe_cj.cjButton
+    Friend WithEvents Pan1texXmId As dllLihe_cj.cjTextBox
+    Friend WithEvents labXmId As dllLihe_cj.cjLabel
+    Friend WithEvents labChiXm As dllLihe_cj.cjLabel
     Friend WithEvents Pan1combChiXm As StudFiles.cjCombCMStrip
-    Friend WithEvents butChiXm As dllEvrerel_cj.cjButton
-    Friend WithEvents butMove As dllEvrerel_cj.cjButton
+    Friend WithEvents butChiXm As dllLihe_cj.cjButton
+    Friend WithEvents butMove As dllLihe_cj.cjButton
 End Class

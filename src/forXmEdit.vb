@@ -1,7 +1,7 @@
 Imports System.Data
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
-Imports dllEvrerel_cj2.modGloba2
+Imports dllLihe_cj
+Imports dllLihe_cj2
+Imports dllLihe_cj2.modGloba2
 
 
 Public Class forXmEdit

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class for_NewFile
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,18 +19,18 @@ Partial Class for_NewFile
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.butSXMB = New dllEvrerel_cj.cjButton '字段字典
-        Me.butAddLj = New dllEvrerel_cj.cjButton '附件管理
-        Me.butZYS = New dllEvrerel_cj.cjButton '字颜色
-        Me.butNext = New dllEvrerel_cj.cjButton
-        Me.CjPanel1 = New dllEvrerel_cj.cjPanel
-        Me.SpliXxkFl = New dllEvrerel_cj.cjSplitCont
-        Me.butMultSel = New dllEvrerel_cj.cjButton
+        Me.butSXMB = New dllLihe_cj.cjButton '字段字典
+        Me.butAddLj = New dllLihe_cj.cjButton '附件管理
+        Me.butZYS = New dllLihe_cj.cjButton '字颜色
+        Me.butNext = New dllLihe_cj.cjButton
+        Me.CjPanel1 = New dllLihe_cj.cjPanel
+        Me.SpliXxkFl = New dllLihe_cj.cjSplitCont
+        Me.butMultSel = New dllLihe_cj.cjButton
         Me.CjXxk_FlCombo1 = New cjXxkFlCombo
-        Me.SpliForm1 = New dllEvrerel_cj.cjSplitCont
-        Me.CjWjdj1 = New dllEvrerel_cj2.cjWjdj
+        Me.SpliForm1 = New dllLihe_cj.cjSplitCont
+        Me.CjWjdj1 = New dllLihe_cj2.cjWjdj
         Me.Label1 = New System.Windows.Forms.Label
-        Me.panBz = New dllEvrerel_cj.cjPanel
+        Me.panBz = New dllLihe_cj.cjPanel
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.Panel2.SuspendLayout()
         Me.SpliForm.SuspendLayout()
@@ -243,17 +243,17 @@ Partial Class for_NewFile
         Me.ResumeLayout(False)
 
     End Sub
-    Protected WithEvents butSXMB As dllEvrerel_cj.cjButton '字段字典
-    Protected WithEvents butAddLj As dllEvrerel_cj.cjButton '附件管理
-    Protected WithEvents butZYS As dllEvrerel_cj.cjButton '字颜色
-    Protected WithEvents butNext As dllEvrerel_cj.cjButton
-    Protected WithEvents SpliForm1 As dllEvrerel_cj.cjSplitCont
-    Friend WithEvents SpliXxkFl As dllEvrerel_cj.cjSplitCont
+    Protected WithEvents butSXMB As dllLihe_cj.cjButton '字段字典
+    Protected WithEvents butAddLj As dllLihe_cj.cjButton '附件管理
+    Protected WithEvents butZYS As dllLihe_cj.cjButton '字颜色
+    Protected WithEvents butNext As dllLihe_cj.cjButton
+    Protected WithEvents SpliForm1 As dllLihe_cj.cjSplitCont
+    Friend WithEvents SpliXxkFl As dllLihe_cj.cjSplitCont
     Friend WithEvents CjXxk_FlCombo1 As cjXxkFlCombo
-    Friend WithEvents butMultSel As dllEvrerel_cj.cjButton
-    Friend WithEvents CjPanel1 As dllEvrerel_cj.cjPanel
-    Friend WithEvents panBz As dllEvrerel_cj.cjPanel
+    Friend WithEvents butMultSel As dllLihe_cj.cjButton
+    Friend WithEvents CjPanel1 As dllLihe_cj.cjPanel
+    Friend WithEvents panBz As dllLihe_cj.cjPanel
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents CjWjdj1 As dllEvrerel_cj2.cjWjdj
+    Friend WithEvents CjWjdj1 As dllLihe_cj2.cjWjdj
 
 End Class

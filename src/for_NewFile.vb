@@ -1,14 +1,18 @@
-Imports dllEvrerel_cj
+Imports dllLihe_cj
 Imports dllCommon_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj2
 Imports System.IO
 
 Public Class for_NewFile
-    Inherits dllEvrerel_cj2.for_Mod1
+    Inherits dllLihe_cj2.for_Mod1
 
     Public Enum enuInheForm
         forFileNew = 0
         forFileProperty = 1
+    End Enum
+    Public Enum enuIsChiMana
+        FalseChiManaIs = 0
+        TrueChiManaIs = 1
     End Enum
 
     Public zen_XxkPurpose As Enums.XxkPurpose = Nothing       '信息库类型
@@ -192,7 +196,7 @@ Public Class for_NewFile
                 For i = 0 To mc_Combo.Length - 1
                     mc_Combo(i) = Values(i + 2)
                 Next
-                CjXxk_FlCombo1.z_CombWidthInit(mc_Combo)
+                CjXxk_FlCombo1.z_CombWidthInit(mc_Combo, Nothing)
             End If
         Else
             ' Recording the current size means FormClosed saves sizes only when the user actually
@@ -338,8 +342,8 @@ Public Class for_NewFile
                     cMsg &= "  1.按『附件管理』键时，会直接新建并打开 ""题.doc"" 和 ""答案.doc"" 二个空的Word文档，供用户编辑。" & vbCrLf
                     cMsg &= "  2.当保存新建文件时，如果‘标题’栏是空值时，能自动将 ""题.doc"" 文件首行内容添加到‘标题’字段中。"
 
-                    Call dllEvrerel_cj2.modMsgBox.z_ShowMsgBox( _
-                        dllEvrerel_cj2.modMsgBox.zen_TsBh.XJSJKxxk, cMsg, True)
+                    Call dllLihe_cj2.modMsgBox.z_ShowMsgBox( _
+                        dllLihe_cj2.modMsgBox.zen_TsBh.XJSJKxxk, cMsg, True)
                 End If
 
             End If
@@ -471,7 +475,7 @@ Public Class for_NewFile
             If cZdmc.StartsWith("WJ1_C", StringComparison.CurrentCultureIgnoreCase) Then
                 If modSxAutoValue.GetEnuValue("", cZdmc) = modSxAutoValue.enuAutoValueSx.YhName Then
                     cValue_c = CStr(wj8RowV.Item("yhname").Trim)
-                ElseIf modSxAutoValue.GetEnuValue("", cZdmc) = modSxAutoValue.enuAutoValueSx.YhName Then
+                ElseIf modSxAutoValue.GetEnuValue("", cZdmc) = modSxAutoValue.enuAutoValueSx.Rqsj Then
                     cValue_c = CStr(wj1Row.Item("rqsj").trim)
                 ElseIf zen_XxkPurpose = Enums.XxkPurpose.ky_daAn AndAlso cBmc = "403" AndAlso cZdmc.ToUpper = "WJ1_C83" Then
                     cValue_c = namDates.DateToStr_d(Now)
@@ -618,7 +622,7 @@ Public Class for_NewFile
             ' New records need XmQx_i of at least 2. Property mode leaves the decision to
             ' IsCanModi for this record.
             If (zen_InheForm = enuInheForm.forFileNew And nXmQx >= 2) OrElse _
-               (zen_InheForm = enuInheForm.forFileProperty And modEvrerelJudge.IsCanModi(CType(nXmQx, Enums.XmAccessQx), wj8RowV, wj1Row)) Then
+               (zen_InheForm = enuInheForm.forFileProperty And modLiheJudge.IsCanModi(CType(nXmQx, Enums.XmAccessQx), wj8RowV, wj1Row)) Then
                 l_Enabled = True
             Else
                 l_Enabled = False
@@ -996,8 +1000,8 @@ Public Class for_NewFile
         If oTable Is Nothing Then Return oNewRow
 
         cYhname = CStr(wj8RowV.Item("Yhname").Trim)
-        oNewRow = dllEvrerel_cj.DataBase.Wj1NewRow(oTable, cYhname)
-        dllEvrerel_cj.DataBase.RowDataCopy(oNewRow, oWj1Row0, "")
+        oNewRow = dllLihe_cj.DataBase.Wj1NewRow(oTable, cYhname)
+        dllLihe_cj.DataBase.RowDataCopy(oNewRow, oWj1Row0, "")
         Return oNewRow
     End Function
 
@@ -1414,7 +1418,7 @@ Public Class for_NewFile
             End If
 
             zc_ChiSortFD_jh = oChiWj5RowV.Item("bpxzd").ToString.Trim
-            cFieldList = dllEvrerel_cj.DataBase.Wj1FieldList(oChiWj1bView)
+            cFieldList = dllLihe_cj.DataBase.Wj1FieldList(oChiWj1bView)
             ' The child grid is filled only in property mode.
             If zen_InheForm = enuInheForm.forFileProperty Then
                 z_FrashChiXmGrid(cFieldList, zc_ChiSortFD_jh)

@@ -1,5 +1,6 @@
 Imports dllLihe_cj
 Imports dllLihe_cj2
+Public Delegate Sub modAsyncCall_Delg(ByRef nShowXxkThreadId As Integer)
 Public Class modAsyncCall
     Public Shared nShowXxkThreadId As Integer = 0
     ''' <summary>

@@ -5,11 +5,11 @@ Imports dllCommon_cj.namSetFocus
 Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.namFiles
 Imports dllCommon_cj.namDates
-Imports dllEvrerel_cj.enums
-Imports dllEvrerel_cj.modGlobal
-Imports dllEvrerel_cj.modPkzip
-Imports dllEvrerel_cj2.claPubuni2
-Imports dllEvrerel_cj2.forComm
+Imports dllLihe_cj.enums
+Imports dllLihe_cj.modGlobal
+Imports dllLihe_cj.modPkzip
+Imports dllLihe_cj2.claPubuni2
+Imports dllLihe_cj2.forComm
 
 Public Class modCheckUpdate
 
@@ -55,9 +55,9 @@ Public Class modCheckUpdate
 
         Dim cTargetPath1 As String = shaDefaultPath & "\EvrerelUpdate_new"
 
-        Dim cStmt As String = "《" & dllEvrerel_cj2.claPubuni2.MainCaption & "》 升级提示：" & vbCrLf & vbCrLf & _
+        Dim cStmt As String = "《" & dllLihe_cj2.claPubuni2.MainCaption & "》 升级提示：" & vbCrLf & vbCrLf & _
                                 "已经检查到本软件的新升级文件，是否开始下载？" & vbCrLf
-        Dim oMess As New dllEvrerel_cj2.forCommMess("升级提示", cStmt, 0)
+        Dim oMess As New dllLihe_cj2.forCommMess("升级提示", cStmt, 0)
         oMess.MinimizeBox = True
         oMess.TopMost = True
         Dim eResu As DialogResult = oMess.ShowDialog()

@@ -14,16 +14,16 @@ Imports dllCommon_cj.namSetFocus
 Imports dllCommon_cj.namDates
 Imports dllCommon_cj.namMessageBox
 Imports dllCommon_cj.namKjUser
-Imports dllEvrerel_cj.enums
-Imports dllEvrerel_cj.modGlobal
-Imports dllEvrerel_cj.modDatum
-Imports dllEvrerel_cj.modNoWaitMess
-Imports dllEvrerel_cj.modDatumOper
-Imports dllEvrerel_cj.modFileOper
-Imports dllEvrerel_cj.modDownCopy
-Imports dllEvrerel_cj2.forComm
-Imports dllEvrerel_cj2.claPubuni2
-Imports dllEvrerel_cj2.modGloba2
+Imports dllLihe_cj.enums
+Imports dllLihe_cj.modGlobal
+Imports dllLihe_cj.modDatum
+Imports dllLihe_cj.modNoWaitMess
+Imports dllLihe_cj.modDatumOper
+Imports dllLihe_cj.modFileOper
+Imports dllLihe_cj.modDownCopy
+Imports dllLihe_cj2.forComm
+Imports dllLihe_cj2.claPubuni2
+Imports dllLihe_cj2.modGloba2
 
 Module modDataConll
 
@@ -127,7 +127,7 @@ Module modDataConll
             Return bTrue
         End If
 
-        Dim oForShowMes_ As New dllEvrerel_cj2.forNoWaitMess("新建数据集 ...", oBackForm)
+        Dim oForShowMes_ As New dllLihe_cj2.forNoWaitMess("新建数据集 ...", oBackForm)
         oForShowMes_.Show()
         Application.DoEvents()
 
@@ -182,7 +182,7 @@ Module modDataConll
             nDataConllChoice = 0
             nCurrDataConll = 0
 
-            Dim SetupPath As String = dllEvrerel_cj2.modGloba2.InstallPath()
+            Dim SetupPath As String = dllLihe_cj2.modGloba2.InstallPath()
             Dim ProgramPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
             Dim DataConllPath As String
             If SetupPath.StartsWith(ProgramPath, StringComparison.CurrentCultureIgnoreCase) Then

@@ -9,15 +9,15 @@ Imports dllCommon_cj.namMessageBox
 Imports dllCommon_cj.namDates
 Imports dllCommon_cj.namControl
 Imports dllCommon_cj.namImage
-Imports dllEvrerel_cj.enums
-Imports dllEvrerel_cj.modGlobal
-Imports dllEvrerel_cj.modDatum
-Imports dllEvrerel_cj.modDatumOper
-Imports dllEvrerel_cj.modNoWaitMess
-Imports dllEvrerel_cj.modEvrerelJudge
-Imports dllEvrerel_cj2.forComm
-Imports dllEvrerel_cj2.claPubuni2
-Imports dllEvrerel_cj2.modGloba2
+Imports dllLihe_cj.enums
+Imports dllLihe_cj.modGlobal
+Imports dllLihe_cj.modDatum
+Imports dllLihe_cj.modDatumOper
+Imports dllLihe_cj.modNoWaitMess
+Imports dllLihe_cj.modLiheJudge
+Imports dllLihe_cj2.forComm
+Imports dllLihe_cj2.claPubuni2
+Imports dllLihe_cj2.modGloba2
 
 Public Class modDeleteFile
 
@@ -60,7 +60,7 @@ Public Class modDeleteFile
         Dim wj8RowV As DataRowView = oFileManaForm.Wj8RowV         '信息库 结构库记录 对象
         Dim cRqsjArr() As String = Nothing
         If Not oWaitMess Is Nothing Then
-            dllEvrerel_cj.modNoWaitMess.ShowMess("删除数据 ...", oWaitMess)
+            dllLihe_cj.modNoWaitMess.ShowMess("删除数据 ...", oWaitMess)
         End If
 
         '-----------------------------------------------------------------------------------
@@ -72,7 +72,7 @@ Public Class modDeleteFile
                 cErrMess = z_Dele2(oFileManaForm, wj8RowV, oWj1View.Table, oWaitMess, 2)
             End If
             If cErrMess <> "" Then
-                dllEvrerel_cj.modNoWaitMess.NoShow(oWaitMess)
+                dllLihe_cj.modNoWaitMess.NoShow(oWaitMess)
                 Return cErrMess
             End If
             If Not lRefresh AndAlso oWj1View.Count < 100 Then     '小于100条，在Forminstance更新
@@ -85,18 +85,18 @@ Public Class modDeleteFile
         If Not nFlag = 2 Then
             '-----------------------------------
             ' 删除指向“数据文件管理器”
-            Dim eQx_ As dllEvrerel_cj.enums.XmAccessQx = CInt(oFileManaForm.wj5RowV("XmQx_i"))   'XmQx_i 1=读写， 2=只读
+            Dim eQx_ As dllLihe_cj.enums.XmAccessQx = CInt(oFileManaForm.wj5RowV("XmQx_i"))   'XmQx_i 1=读写， 2=只读
             Dim cbmc As String = oFileManaForm.wj5RowV("bmc").ToString.Trim
             Dim bCanModify As Boolean = False
             '判断项目权限
             If oFileManaForm.wj5RowV("bmc").ToString.Trim = "001" OrElse cbmc = "998" Then
-                Dim eQx As dllEvrerel_cj.enums.XxkAccessQx
+                Dim eQx As dllLihe_cj.enums.XxkAccessQx
                 eQx = modXxkCMStripAcce.GetXxkQx(wj8RowV("xxkbh"))
-                If eQx = dllEvrerel_cj.enums.XxkAccessQx.读写 Then
+                If eQx = dllLihe_cj.enums.XxkAccessQx.读写 Then
                     bCanModify = True
                 End If
             Else
-                If eQx_ >= dllEvrerel_cj.enums.XmAccessQx.全控 Then
+                If eQx_ >= dllLihe_cj.enums.XmAccessQx.全控 Then
                     bCanModify = True
                 End If
             End If
@@ -135,13 +135,13 @@ Public Class modDeleteFile
         If cErrMess = "" Then
             If lRefresh OrElse (Not cRqsjArr Is Nothing AndAlso cRqsjArr.Length > 0) Then
                 If Not oWaitMess Is Nothing Then
-                    dllEvrerel_cj.modNoWaitMess.ShowMess("更新‘数据管理器’ ...", oWaitMess)
+                    dllLihe_cj.modNoWaitMess.ShowMess("更新‘数据管理器’ ...", oWaitMess)
                 End If
                 oFileManaForm.DelSeleDtView(cRqsjArr, lRefresh)
             End If
         End If
 
-        dllEvrerel_cj.modNoWaitMess.NoShow(oWaitMess)
+        dllLihe_cj.modNoWaitMess.NoShow(oWaitMess)
 
         Return cErrMess
 
@@ -233,7 +233,7 @@ Public Class modDeleteFile
                     Return cErrMess
                 End If
                 If Not oWaitMess Is Nothing Then
-                    dllEvrerel_cj.modNoWaitMess.ShowMess("删除记录 " & nStmtRec.ToString & " ", oWaitMess)
+                    dllLihe_cj.modNoWaitMess.ShowMess("删除记录 " & nStmtRec.ToString & " ", oWaitMess)
                 End If
                 aStmtA = Nothing
                 nStmtRec0 = 0

@@ -2,7 +2,7 @@ Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.namFiles
 Imports dllCommon_cj.namEnvironment
 Imports dllCommon_cj.namMessageBox
-Imports dllEvrerel_cj2.claPubuni2
+Imports dllLihe_cj2.claPubuni2
 
 Public Class modDownloadWin
 

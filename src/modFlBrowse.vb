@@ -1,4 +1,4 @@
-Imports dllEvrerel_cj.Enums
+Imports dllLihe_cj.Enums
 Module modFlBrowse
     ''' <summary>
     ''' Applies font, title and position first, then loads the tree with nFlag 0 and shows the form.
@@ -27,7 +27,7 @@ Module modFlBrowse
         If zo_forFlBrowse.Text <> cTitle Then
             zo_forFlBrowse.Text = cTitle
         End If
-        dllEvrerel_cj2.claPriPara.z_GetFormLocation(zo_forFlBrowse.Width, zo_forFlBrowse.Height, nX, nY)
+        dllLihe_cj2.claPriPara.z_GetFormLocation(zo_forFlBrowse.Width, zo_forFlBrowse.Height, nX, nY)
         zo_forFlBrowse.Location = New Point(nX, nY)
     End Sub
     Private Sub z_FlTreeShow(ByVal zo_forFlBrowse As forFlBrowse, ByVal oWj2View As DataView, _

@@ -1,6 +1,6 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj.Enums
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj.Enums
+Imports dllLihe_cj2
 Imports dllCommon_cj
 Module modLjwjManager
     ''' <summary>
@@ -213,12 +213,12 @@ Module modLjwjManager
         Dim cFName As String, cErrMess1 As String, cName As String, bOK As Boolean
         Dim nResult As DialogResult
         Dim nLeng As Integer
-        Dim oEPoint As dllEvrerel_cj2.claExtractTex
+        Dim oEPoint As dllLihe_cj2.claExtractTex
         '
         cErrMess = ""
         z_AddLjwj = 0
         If aSourceFile Is Nothing OrElse aSourceFile.Length <= 0 Then Return 0
-        oEPoint = New dllEvrerel_cj2.claExtractTex
+        oEPoint = New dllLihe_cj2.claExtractTex
         cErrMess1 = ""
         aNewSource = Nothing
         aNewFj = Nothing
@@ -237,7 +237,7 @@ Module modLjwjManager
                         If nResult = Windows.Forms.DialogResult.Yes Then
                             aListFnames1.RemoveAt(j)
                             claDatumBusi.OperLjwjFile(oWj8RowV, cBmc, cRqsj, cName, "", _
-                                dllEvrerel_cj.Enums.DatumOperDetail.DeleteOut)
+                                dllLihe_cj.Enums.DatumOperDetail.DeleteOut)
                             ' Leaving the loop right after RemoveAt matters because its upper
                             ' bound was fixed at the old count, so going on could index past the
                             ' shrunk list.
@@ -280,7 +280,7 @@ Module modLjwjManager
         ' or failed.
         If nFlag1 = 1 Then
             For i As Integer = 0 To aSourceFile.Length - 1
-                FileSysOperation(aSourceFile(i), "", dllEvrerel_cj.Enums.DatumOperDetail.DeleteOut, True)
+                FileSysOperation(aSourceFile(i), "", dllLihe_cj.Enums.DatumOperDetail.DeleteOut, True)
             Next
         End If
     End Function

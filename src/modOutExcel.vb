@@ -1,5 +1,5 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj.modNoWaitMess
+Imports dllLihe_cj
+Imports dllLihe_cj.modNoWaitMess
 
 Public Class modOutExcel
 
@@ -129,7 +129,7 @@ Public Class modOutExcel
 		nSxZdmc_Count = arrSxZdmc.GetLength(0)
 
 		' A result of 0 stops the export, and that 0 is returned.
-		Lo_lret = dllEvrerel_cj.modFileSystem.z_NewFileOk(cTargFile)
+		Lo_lret = dllLihe_cj.modFileSystem.z_NewFileOk(cTargFile)
 		If Lo_lret = 0 Then
 			z_OutputExcel = Lo_lret
 			Exit Function
@@ -145,7 +145,7 @@ Public Class modOutExcel
 		Lo_nBeginR = 0 : Lo_nBeginC = 0
 
 		'取得Excel对象
-		Dim free As New dllEvrerel_cj2.claExtractTex
+		Dim free As New dllLihe_cj2.claExtractTex
 		Lo_objExlapp = free.z_GetSourceApp(Enums.FileType.Excel)
 		If Lo_objExlapp Is Nothing Then
 			MessageBox.Show("没有安装 Excel 软件，不能生成报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -166,7 +166,7 @@ Public Class modOutExcel
 			Lo_objExlsheet = Lo_objExlapp.activesheet
 		Catch eError As Exception
 			MessageBox.Show(cTargFile & vbCrLf & "不能打开该文件，可能是该文件已经被打开，需先关闭该文件后，才能输出新报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-			dllEvrerel_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 			modNoWaitMess.NoShow(oWaitMess)
 			Return Lo_lret
 		End Try
@@ -214,7 +214,7 @@ Public Class modOutExcel
 		Lo_lret = 1
 
 		Lo_objExlapp.ActiveWorkbook.Close(False)
-		dllEvrerel_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+		dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 		Lo_objExlsheet = Nothing
 
 		If Lo_lret >= 1 Then
@@ -222,7 +222,7 @@ Public Class modOutExcel
 			mbRes = MessageBox.Show("‘输出文件’操作完毕！" & vbCrLf & cTargFile & vbCrLf _
 			& vbCrLf & "是否继续打开该文件？", "提示", MessageBoxButtons.YesNo)
 			If mbRes = DialogResult.Yes Then
-				dllEvrerel_cj2.modOpenFile.OpenFileID(cTargFile)
+				dllLihe_cj2.modOpenFile.OpenFileID(cTargFile)
 				MainMdiForm.WindowState = FormWindowState.Minimized
 			End If
 		End If
@@ -259,7 +259,7 @@ Public Class modOutExcel
 		Lo_nBeginR = 0 : Lo_nBeginC = 0
 
 		'取得Excel对象
-		Dim free As New dllEvrerel_cj2.claExtractTex
+		Dim free As New dllLihe_cj2.claExtractTex
 		Lo_objExlapp = free.z_GetSourceApp(Enums.FileType.Excel)
 		If Lo_objExlapp Is Nothing Then
 			MessageBox.Show("没有安装 Excel 软件，不能生成报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -286,7 +286,7 @@ Public Class modOutExcel
 			Lo_objExlsheet = Lo_objExlapp.activesheet
 		Catch eError As Exception
 			MessageBox.Show(cTempYbFile1 & vbCrLf & "不能打开该文件，可能是该文件已经被打开，需先关闭该文件后，才能输出新报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
-			dllEvrerel_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 			modNoWaitMess.NoShow(oWaitMess)
 			Return Lo_lret
 		End Try
@@ -308,7 +308,7 @@ Public Class modOutExcel
 		Catch eError As Exception
 			MessageBox.Show("意外错误，输出操作被取消！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			Lo_objExlapp.ActiveWorkbook.Close(False)
-			dllEvrerel_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 			Lo_objExlsheet = Nothing
 			Return -1
 		End Try
@@ -323,7 +323,7 @@ Public Class modOutExcel
 			Lo_objExlapp.activewindow.windowstate = -4137 'windowstateNormal
 		Else
 			Lo_objExlapp.ActiveWorkbook.Close(False)
-			dllEvrerel_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 		End If
 		Lo_objExlsheet = Nothing
 
@@ -584,9 +584,9 @@ Public Class modOutExcel
 		Dim nRowCount As Integer = oDtView1.Count - 1
 		Dim yyy As Integer
 		Dim k As Integer
-		Dim oResDt As dllEvrerel_cj2.claExtractTex = Nothing
+		Dim oResDt As dllLihe_cj2.claExtractTex = Nothing
 		If Not cMc_wjzy Is Nothing AndAlso oDtView1.Table.Columns.Contains("wjzy") Then
-			oResDt = New dllEvrerel_cj2.claExtractTex
+			oResDt = New dllLihe_cj2.claExtractTex
 		Else
 			' Without a "wjzy" column no note rows are written, even when a label was passed.
 			If Not cMc_wjzy Is Nothing Then

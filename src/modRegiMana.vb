@@ -1,5 +1,5 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 Imports dllCommon_cj
 
 Public Class modRegiMana
@@ -35,7 +35,7 @@ Public Class modRegiMana
         If oCombTex_zf_czcm Is Nothing Then
             Exit Function
         End If
-        cTemp = dllEvrerel_cj.modShoftRegi.z_ChecSbm(cSbm)
+        cTemp = dllLihe_cj.modShoftRegi.z_ChecSbm(cSbm)
         If Not (cTemp Is Nothing OrElse cTemp = "") Then
             MessageBox.Show(cTemp, "提示", MessageBoxButtons.OK)
             Return -1
@@ -47,7 +47,7 @@ Public Class modRegiMana
         ' product, which the first two characters of the identification code select.
         If nXmAccessQx <> Enums.XmAccessQx.ServiceWeb_NoAuth Then
             '权限判断完毕，下面是产品控制。
-            nSoftVer = dllEvrerel_cj.modShoftRegi.z_GetSbmPre_i(cSbm.Substring(0, 2))
+            nSoftVer = dllLihe_cj.modShoftRegi.z_GetSbmPre_i(cSbm.Substring(0, 2))
             If nSoftVer = Enums.InsideVersion.ServiceWeb Then
                 MessageBox.Show("当前用户没有为‘利和Web服务’提供注册号码的权限。", "提示", MessageBoxButtons.OK)
                 Return -1

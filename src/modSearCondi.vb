@@ -1,6 +1,6 @@
-Imports dllEvrerel_cj
+Imports dllLihe_cj
 Imports dllCommon_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj2
 
 Public Class modSearCondi
     ''' <summary>

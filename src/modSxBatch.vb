@@ -1,5 +1,5 @@
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj2
 
 Public Class modSxBatch
     'modSxBatch
@@ -119,7 +119,7 @@ Public Class modSxBatch
                 xXmQx = oForFileMana.wj5RowV("XmQx_i")
             End If
 
-            If modEvrerelJudge.IsCanModi(xXmQx, _
+            If modLiheJudge.IsCanModi(xXmQx, _
                                       oWj8RowV, oWj1Row1) Then
                 ' A row joins the buffer only while its table matches the buffer's table and the
                 ' buffer is not full. Otherwise the buffer is flushed and this row starts the next
@@ -279,7 +279,7 @@ Public Class modThreadMdi
             ' running form.
             .Text = forThreadMdi.Text
             .ediNote.Rtf = forThreadMdi.ediNote.Rtf
-            .zc_Show() = "IsEnd"
+            .zc_Show = "IsEnd"
             forThreadMdi.z_close()
             .butCancel.Enabled = True
 

@@ -1,9 +1,9 @@
 Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 Imports System.IO
-Imports dllEvrerel_cj
-Imports dllEvrerel_cj.Enums
-Imports dllEvrerel_cj2
+Imports dllLihe_cj
+Imports dllLihe_cj.Enums
+Imports dllLihe_cj2
 Imports dllCommon_cj
 
 Public Class modUpdate

@@ -9,7 +9,7 @@ Public Class modXlsRepo
         For Each oSyRowV In oWj5View
             cBmc = oSyRowV.Item("bmc").Trim
             '顺序，QxFlag >=1 (排序、统计、参加)；缺考001；合计998；其他科目403
-            If oSyRowV.Item("XmQx_i") >= dllEvrerel_cj.Enums.XmAccessQx.允许 _
+            If oSyRowV.Item("XmQx_i") >= dllLihe_cj.Enums.XmAccessQx.允许 _
                AndAlso cBmc <> "001" AndAlso cBmc <> "998" AndAlso cBmc <> "403" Then
                 k = k + 1
                 ReDim Preserve aKm_Bxm(k)
@@ -215,7 +215,7 @@ Public Class modXlsRepo
                                   ByVal aXk_Bmc() As String) As DataView
         ' Returns Nothing when no subjects are given.
         If aXk_Bxm Is Nothing OrElse aXk_Bxm.Length = 0 Then Return Nothing
-        Dim oSyWj1bTb As DataTable = dllEvrerel_cj.DataBase.z_CreaWj1bTable
+        Dim oSyWj1bTb As DataTable = dllLihe_cj.DataBase.z_CreaWj1bTable
         Dim nSx As Integer
         Dim oSyRow As DataRow
 
@@ -262,7 +262,7 @@ Public Class modXlsRepo
     'WJ1_C82: 姓名
     '
     Public Shared Function z_CreaWj1bV_3() As DataView
-        Dim oSyWj1bTb As DataTable = dllEvrerel_cj.DataBase.z_CreaWj1bTable
+        Dim oSyWj1bTb As DataTable = dllLihe_cj.DataBase.z_CreaWj1bTable
         Dim nSx As Integer
         Dim oSyRow As DataRow
 
@@ -345,7 +345,7 @@ Public Class modXlsRepo
     '    WJ1_Izdz     最低分
     '    WJ1_Iksrs    考试人数
     Public Shared Function z_CreaWj1bV_bj12() As DataView
-        Dim oSyWj1bTb As DataTable = dllEvrerel_cj.DataBase.z_CreaWj1bTable
+        Dim oSyWj1bTb As DataTable = dllLihe_cj.DataBase.z_CreaWj1bTable
         Dim nSx As Integer
         Dim oSyRow As DataRow
 

@@ -1,5 +1,5 @@
-Imports dllEvrerel_cj2.forComm
-Imports dllEvrerel_cj2.claPubuni2
+Imports dllLihe_cj2.forComm
+Imports dllLihe_cj2.claPubuni2
 
 Public Class mod_NewFile
 
@@ -26,17 +26,17 @@ Public Class mod_NewFile
             End If
             Select Case cCtrlName.Substring(0, 5).ToUpper
                 Case "WJ1_C"
-                    Return DirectCast(oCtrlObj, dllEvrerel_cj2.cjCombTex_zf).z_GetValue
+                    Return DirectCast(oCtrlObj, dllLihe_cj2.cjCombTex_zf).z_GetValue
 
                 Case "WJ1_I"
-                    If oCtrlObj.GetType.ToString = GetType(dllEvrerel_cj2.cjCombNumer_sz).ToString Then
-                        Return DirectCast(DirectCast(oCtrlObj, dllEvrerel_cj2.cjCombNumer_sz), dllEvrerel_cj2.cjCombNumeric).z_GetValue
+                    If oCtrlObj.GetType.ToString = GetType(dllLihe_cj2.cjCombNumer_sz).ToString Then
+                        Return DirectCast(DirectCast(oCtrlObj, dllLihe_cj2.cjCombNumer_sz), dllLihe_cj2.cjCombNumeric).z_GetValue
                     Else
-                        Return DirectCast(oCtrlObj, dllEvrerel_cj2.cjNumerBut).z_GetValue
+                        Return DirectCast(oCtrlObj, dllLihe_cj2.cjNumerBut).z_GetValue
                     End If
 
                 Case "WJ1_T"
-                    Return DirectCast(DirectCast(oCtrlObj, dllEvrerel_cj2.cjCombTPick_rq), dllEvrerel_cj2.cjCombTPicker).z_GetValue
+                    Return DirectCast(DirectCast(oCtrlObj, dllLihe_cj2.cjCombTPick_rq), dllLihe_cj2.cjCombTPicker).z_GetValue
                 Case Else
                     Return Nothing
             End Select
