@@ -136,6 +136,7 @@ Namespace System.Data.SqlServerCe
         Private Shared ReadOnly rxConcat As New Regex("'(?:[^']|'')*'(\s*\+)?|\+(?=\s*')")
         Private Shared ReadOnly rxTop As New Regex("^\s*SELECT\s+(DISTINCT\s+)?TOP\s*\(?\s*(\d+)\s*\)?", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxDeleteNoFrom As New Regex("^\s*DELETE\s+(?!FROM\b)", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly rxOffsetFetch As New Regex("\bOFFSET\s+(\d+)\s+ROWS\s+FETCH\s+NEXT\s+(\d+)\s+ROWS\s+ONLY\b", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxGetDate As New Regex("\bGETDATE\s*\(\s*\)", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxInfoColumns As New Regex("\bINFORMATION_SCHEMA\.COLUMNS\b", RegexOptions.IgnoreCase)
         Private Shared ReadOnly rxInfoTables As New Regex("\bINFORMATION_SCHEMA\.TABLES\b", RegexOptions.IgnoreCase)
@@ -152,7 +153,7 @@ Namespace System.Data.SqlServerCe
         Private Const cInfoTables As String = "(SELECT name COLLATE NOCASE AS TABLE_NAME FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%')"
 
         ''' <summary>What the program sends that SQLite reads otherwise: 'a'+col (string +), SELECT TOP (n) … (LIMIT n),
-        ''' DELETE t WHERE … (no FROM), GETDATE(), INFORMATION_SCHEMA.COLUMNS / TABLES.</summary>
+        ''' DELETE t WHERE … (no FROM), OFFSET n ROWS FETCH NEXT m ROWS ONLY (LIMIT m OFFSET n), GETDATE(), INFORMATION_SCHEMA.COLUMNS / TABLES.</summary>
         Friend Shared Function Translate(cSql As String) As String
             Dim s As String = rxConcat.Replace(cSql, Function(m) If(m.Value = "+", "||", If(m.Groups(1).Success, m.Value.Substring(0, m.Length - 1) & "||", m.Value)))
             Dim oTop As Match = rxTop.Match(s)
@@ -160,6 +161,7 @@ Namespace System.Data.SqlServerCe
                 s = "SELECT " & oTop.Groups(1).Value & s.Substring(oTop.Length).TrimEnd(" "c, ";"c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab) & " LIMIT " & oTop.Groups(2).Value
             End If
             s = rxDeleteNoFrom.Replace(s, "DELETE FROM ")
+            s = rxOffsetFetch.Replace(s, "LIMIT $2 OFFSET $1")
             s = rxGetDate.Replace(s, "datetime('now', 'localtime')")
             s = rxInfoColumns.Replace(s, cInfoColumns)
             Return rxInfoTables.Replace(s, cInfoTables)
