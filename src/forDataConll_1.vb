@@ -21,8 +21,8 @@ Public Class forDataConll_1
             CjTextBox1.Focus()
             Return
         End If
-        If cPath = "" OrElse Not IO.Path.IsPathRooted(cPath) Then
-            MessageBox.Show("需指定‘数据集’所在文件夹的完整路径！", "提示")
+        If cPath = "" Then
+            MessageBox.Show("需指定‘数据集’所在的文件夹！", "提示")
             CjFolderBrowser1.texDirectory.Focus()
             Return
         End If

@@ -160,6 +160,8 @@ Public Class forFilesOut
             Next
         End If
         combYb.SelectedIndex = nIndex
+        ' Without the template table (library not reachable) only the plain report is possible.
+        butYbSave.Enabled = (zo_Wj1dView IsNot Nothing)
     End Sub
 
     Private Function z_YbRowV() As DataRowView
