@@ -21,7 +21,7 @@ Partial Public Class claDatumBusi
         ' Returns False with nothing changed when the current access level is Limited.
         If myQx = Enums.XxkAccessQx.Limited Then Return False
 
-        cConnFile = cBfklj + "\" + "Slwl_wj.sdf"
+        cConnFile = cBfklj + "/" + "Slwl_wj.sdf"
         cConnpara = LocaConnPara_jh(cConnFile)
         cCommText = _
             "Select * From Yhcode " + _
@@ -464,7 +464,7 @@ Partial Public Class claDatumBusi
 
         ' A random file name under Temp keeps concurrent or repeated packages apart. The file is
         ' deleted on both failure and after the upload, whatever its result.
-        cTargetFile = modGlobal.shaDataConllPath + "\Temp\" + _
+        cTargetFile = modGlobal.shaDataConllPath + "/Temp/" + _
             System.IO.Path.GetRandomFileName() + ".lihe"
         nOutput = CInt(z_OutputLih2(oConnObj, cXxklj_loca, cBmc0, oWj1Table0, cTargetFile, lIncludeFj))
         If nOutput <= 0 Then
@@ -511,7 +511,7 @@ Partial Public Class claDatumBusi
         ' named by rqsj and, when matches exist, Wj1c.xml. It is deleted whether or not
         ' compression succeeds.
         cTemplFold = cTargetFile + ".tmp"
-        cXmlTextFile = cTemplFold + "\001.xml"
+        cXmlTextFile = cTemplFold + "/001.xml"
         lTableToXmlFlag = TableToXml(oWj1Table, cXmlTextFile)
         If lTableToXmlFlag Then
             Dim cMyFilenames__fj, cFilesOver, cWjxmc As String
@@ -528,8 +528,8 @@ Partial Public Class claDatumBusi
                     If lIncludeFj Then
                         Dim cWjljFrom, cWjljTo As String
                         cWjxmc = cFilesOver
-                        cWjljTo = cTemplFold + "\" + cWjxmc
-                        cWjljFrom = BmcToLjwjPath(cXxklj_loca, cBmc1) + "\" + cWjxmc
+                        cWjljTo = cTemplFold + "/" + cWjxmc
+                        cWjljFrom = BmcToLjwjPath(cXxklj_loca, cBmc1) + "/" + cWjxmc
                         '是复制文件，并非只是登记文件名 ... 
                         cFileText_tm = FileSysOperation(cWjljFrom, cWjljTo, _
                             Enums.DatumOperDetail.CopyFileTo, True)
@@ -556,7 +556,7 @@ Partial Public Class claDatumBusi
             If Not myWj1c_Table Is Nothing AndAlso _
             myWj1c_Table.Rows.Count > 0 Then
                 Dim cTmpTextFile_01 As String
-                cTmpTextFile_01 = cTemplFold + "\Wj1c.xml"
+                cTmpTextFile_01 = cTemplFold + "/Wj1c.xml"
                 Call TableToXml(myWj1c_Table, cTmpTextFile_01)
             End If
 
@@ -571,7 +571,7 @@ Partial Public Class claDatumBusi
             nReturn = 0
         Else
             cErrMess = ""
-            nReturn = modPkzip.Compress(cTargetFile, cTemplFold + "\*.*", _
+            nReturn = modPkzip.Compress(cTargetFile, cTemplFold + "/*.*", _
                 SearchOption.AllDirectories, cErrMess)
         End If
         Call FileSysOperation(cTemplFold, "", _
@@ -627,8 +627,8 @@ Partial Public Class claDatumBusi
         cConnPara_jh = z_GetXxkMM(oWj8RowV_tar)
         xStrul_Xxlj = claDatumBusi.SplitXxkLj(oWj8RowV_tar)
 
-        cSubFoldLjStart = cBfklj + "\" + "Slwl_fj"  '备份库所在物理路径 ...
-        cSubFoldLjEdge = xStrul_Xxlj.cXxkPath + "\" + "Slwl_fj" '指定信息库所在物理路径 ...
+        cSubFoldLjStart = cBfklj + "/" + "Slwl_fj"  '备份库所在物理路径 ...
+        cSubFoldLjEdge = xStrul_Xxlj.cXxkPath + "/" + "Slwl_fj" '指定信息库所在物理路径 ...
         MyUrl = oWj8RowV_tar.Item("xxklj").Trim      '目标信息库的Url域 ...
 
         ' Only stores without a URL data file, meaning local ones, are cleared and refilled here.
@@ -660,7 +660,7 @@ Partial Public Class claDatumBusi
 
         ' One log file per store, named after xxkbh. For example, xxkbh 12 gives
         ' "RestLog_12_fj.txt".
-        Return modGlobal.shaDataConllPath + "\PriPara\" + _
+        Return modGlobal.shaDataConllPath + "/PriPara/" + _
             "RestLog_" + oWj8RowV.Item("xxkbh").ToString + "_fj.txt"
 
     End Function

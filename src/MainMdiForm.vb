@@ -122,7 +122,7 @@ Public Class MainMdiForm
         ' Falls back to bjta.jpg in the default path. If that file is missing too, the panel gets
         ' no background.
         If dllLihe_cj2.claPubuni2.MainPicFile = "" OrElse IO.File.Exists(dllLihe_cj2.claPubuni2.MainPicFile) = False Then
-            dllLihe_cj2.claPubuni2.MainPicFile = dllLihe_cj.modGlobal.shaDefaultPath & "\bjta.jpg"
+            dllLihe_cj2.claPubuni2.MainPicFile = dllLihe_cj.modGlobal.shaDefaultPath & "/bjta.jpg"
         End If
 
         If IO.File.Exists(dllLihe_cj2.claPubuni2.MainPicFile) Then
@@ -169,7 +169,7 @@ Public Class MainMdiForm
         End Try
 
         If dllLihe_cj2.modGloba2.shaWJ8_v Is Nothing Then
-            Dim lsSqlCe As String = dllLihe_cj.modGlobal.shaDataConllPath & "\JL.sdf"
+            Dim lsSqlCe As String = dllLihe_cj.modGlobal.shaDataConllPath & "/JL.sdf"
             Dim lsMess As String = forXxkTools.z_RepareSjk_sdf(lsSqlCe)
 
             ' z_RepareSjk_sdf reports success with an empty message, and only then is wj8
@@ -626,7 +626,7 @@ Public Class MainMdiForm
 
         ' Only nFlag 1 attaches the strip as the item's dropdown.
         If nFlag = 1 Then
-            oXxkItem1.DropDown = oXmflCMStrip1
+            oXxkItem1.DropDown = If(oXmflCMStrip1, New ToolStripDropDownMenu)
         End If
     End Sub
 
@@ -648,7 +648,7 @@ Public Class MainMdiForm
     ''' old. Files lying directly in the folder are kept.
     ''' </summary>
     Private Sub z_ClearTmp()
-        Dim lsTmpPath As String = dllLihe_cj.modGlobal.shaDataConllPath & "\_TempFjPreview"
+        Dim lsTmpPath As String = dllLihe_cj.modGlobal.shaDataConllPath & "/_TempFjPreview"
         If Directory.Exists(lsTmpPath) = False Then Exit Sub
 
         Dim lsDirecy() As String = Directory.GetDirectories(lsTmpPath, "*.*", SearchOption.TopDirectoryOnly)
@@ -788,7 +788,7 @@ Public Class MainMdiForm
         loXxkItem1 = dllLihe_cj2.modGloba2.shaXxkFlCMStrip.Items(lnXxkbh - 1)
         ' The dropdown is detached and the item disabled first, so a failed connection leaves no
         ' stale menu behind.
-        loXxkItem1.DropDown = Nothing
+        loXxkItem1.DropDown = New ToolStripDropDownMenu
         loXxkItem1.Enabled = False
 
         If forFileMana_.zo_FileMana_cur IsNot Nothing Then

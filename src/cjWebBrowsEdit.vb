@@ -25,7 +25,7 @@ Public Class cjWebBrowsEdit
     Private zo_CMStrip As claWebBrowsCMStrip '右键菜单
     Private zo_FormWebBrowsMdi As forWebBrowsMdi '父窗体
 
-    Private zc_HtmModelFile As String = shaDefaultPath & "\HtmlBlankModel.ini"
+    Private zc_HtmModelFile As String = shaDefaultPath & "/HtmlBlankModel.ini"
     Private dataUpdate As Integer
 
     Private Sub cjWebBrowsEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

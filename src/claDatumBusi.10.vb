@@ -44,12 +44,12 @@ Partial Public Class claDatumBusi
     ''' </summary>
     Public Shared Function BackupMdfSjk(ByVal oWj8RowV As DataRowView, ByVal cBfklj As String, ByVal arrBackLog() As String, ByVal nFlag As Integer) As String
         Dim cMsg As String = ""
-        Dim cSjkFile As String = cBfklj & "\Slwl_wj.sdf"
+        Dim cSjkFile As String = cBfklj & "/Slwl_wj.sdf"
         Dim cMu1FilePath As String
         ' A non-empty arrBackLog(1) means a resume. The .sdf copied from the template earlier
         ' already holds data, and copying the template again would replace it.
         If arrBackLog(1) <> "" Then GoTo Step_400
-        cMu1FilePath = dllLihe_cj2.modGloba2.Model_Path(Enums.SjkTYpe.SqlCe) & "\_ModXxk\" & "Slwl_wj.sdf"
+        cMu1FilePath = dllLihe_cj2.modGloba2.Model_Path(Enums.SjkTYpe.SqlCe) & "/_ModXxk/" & "Slwl_wj.sdf"
         cMsg = dllLihe_cj.modFileSystem.FileSysOperation(cMu1FilePath, cSjkFile, Enums.DatumOperDetail.复制单个文件, True)
         If cMsg <> "" Then
             cMsg = "复制模板信息库有误！" & Chr(13) & Chr(10) & "  原文件：" & cMu1FilePath & Chr(13) & Chr(10) & "目标文件：" & cSjkFile _
@@ -381,7 +381,7 @@ Pro_200:
 
         Dim cLjwj1, cTargetPath2 As String
         cLjwj1 = dllLihe_cj2.modBmc_Xmml.BmcToLjwjPath("")
-        Dim nLength As Integer = cTargetPath.IndexOf("\" & cLjwj1, StringComparison.CurrentCultureIgnoreCase)
+        Dim nLength As Integer = cTargetPath.IndexOf("/" & cLjwj1, StringComparison.CurrentCultureIgnoreCase)
         If nLength > 0 Then
             cTargetPath2 = cTargetPath.Substring(0, nLength)
         Else
@@ -435,7 +435,7 @@ Pro_200:
     End Function
 
     Private Shared Function z_GetBackLogFile2(ByVal oWj8RowV As DataRowView) As String
-        Return modGlobal.shaDataConllPath & "\PriPara\BackLog_" & oWj8RowV("xxkbh").ToString & "_fj.txt"
+        Return modGlobal.shaDataConllPath & "/PriPara/BackLog_" & oWj8RowV("xxkbh").ToString & "_fj.txt"
     End Function
 
 #Region "-----差异备份 BackUpMdfDiff"
@@ -462,7 +462,7 @@ Pro_200:
 
         Dim arrFj1(), arrFjdate1(), arrFjBmc1() As String, nFj_I As Integer
         arrFj1 = Nothing : arrFjdate1 = Nothing : arrFjBmc1 = Nothing : nFj_I = 0
-        Dim cSjkFile As String = cBfklj & "\Slwl_wj.sdf"
+        Dim cSjkFile As String = cBfklj & "/Slwl_wj.sdf"
         Dim cConnPara_jh1 As String = LocaConnPara_jh(cSjkFile)
         Dim bFjNow As Boolean, dFjNow1 As Date, cMsg11 As String
         bFjNow = False
@@ -572,7 +572,7 @@ Pro_200:
         Dim arrReturn(arrStri.Length - 1) As String
         Dim k, nLoc1 As Integer
         For k = 0 To arrStri.Length - 1
-            nLoc1 = arrStri(k).IndexOf("\Slwl_fj\Ljwj_", StringComparison.CurrentCultureIgnoreCase)
+            nLoc1 = arrStri(k).IndexOf("/Slwl_fj/Ljwj_", StringComparison.CurrentCultureIgnoreCase)
             If nLoc1 >= 0 Then
                 arrReturn(k) = cBfklj & arrStri(k).Substring(nLoc1)
             Else

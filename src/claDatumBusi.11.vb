@@ -40,7 +40,7 @@ Partial Public Class claDatumBusi
                 If cFilename = "" Then Continue For
                 ' One folder per code and rqsj pair, however many files it holds. Example:
                 ' cXxkPath "D:\Lib", code "023" and rqsj "R1" give "D:\Lib\Slwl_fj\Ljwj_023\R1".
-                cFjPath = cXxkPath & "\Slwl_fj\Ljwj_" & aBmc1(i) & "\" & aRqsj1(i)
+                cFjPath = cXxkPath & "/Slwl_fj/Ljwj_" & aBmc1(i) & "/" & aRqsj1(i)
                 ' Array.IndexOf uses exact string equality, so paths that differ only in case are
                 ' kept twice.
                 If arrFjPath Is Nothing OrElse Array.IndexOf(arrFjPath, cFjPath) < 0 Then
@@ -61,7 +61,7 @@ Partial Public Class claDatumBusi
             arrFiles = StrToArr(cFiles, False)
             If arrFiles IsNot Nothing AndAlso arrFiles.Length > 0 Then
                 ' The source root and the backup root are both the Slwl_fj folder.
-                cRtnStr = LjwjJtoLocal(oWj8RowV, cBfklj & "\Slwl_fj", tBfrq, cXxkPath & "\Slwl_fj", arrFiles)
+                cRtnStr = LjwjJtoLocal(oWj8RowV, cBfklj & "/Slwl_fj", tBfrq, cXxkPath & "/Slwl_fj", arrFiles)
             End If
         End If
         Return cRtnStr
@@ -117,7 +117,7 @@ Partial Public Class claDatumBusi
                 Dim cBprojectDir As String = BmcToLjwjPath(cBfklj, cBmc)
                 If cRqsj <> "" Then
                     ' Example: project folder P, rqsj "R1" and file "a.doc" give P\R1\a.doc.
-                    Dim cBfjPath As String = cBprojectDir & "\" & cFjName & "\" & cRqsj
+                    Dim cBfjPath As String = cBprojectDir & "/" & cFjName & "/" & cRqsj
                     FileSysOperation(cBfjPath, "", DatumOperDetail.SysFileDeleteWhole_FjDir, True)
                     Continue For
                 End If
@@ -133,7 +133,7 @@ Partial Public Class claDatumBusi
                 If arrFjName Is Nothing Then Continue For
                 If arrFjName.Length <= 0 Then Continue For
                 For j = 0 To arrFjName.Length - 1
-                    Dim cBjjj As String = cBprojectDir & "\" & arrFjName(j)
+                    Dim cBjjj As String = cBprojectDir & "/" & arrFjName(j)
                     FileSysOperation(cBjjj, "", DatumOperDetail.SysFileDeleteWhole_Path, True)
                 Next
             End If
@@ -288,10 +288,10 @@ Partial Public Class claDatumBusi
             If cBmc = "" Then Continue For
             '改附件目录名！
             Dim cBprojectDir As String = BmcToLjwjPath(cBfklj, cBmc)
-            Dim cFjpath_old As String = cBprojectDir & "\" & cFjName_old
+            Dim cFjpath_old As String = cBprojectDir & "/" & cFjName_old
             ' So this is project folder\rqsj\old name, and it is renamed to the new name held in
             ' cRqsj. Example: P\R1\a.doc becomes b.doc.
-            Dim cFjpath_new As String = cFjpath_old & "\" & cFjName_new
+            Dim cFjpath_new As String = cFjpath_old & "/" & cFjName_new
             Dim c1 As String = FileSysOperation(cFjpath_new, cRqsj, DatumOperDetail.SysFileRename, True)
         Next
     End Sub
@@ -492,7 +492,7 @@ Partial Public Class claDatumBusi
         End If
         oTable5 = Nothing
         ' The backup is the SQL Server Compact file Slwl_wj.sdf in cBfklj.
-        cSdfFile = cBfklj & "\Slwl_wj.sdf"
+        cSdfFile = cBfklj & "/Slwl_wj.sdf"
         cConnPara_jh2 = LocaConnPara_jh(cSdfFile)
         Using eConnect2 As SqlCeConnection = GetConnectObj(cConnPara_jh2)
             Try

@@ -20,7 +20,7 @@ Partial Public Class claDatumBusi
     Public Shared Function GetLjwjJ(ByVal oWj8RowV As DataRowView, ByVal cBmc As String, ByVal cRqsj As String) As String
         ' Example: project folder P and cRqsj R give "P\R".
         Dim cXmLj As String = GetXmLj(oWj8RowV, cBmc)
-        Dim cLjwjJ As String = cXmLj & "\" & cRqsj
+        Dim cLjwjJ As String = cXmLj & "/" & cRqsj
         Return cLjwjJ
     End Function
 
@@ -129,7 +129,7 @@ Partial Public Class claDatumBusi
         If cFileName.Length = 0 Then
             cFileDQ = cLjwjPath
         Else
-            cFileDQ = cLjwjPath & "\" & cFileName
+            cFileDQ = cLjwjPath & "/" & cFileName
         End If
         If cUrlDatumFile.Length > 0 Then  ' 需从Web下载文件到本地再打开
             Dim cWebPath As Object = GetWebPath(cUrlDatumFile)
@@ -161,7 +161,7 @@ Partial Public Class claDatumBusi
         Dim cFileL As String
         Dim cTmpDir As String = Path.GetDirectoryName(cUrlFile)
         Dim cDirName As String = Path.GetFileName(cTmpDir)
-        cFileL = modGlobal.shaDataConllPath & "\TempWebModify\" & cDirName & "\" & cFile
+        cFileL = modGlobal.shaDataConllPath & "/TempWebModify/" & cDirName & "/" & cFile
         ' An existing copy is returned without downloading. Local edits waiting for upload are
         ' kept, and a newer server version is not fetched.
         If File.Exists(cFileL) Then
@@ -275,7 +275,7 @@ Partial Public Class claDatumBusi
         ' A local store copies through the file system. A web store downloads the folder.
         Dim cResult As String = ""
         Dim struLj As struXxkLj = SplitXxkLj(oWj8RowV)
-        Dim cLjwjJPath As String = dllLihe_cj2.modBmc_Xmml.BmcToLjwjPath(struLj.cXxkPath, cBmc) & "\" & cRqsj
+        Dim cLjwjJPath As String = dllLihe_cj2.modBmc_Xmml.BmcToLjwjPath(struLj.cXxkPath, cBmc) & "/" & cRqsj
         If struLj.cUrlDatumFile.Length = 0 Then
             cResult = modFileSystem.FileSysOperation(cLjwjJPath, cTargetPath, dllLihe_cj.Enums.DatumOperDetail.Copy_LJtoLJ, True)
         Else
@@ -296,7 +296,7 @@ Partial Public Class claDatumBusi
         Dim cMm As String = z_GetXxkMM(oWj8RowV)
         Dim struLj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim cLoginParameter As String = XxkConnPara_jh(oWj8RowV)
-        Dim cFjRootPath_aS As String = struLj.cXxkPath & "\Slwl_fj"
+        Dim cFjRootPath_aS As String = struLj.cXxkPath & "/Slwl_fj"
 
         ' 获取指定附件目录下的所有文件及时间-这个没有时间
         Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(struLj.cUrlDatumFile)
@@ -334,8 +334,8 @@ Partial Public Class claDatumBusi
                     tFTime_dll = dllCommon_cj.namStrings.GetFgfRight(aSourFileTimes(Ji), cSplitChar)
                     ' Only strictly newer files qualify. An equal time is skipped.
                     If Date.Compare(tFTime_dll, tFTime) > 0 Then
-                        cSFile_FT = cFjRootPath1 & "\" & cSFile
-                        cTFile = cTargetPath & "\" & cSFile
+                        cSFile_FT = cFjRootPath1 & "/" & cSFile
+                        cTFile = cTargetPath & "/" & cSFile
                         My.Computer.FileSystem.CopyFile(cSFile_FT, cTFile, True)
                     End If
                 Next
@@ -346,8 +346,8 @@ Partial Public Class claDatumBusi
                     cSFile = dllCommon_cj.namStrings.GetFgfLeft(aSourFileTimes(Ji), cSplitChar)
                     tFTime_dll = dllCommon_cj.namStrings.GetFgfRight(aSourFileTimes(Ji), cSplitChar)
                     If Date.Compare(tFTime_dll, tFTime) > 0 Then
-                        cSFile_FT = cFjRootPath1 & "\" & cSFile
-                        cTFile = cTargetPath & "\" & cSFile
+                        cSFile_FT = cFjRootPath1 & "/" & cSFile
+                        cTFile = cTargetPath & "/" & cSFile
                         ReDim Preserve arrFile(nFileLen)
                         arrFile(nFileLen) = cSFile
                         nFileLen = nFileLen + 1
@@ -373,7 +373,7 @@ Partial Public Class claDatumBusi
         Dim cResult As String = ""
 
         Dim struLj As struXxkLj = SplitXxkLj(oWj8RowV_2)
-        cTargetPath = dllLihe_cj2.modBmc_Xmml.BmcToLjwjPath(struLj.cXxkPath, cBmc_2) & "\" & cRqsj_2
+        cTargetPath = dllLihe_cj2.modBmc_Xmml.BmcToLjwjPath(struLj.cXxkPath, cBmc_2) & "/" & cRqsj_2
         ' Backup runs only after a successful local copy. Web uploads get none.
         If struLj.cUrlDatumFile.Length = 0 Then   ' true Could be the target path DirectoryExists, so there needn't create it.
             cResult = modFileSystem.FileSysOperation(cSourcePath, cTargetPath, dllLihe_cj.Enums.DatumOperDetail.Copy_LJtoLJ, True)
@@ -465,7 +465,7 @@ Partial Public Class claDatumBusi
         ' FjOperate1.
         Dim cResult As String = ""
         Dim cLjwjJPath As String = GetLjwjJ(oWj8RowV, cBmc, cRqsj)
-        Dim cLjwjFilePath As String = cLjwjJPath & "\" & cFileName
+        Dim cLjwjFilePath As String = cLjwjJPath & "/" & cFileName
         If nDetail = dllLihe_cj.Enums.DatumOperDetail.Copy_FileToLJ OrElse nDetail = dllLihe_cj.Enums.DatumOperDetail.Move_LjToFile Then
             cResult = FjToLocal(oWj8RowV, cLjwjFilePath, cTarget, nDetail)
         Else
@@ -498,7 +498,7 @@ Partial Public Class claDatumBusi
             Dim cRetMsg As String
             For Ji As Integer = 0 To arrFiles.Length - 1
                 cLjwjJPath = GetLjwjJ(oWj8RowV, cBmc, arrRqsj(Ji))
-                cLjwjFile = cLjwjJPath & "\" & Path.GetFileName(arrFiles(Ji))
+                cLjwjFile = cLjwjJPath & "/" & Path.GetFileName(arrFiles(Ji))
                 cRetMsg = modFileSystem.FileSysOperation(arrFiles(Ji), cLjwjFile, nDetail, True)
                 If cRetMsg <> "" Then
                     arrFiles(Ji) = "" : cResult = cResult & cRetMsg & vbCrLf

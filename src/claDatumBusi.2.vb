@@ -366,7 +366,7 @@ Partial Public Class claDatumBusi
         struXxklj.cUrl = ""
         Dim cXxkLjS As String = namStrings.GetLastFgfLeft(cXxklj1, cshaSplitCharc).Trim
         If cXxkLjS.Length > 3 Then
-            struXxklj.cXxkPath = cXxkLjS & "\" & namStrings.GetLastFgfRight(cXxklj1, cshaSplitCharc)
+            struXxklj.cXxkPath = cXxkLjS & "/" & namStrings.GetLastFgfRight(cXxklj1, cshaSplitCharc)
         Else
             struXxklj.cXxkPath = cXxklj1
         End If
@@ -412,16 +412,16 @@ Partial Public Class claDatumBusi
         Dim cSourceFJ As String
         Dim struLjwjJ1 As struLjwjJ = Nothing
         struLjwjJ1.cBmc = "" : struLjwjJ1.cRqsj = "" : struLjwjJ1.cFileName = ""
-        Dim cFgf As String = "\Slwl_fj\"
+        Dim cFgf As String = "/Slwl_fj/"
         cSourceFJ1 = namStrings.GetLastFgfRight(cSourceF, cFgf)
         If cSourceFJ1.Length > 0 AndAlso cSourceFJ1.StartsWith("Ljwj_", StringComparison.CurrentCultureIgnoreCase) Then
-            cSourceFJ = namStrings.GetFgfLeft(cSourceFJ1, "\")
+            cSourceFJ = namStrings.GetFgfLeft(cSourceFJ1, "/")
             If cSourceFJ.Length = 0 Then Return struLjwjJ1
             struLjwjJ1.cBmc = cSourceFJ.Substring("Ljwj_".Length)
-            cSourceF = namStrings.GetFgfRight(cSourceFJ1, "\")
-            If cSourceF.IndexOf("\") > 0 Then
-                struLjwjJ1.cRqsj = namStrings.GetFgfLeft(cSourceF, "\")
-                struLjwjJ1.cFileName = namStrings.GetLastFgfRight(cSourceF, "\")
+            cSourceF = namStrings.GetFgfRight(cSourceFJ1, "/")
+            If cSourceF.IndexOf("/") > 0 Then
+                struLjwjJ1.cRqsj = namStrings.GetFgfLeft(cSourceF, "/")
+                struLjwjJ1.cFileName = namStrings.GetLastFgfRight(cSourceF, "/")
             Else '只是时间文件夹
                 struLjwjJ1.cRqsj = cSourceF
                 struLjwjJ1.cFileName = ""

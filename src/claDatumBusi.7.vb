@@ -27,7 +27,7 @@ Partial Public Class claDatumBusi
         ' Backup runs only in folder mode here.
         If SplitXxkLj(oWj8RowV).cUrlDatumFile.Length = 0 Then
             Dim cLjwjJ As String = GetLjwjJ(oWj8RowV, cBmc, cRqsj)
-            Dim cTargetFile As String = cLjwjJ & "\" & cFileName
+            Dim cTargetFile As String = cLjwjJ & "/" & cFileName
 
             '复制文件到工程目录
             AddFileToLjwj = FileSysOperation(cSourceFile, cTargetFile, Enums.DatumOperDetail.AddFjFile, True)
@@ -67,7 +67,7 @@ Partial Public Class claDatumBusi
         ' This method picks the mode from the xxklj path, not from cUrlDatumFile.
         If Not IsWebPath(oWj8RowV.Item("xxklj")) Then
             '工程模式----复制文件到工程目录
-            Dim cTargetFile As String = cXmlj & "\" & cFileName
+            Dim cTargetFile As String = cXmlj & "/" & cFileName
             Dim nDetail As Enums.DatumOperDetail = Enums.DatumOperDetail.AddFjFile
             AddFileToXmlj = FileSysOperation(cSourceFile, cTargetFile, nDetail, True)
 
@@ -277,7 +277,7 @@ Partial Public Class claDatumBusi
                     cRqsj_tar = cRqsj
                 End If
 
-                cTargetFile = cXmml_tar & "\" & cRqsj_tar
+                cTargetFile = cXmml_tar & "/" & cRqsj_tar
                 cResult = LjwjJtoLocal(oWj8RowV_sou, cBmc_sou, cRqsj_sou, cTargetFile)
 
                 ' A failure does not stop the loop. Messages are joined with CRLF and the result
@@ -365,7 +365,7 @@ Partial Public Class claDatumBusi
         Dim cRelaXxkFile As String
         Dim cXxkMM As String = z_GetXxkMM(oWj8RowV)
         Dim struXxkLj As struXxkLj = SplitXxkLj(oWj8RowV)
-        cRelaXxkFile = BmcToLjwjPath(struXxkLj.cXxkPath, cBmc) & "\" & cYbName
+        cRelaXxkFile = BmcToLjwjPath(struXxkLj.cXxkPath, cBmc) & "/" & cYbName
 
         If struXxkLj.cUrlDatumFile.Length = 0 Then
             YbwjDownLoad = FileSysOperation(cRelaXxkFile, cTargetFile, Enums.DatumOperDetail.AddFjFile, True)
@@ -396,7 +396,7 @@ Partial Public Class claDatumBusi
         cLjwjPath = BmcToLjwjPath(struXxkLj.cXxkPath, cBmc)
 
         If struXxkLj.cUrlDatumFile.Length = 0 Then
-            Dim cTargetFile As String = cLjwjPath & "\" & cYbName
+            Dim cTargetFile As String = cLjwjPath & "/" & cYbName
             YbwjUpLoad = FileSysOperation(cLocalFile, cTargetFile, Enums.DatumOperDetail.AddFjFile, True)
         Else
             YbwjUpLoad = z_UpLoadFil2(oWj8RowV, cLjwjPath, cLocalFile, cYbName, True)
@@ -404,7 +404,7 @@ Partial Public Class claDatumBusi
 
         If YbwjUpLoad = "" Then
             '文件备份
-            Dim cRelaFile As String = BmcToLjwjPath("", cBmc) & "\" & cYbName
+            Dim cRelaFile As String = BmcToLjwjPath("", cBmc) & "/" & cYbName
             modAutoBackup_s.ReportOper(oWj8RowV, cLocalFile, cRelaFile)
         End If
 
@@ -417,7 +417,7 @@ Partial Public Class claDatumBusi
         Dim struXxkLj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim oDatumBusin As New dllLihe_cj.DatumBusin.DatumBusin(struXxkLj.cUrlDatumFile)
         Dim cXxkConnPara As String = XxkConnPara_jh(oWj8RowV)
-        Dim cFjPath As String = BmcToLjwjPath(struXxkLj.cXxkPath, cBmc) & "\" & cYbName
+        Dim cFjPath As String = BmcToLjwjPath(struXxkLj.cXxkPath, cBmc) & "/" & cYbName
 
         ' The delete result is discarded, so the caller gets no error.
         oDatumBusin.DatumDealOper(cXxkMM, cXxkConnPara, cFjPath, Enums.DatumOperDetail.DelFjFile)
@@ -465,8 +465,8 @@ Partial Public Class claDatumBusi
 
             '目标文件-----源文件-------
             cYbName = modFilesOu2.z_GetYbName(oWj1dRow.Item("ybbh"))
-            cSourFile = cXmlj_mod & "\" & cYbName
-            cTargFile = cXmlj_new & "\" & cYbName
+            cSourFile = cXmlj_mod & "/" & cYbName
+            cTargFile = cXmlj_new & "/" & cYbName
 
             Call OperLjwjFile(oWj8RowV_mod, cSourFile, oWj8RowV_new, cTargFile, Enums.DatumOperDetail.AddFjFile)
         Next
@@ -483,7 +483,7 @@ Partial Public Class claDatumBusi
         Dim cXmlj_mod As String = GetXmLj(oWj8RowV_mod, cBmc)
         ' The local target layout is <cLocaXxklj>\Slwl_fj\Ljwj_<bmc>. For example "D:\Lib" with
         ' bmc "A01" gives "D:\Lib\Slwl_fj\Ljwj_A01".
-        Dim cXmlj_new As String = cLocaXxklj & "\Slwl_fj\Ljwj_" & cBmc
+        Dim cXmlj_new As String = cLocaXxklj & "/Slwl_fj/Ljwj_" & cBmc
 
         '复制数据行对应文件附件----
         Dim cYbName As String
@@ -493,8 +493,8 @@ Partial Public Class claDatumBusi
 
             '目标文件-----源文件-------
             cYbName = modFilesOu2.z_GetYbName(oWj1dRow.Item("ybbh"))
-            cSourFile = cXmlj_mod & "\" & cYbName
-            cTargFile = cXmlj_new & "\" & cYbName
+            cSourFile = cXmlj_mod & "/" & cYbName
+            cTargFile = cXmlj_new & "/" & cYbName
 
             ' FjToLocal may ask about overwriting once for each file that already exists.
             Call FjToLocal(oWj8RowV_mod, cSourFile, cTargFile, Enums.DatumOperDetail.AddFjFile)
@@ -560,7 +560,7 @@ Partial Public Class claDatumBusi
         nCount = aRelaXxkFj_sou.Length
         ReDim arrFjPath(nCount - 1)
         For i As Integer = 0 To nCount - 1
-            arrFjPath(i) = cRelaXxkPath & "\" & aRelaXxkFj_sou(i)
+            arrFjPath(i) = cRelaXxkPath & "/" & aRelaXxkFj_sou(i)
         Next
 
         '由网站打包----
@@ -607,7 +607,7 @@ Partial Public Class claDatumBusi
 
                 cRqsj = oWj1Row.Item("rqsj").Trim
                 cBmc = dllLihe_cj.DatumDea_.z_GetBmc(cTargPath)
-                cRelaFjPath = BmcToLjwjPath("", cBmc) & "\" & cRqsj
+                cRelaFjPath = BmcToLjwjPath("", cBmc) & "/" & cRqsj
 
                 ReDim Preserve arrRqsj(nCount)
                 arrRqsj(nCount) = cRqsj
@@ -652,7 +652,7 @@ Partial Public Class claDatumBusi
         For i As Integer = 0 To aRelaFjPath_sou.Length - 1
             ' Each relative path is joined under the library path. For example "C:\Xxk" and
             ' "Ljwj_A\x" give "C:\Xxk\Ljwj_A\x".
-            arrFjPath(i) = struXxkLj.cXxkPath & "\" & aRelaFjPath_sou(i)
+            arrFjPath(i) = struXxkLj.cXxkPath & "/" & aRelaFjPath_sou(i)
         Next
 
         cXxkMM = z_GetXxkMM(oWj8RowV)

@@ -30,7 +30,7 @@ Partial Public Class claDatumBusi
             '先下载，到本机指定的目标缓存文件夹
             Dim cMess As String = "   下载的附件 " & Path.GetFileName(cRelaLiheFile1)
             forThreadMdi.z_AddNote(cMess, True)
-            Dim cTargetFile As String = LMG.shaDataConllPath & "\Temp\" & Path.GetRandomFileName & ".lihe"
+            Dim cTargetFile As String = LMG.shaDataConllPath & "/Temp/" & Path.GetRandomFileName & ".lihe"
             cErrMess = z_DownFile(oWj8RowV, cRelaLiheFile1, cTargetFile, False)
             If cErrMess IsNot Nothing AndAlso cErrMess = "" Then
                 '解压缩
@@ -170,7 +170,7 @@ Partial Public Class claDatumBusi
                             ByVal cRelaFile As String, ByVal IsHtmFile As Boolean) As String
         Dim cRelaChild_jh As String = Nothing
         ' Backslashes let Path and GetLastFgfLeft split the name the same way for server paths.
-        cRelaFile = cRelaFile.Replace("/", "\")
+        cRelaFile = cRelaFile.Replace("\", "/")
         Dim cExtName As String = Path.GetExtension(cRelaFile)
         If IsHtmFile AndAlso GetFileType(cExtName) = FileType.HTML Then
             '该文件为Htm文件，默认应将其相关文件夹一并下载
@@ -210,7 +210,7 @@ Partial Public Class claDatumBusi
         Try
             If cUrlDatumFile.Length > 0 Then
                 Dim oDtBusiness As DatumBusin.DatumBusin = New DatumBusin.DatumBusin(cUrlDatumFile)
-                cRelaPath = cRelaPath.Replace("/", "\")
+                cRelaPath = cRelaPath.Replace("\", "/")
                 cRelaChild_jh = oDtBusiness.DatumDealOper(cXxkMM1, cConnPara_jh1, cRelaPath, DatumOperDetail.WJJ_CHILDFILES)
 
                 ' The list is prefixed with the folder's base name and a CRLF, e.g. "page_files" +
@@ -243,7 +243,7 @@ Partial Public Class claDatumBusi
         Dim cRelaPath As String = GetXmLj(oWj8RowV, cBmc)
         ' A non-empty cRqsj becomes a subfolder under the project path.
         If cRqsj IsNot Nothing AndAlso cRqsj <> "" Then
-            cRelaPath = cRelaPath & "\" & cRqsj
+            cRelaPath = cRelaPath & "/" & cRqsj
         End If
         Return z_UpLoadFil2(oWj8RowV, cRelaPath, cLocalFile, cFileName, IsHtmFile)
     End Function
@@ -264,9 +264,9 @@ Partial Public Class claDatumBusi
         Dim cTemFile As String
         ' An empty cFileName keeps the local file name on the server.
         If cFileName.Length > 0 Then
-            cTemFile = cRelaPath & "\" & cFileName
+            cTemFile = cRelaPath & "/" & cFileName
         Else
-            cTemFile = cRelaPath & "\" & Path.GetFileName(cLocalFile)
+            cTemFile = cRelaPath & "/" & Path.GetFileName(cLocalFile)
         End If
         Dim IsFolder As Boolean = False
         Dim IsAutoClose As Boolean = True
@@ -364,7 +364,7 @@ Partial Public Class claDatumBusi
         If aSourFiles Is Nothing OrElse aSourFiles.Length <= 0 Then Return ""
 
         Dim cLocalFile As String
-        cLocalFile = LMG.shaDataConllPath & "\Temp\" & IO.Path.GetRandomFileName & ".lihe"
+        cLocalFile = LMG.shaDataConllPath & "/Temp/" & IO.Path.GetRandomFileName & ".lihe"
         Try
             forThreadMdi.z_AddNote(vbCrLf & "打包压缩要上载的附件 …", True)
             Dim cRar As String = ""
@@ -413,7 +413,7 @@ Partial Public Class claDatumBusi
                 ' "<10 digits>0.tmp", "<10 digits>1.tmp", so one call's chunks share a prefix and
                 ' sort in order.
                 cFile(nCircular) = cShi & nCircular.ToString & ".tmp"
-                cChildFileLj = cTargetPath & "\" & cFile(nCircular)
+                cChildFileLj = cTargetPath & "/" & cFile(nCircular)
 
                 If FileLen > nBaseLen Then  '需分割
                     abyChildFile = oBinary.ReadBytes(nBaseLen)
@@ -475,7 +475,7 @@ Partial Public Class claDatumBusi
 
             Dim sStrXxfLj = SplitXxkLj(oWj8RowV)
 
-            Dim cMdf_sql As String = sStrXxfLj.cXxkPath & "\Slwl_wj.mdf"
+            Dim cMdf_sql As String = sStrXxfLj.cXxkPath & "/Slwl_wj.mdf"
 
             If sStrXxfLj.cUrlDatumFile <> "" Then
                 'Web信息库的目录
@@ -527,9 +527,9 @@ Partial Public Class claDatumBusi
             ' SQL Server repositories use Slwl_wj.mdf, all other types use the Compact file
             ' Slwl_wj.sdf.
             If (oWj8RowV("DaType_n") = SjkTYpe.sql) Then
-                cMdf_sql = sStrXxkLj.cXxkPath & "\Slwl_wj.mdf"
+                cMdf_sql = sStrXxkLj.cXxkPath & "/Slwl_wj.mdf"
             Else
-                cMdf_sql = sStrXxkLj.cXxkPath & "\Slwl_wj.sdf"
+                cMdf_sql = sStrXxkLj.cXxkPath & "/Slwl_wj.sdf"
             End If
             Dim cBakSuff As String = ""
             cErrMessage = FileSysOperation(cMdf_sql, "", DatumOperDetail.TEM_FILEDEL, False)
@@ -729,7 +729,7 @@ Partial Public Class claDatumBusi
     End Function
 
     Private Shared Function z_BaseWj8RowView() As DataRowView
-        Dim cXxklj As String = LMG.shaDefaultPath & "\model_sdf\基本型信息库"
+        Dim cXxklj As String = LMG.shaDefaultPath & "/model_sdf/基本型信息库"
         Dim rowWj8 As DataRow = NewWj8Row(-1, "", cXxklj)
         z_BaseWj8RowView = DataBase.NewRowView(rowWj8)
     End Function

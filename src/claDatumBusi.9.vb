@@ -71,7 +71,7 @@ Partial Public Class claDatumBusi
       Dim cReturn As String = ""
       Dim cYbDaPath, cMbPath, cMbDatumLj As String
       cMbDatumLj = oWj8RowV_new("xxklj").ToString.Trim
-      cYbDaPath = modGloba2.Model_Path(CType(oWj8RowV_new("DaType_n"), SjkTYpe)) & "\" & "_ModXxk"
+      cYbDaPath = modGloba2.Model_Path(CType(oWj8RowV_new("DaType_n"), SjkTYpe)) & "/" & "_ModXxk"
       cMbPath = cMbDatumLj
       ' The template folder is copied into the new database path before anything is opened. If the
       ' copy fails, its message is shown and returned, and no connection is attempted.
@@ -84,7 +84,7 @@ Partial Public Class claDatumBusi
       ' For the organisation type only, the log file that came with the template is removed from
       ' the new folder. This happens before CreateXxk_m opens the SQL Server connection.
       If oWj8RowV_new("DaType_n") = SjkTYpe.机构 Then
-         Dim cLogFile As String = cMbPath & "\" & "Slwl_wj_log.LDF"
+         Dim cLogFile As String = cMbPath & "/" & "Slwl_wj_log.LDF"
          If File.Exists(cLogFile) Then
             File.Delete(cLogFile)
          End If
@@ -462,7 +462,7 @@ err_Label:
       ' the site URL in front. For example, the path "a1\b" with cBmc "1" gives cUrl &
       ' "/a1/b/Slwl_fj/Ljwj_1".
       If nXxklj.cUrlDatumFile = "" Then
-         cReturn = nXxklj.cXxkPath & "\Slwl_fj\Ljwj_" & cBmc
+         cReturn = nXxklj.cXxkPath & "/Slwl_fj/Ljwj_" & cBmc
       Else
          Dim xPath As String = nXxklj.cXxkPath.Replace("\", "/")
          cReturn = nXxklj.cUrl & "/" & xPath & "/Slwl_fj/Ljwj_" & cBmc

@@ -15,16 +15,16 @@ Partial Public Class claDatumBusi
         Dim oXxkLj As struXxkLj = SplitXxkLj(oWj8RowV)
         If oXxkLj.cUrlDatumFile = "" Then
             If oWj8RowV("DaType_n") = SjkTYpe.ss_web Then
-                Return oXxkLj.cXxkPath & "\Slwl_wj.mdf"
+                Return oXxkLj.cXxkPath & "/Slwl_wj.mdf"
             Else
-                Return oXxkLj.cXxkPath & "\Slwl_wj.sdf"
+                Return oXxkLj.cXxkPath & "/Slwl_wj.sdf"
             End If
         Else
             Return oXxkLj.cXxkPath
         End If
     End Function
     Private Shared Function SjjConnPara_jh(ByVal cSjjlj As String) As String
-        Dim cSjkFile As String = cSjjlj & "\JL.sdf"
+        Dim cSjkFile As String = cSjjlj & "/JL.sdf"
         Return LocaConnPara_jh(cSjkFile)
     End Function
 #Region " --MdbConn "
@@ -486,9 +486,9 @@ Partial Public Class claDatumBusi
         Dim cLjwjJ As String
         ' Web libraries read the local copy under TempWebModify, not the library folder.
         If IsWebPath(oWj8RowV("xxklj")) Then
-            cLjwjJ = shaDataConllPath & "\TempWebModify\" & cRqsj & "\" & cFileName
+            cLjwjJ = shaDataConllPath & "/TempWebModify/" & cRqsj & "/" & cFileName
         Else
-            cLjwjJ = GetLjwjJ(oWj8RowV, cBmc, cRqsj) & "\" & cFileName
+            cLjwjJ = GetLjwjJ(oWj8RowV, cBmc, cRqsj) & "/" & cFileName
         End If
         If Not System.IO.File.Exists(cLjwjJ) Then Return -1
         Dim cXgrq As Date = System.IO.File.GetLastWriteTime(cLjwjJ)

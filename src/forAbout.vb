@@ -17,7 +17,7 @@ Public Class forAbout
         End If
         texId.Text = claZchm.GetZCHM1
 
-        Dim shaStr As String = modGlobal.shaDefaultPath & "\forAbout.jpg"
+        Dim shaStr As String = modGlobal.shaDefaultPath & "/forAbout.jpg"
         If File.Exists(shaStr) Then
             PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
             PictureBox1.ImageLocation = shaStr

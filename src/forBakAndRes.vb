@@ -108,7 +108,7 @@ Public Class forBakAndRes
             If cBfklj.Length = 0 Then
                 Dim cXxklj As String = zo_Wj8RowV1("xxklj").trim
                 If modLiheJudge.IsWebPath(cXxklj) Then
-                    cBfklj = (dllLihe_cj.modGlobal.shaDataConllPath + "\" + zo_Wj8RowV1("xxkmc").Trim() + "_BackUp")
+                    cBfklj = (dllLihe_cj.modGlobal.shaDataConllPath + "/" + zo_Wj8RowV1("xxkmc").Trim() + "_BackUp")
                 Else
                     cBfklj = (zo_Wj8RowV1("xxklj").trim() + "_BackUp")  '赋默认值
                 End If
@@ -186,7 +186,7 @@ Public Class forBakAndRes
         cErrMess = ""
         cInfo = ""
         cBfklj = CjFolderBrowser11.texDirectory.Text.Trim()
-        cBfklj_mdf = cBfklj & "\Slwl_wj.sdf"
+        cBfklj_mdf = cBfklj & "/Slwl_wj.sdf"
         nBfklj_IsExist = namFiles.GetFileId(cBfklj_mdf)
 
         ' If the file manager shows this library, its attachment view is cleared before files are
@@ -373,7 +373,7 @@ Public Class forBakAndRes
                 Call modMsgBox.z_ShowMsgBox(modMsgBox.zen_TsBh.ZC_23, cNote, True)
             End If
 
-            cBfklj_mdf = cBfklj & "\Slwl_wj.sdf"
+            cBfklj_mdf = cBfklj & "/Slwl_wj.sdf"
             nBfklj_IsExist = namFiles.GetFileId(cBfklj_mdf)
 
             ' With no backup file yet, a full backup must first return 1. That backup saves zdbf
@@ -530,9 +530,9 @@ Public Class forBakAndRes
         nDaType_n = CInt(zo_Wj8RowV2("DaType_n"))
 
         ' For DaType_n 0 the default backup folder may hold Slwl_wj.Bakmdf instead of Slwl_wj.sdf.
-        cWj8mdf = cBfklj_Mr & "\Slwl_wj.sdf"
+        cWj8mdf = cBfklj_Mr & "/Slwl_wj.sdf"
         If nDaType_n = 0 AndAlso File.Exists(cWj8mdf) = False Then  ''mssql 方式时备份库后缀可能是mdf
-            cWj8mdf = cBfklj_Mr & "\Slwl_wj.Bakmdf"
+            cWj8mdf = cBfklj_Mr & "/Slwl_wj.Bakmdf"
         End If
 
         Dim bShanchu As Boolean = True
@@ -635,13 +635,13 @@ Public Class forBakAndRes
 
         arrRestLog = Nothing
 
-        cMdfLj = cBfklj & "\Slwl_wj.sdf"
+        cMdfLj = cBfklj & "/Slwl_wj.sdf"
 
         ' Slwl_wj.Bakmdf is tried only for the SQLeTabl type, and only when Slwl_wj.sdf is absent.
         ' Any other type without Slwl_wj.sdf aborts with an error.
         If File.Exists(cMdfLj) = False Then
             If oWj8RowV("DaType_n") = dllLihe_cj.Enums.SjkTYpe.SQLeTabl Then
-                cMdfLj = cBfklj & "\Slwl_wj.Bakmdf"
+                cMdfLj = cBfklj & "/Slwl_wj.Bakmdf"
                 '搜索一下
                 If File.Exists(cMdfLj) = False Then
                     Return "备份库不存在！"
@@ -720,7 +720,7 @@ Public Class forBakAndRes
                 Return "对目标‘信息库’没有‘完全’操作权限，不能执行恢复操作！"
             End If
 
-            cXxkSdf = oWj8RowV("xxklj").ToString().Trim() & "\Slwl_wj.sdf"
+            cXxkSdf = oWj8RowV("xxklj").ToString().Trim() & "/Slwl_wj.sdf"
             ' A local restore copies the database file over the library's own, with overwrite set.
             ' Attachments follow only when the box is checked.
             cInfo = dllLihe_cj.modFileSystem.FileSysOperation(cMdfLj, cXxkSdf, dllLihe_cj.Enums.DatumOperDetail.CopyFile, True)
@@ -762,7 +762,7 @@ Public Class forBakAndRes
         Dim cToMdf As String
         '文件内容，第一行 同一数据库标识路径 如c:\b1\Slwl_wj.sdf；第二行 写前 wj1xx 表名；
         '第三行 写前  已恢复的 记录数量（上次已恢复的，续保存时 取 数量 0位置）;第四行 附件恢复标识
-        cToMdf = dllLihe_cj.modGlobal.shaDataConllPath & "\PriPara\" _
+        cToMdf = dllLihe_cj.modGlobal.shaDataConllPath & "/PriPara/" _
                 & "RestLog_" & oWj8RowV("xxkbh").ToString & ".txt"
 
         Return cToMdf
@@ -866,7 +866,7 @@ Public Class forBakAndRes
         Dim dNewXxkbfrq As Date
         Dim cBfklj_mdf As String
 
-        cBfklj_mdf = cBfklj1 & "\Slwl_wj.sdf"
+        cBfklj_mdf = cBfklj1 & "/Slwl_wj.sdf"
 
         '只保存修改部分，绝对路径，变为 相对于文件管理文件夹
         If oWj8RowV("bfklj").Trim() = cBfklj1 Then
@@ -987,7 +987,7 @@ Public Class forBakAndRes
             Dim cItemFullName As String
             If arrFileNam IsNot Nothing AndAlso arrFileNam.Length > 0 Then
                 For i = 0 To arrFileNam.Length - 1
-                    cItemFullName = cSrcFolder & "\" & arrFileNam(i)
+                    cItemFullName = cSrcFolder & "/" & arrFileNam(i)
                     claDatumBusi.AddFileToXmlj(cItemFullName, oWj8RowV, cMc_Tab, False)
                 Next
 
@@ -1040,7 +1040,7 @@ Public Class forBakAndRes
                     nLine += 1
                     If nLine >= nRecord AndAlso rota("filenames").ToString().Length > 0 Then
 
-                        cFromMdf = cSrcFolder & "\" + rota("rqsj").Trim()
+                        cFromMdf = cSrcFolder & "/" + rota("rqsj").Trim()
                         cRqsj = rota("Rqsj").Trim
                         cInfo = claDatumBusi.LocaltoLjwjJ(cFromMdf, oWj8RowV, cMc_Tab, cRqsj)
 

@@ -209,7 +209,7 @@ Public Class forDownloadWin
             Exit Sub
         End If
         Dim cUrlFile As String = zc_UrlPath & "/" & za_RelaChild(zn_ChildIndex).Replace("\", "/")
-        Dim cTargetFile As String = zc_TargetPath & "\" & za_RelaChild(zn_ChildIndex)
+        Dim cTargetFile As String = zc_TargetPath & "/" & za_RelaChild(zn_ChildIndex)
         ' Child names containing ".." can resolve outside the target folder. Such a child is
         ' recorded as an error, and the sequence goes on through z_DownloadEnd.
         If Not z_InTargetPath(zc_TargetPath, cTargetFile) Then
@@ -280,7 +280,7 @@ Public Class forDownloadWin
         If IsWebPath(cFile) Then
             cFgf = "/"
         Else
-            cFgf = "\"
+            cFgf = "/"
         End If
         Dim cLeft As String = namStrings.GetLastFgfLeft(cFile, cFgf)
 
@@ -293,7 +293,7 @@ Public Class forDownloadWin
             ' Appending "\" before GetFullPath and then trimming and re-adding it keeps sibling
             ' prefixes out. For example, base d:\data becomes "d:\data\", so d:\database\x.txt
             ' does not match.
-            Dim cFullBase As String = Path.GetFullPath(cBasePath & "\").TrimEnd("\"c, "/"c) & "\"
+            Dim cFullBase As String = Path.GetFullPath(cBasePath & "/").TrimEnd("\"c, "/"c) & "/"
             Dim cFullFile As String = Path.GetFullPath(cFile)
             Return cFullFile.StartsWith(cFullBase, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
@@ -343,7 +343,7 @@ Public Class forDownloadWin
         If cLeft.Length + 1 >= cUrlF.Length Then Return ""
         Dim cRelaF As String = cUrlF.Substring(cLeft.Length + 1)
         ' Server-side relative paths use backslashes.
-        Return cRelaF.Replace("/", "\")
+        Return cRelaF.Replace("\", "/")
     End Function
 
     '------Event: 文件下载完毕时事件。遇到报错也调用这里。

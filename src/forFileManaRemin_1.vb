@@ -54,7 +54,7 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
 
    Private Function z_GetFileManaRemin_1() As String()
       Dim zrStr1() As String = Nothing
-      Dim strFilePath As String = dllLihe_cj.modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.ini"
+      Dim strFilePath As String = dllLihe_cj.modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.ini"
       '从文件读取的
       If IO.File.Exists(strFilePath) = True Then
          zrStr1 = dllCommon_cj.namArrays.FileToArr(strFilePath, True)
@@ -63,7 +63,7 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
    End Function
 
    Private Sub z_PutFileManaRemin_1(ByVal arr1() As String)
-      Dim strFilePath As String = dllLihe_cj.modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.ini"
+      Dim strFilePath As String = dllLihe_cj.modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.ini"
       dllCommon_cj.namArrays.ArrToFile(arr1, strFilePath, False)
    End Sub
 
@@ -226,7 +226,7 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
 
       If zl_Changed Then
          zo_Table.AcceptChanges()
-         zrStr1 = dllLihe_cj.modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.xml"
+         zrStr1 = dllLihe_cj.modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.xml"
          dllLihe_cj2.modXmlFile.TableToXml(zo_Table, zrStr1)
       End If
 

@@ -189,14 +189,14 @@ Public Class forFileManaRemind
 
     Private Function z_GetFileManaRemind() As Array
         Dim arr1() As String = Nothing
-        Dim str_File As String = shaDataConllPath & "\PriPara\ParaFileManaRemind.ini"
+        Dim str_File As String = shaDataConllPath & "/PriPara/ParaFileManaRemind.ini"
         If File.Exists(str_File) Then
             arr1 = CType(FileToArr(str_File, True), String())
         End If
         Return arr1
     End Function
     Private Sub z_PutFileManaRemind(ByVal arr1() As String)
-        Dim str_file As String = shaDataConllPath & "\PriPara\ParaFileManaRemind.ini"
+        Dim str_file As String = shaDataConllPath & "/PriPara/ParaFileManaRemind.ini"
         Call ArrToFile(arr1, str_file, False)
     End Sub
 

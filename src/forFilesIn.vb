@@ -289,7 +289,7 @@ Public Class forFilesIn
         ' Each import unpacks into its own uniquely named folder under shaDataConllPath. Every
         ' return below deletes that folder and closes forThreadMdi, and any new exit path must do
         ' the same.
-        lc_UniPath = shaDataConllPath & "\" & modUniqueId.UniqueStr()
+        lc_UniPath = shaDataConllPath & "/" & modUniqueId.UniqueStr()
         Dim nUnZip As Integer
         nUnZip = modPkzip.DeCompress(cFile, lc_UniPath, 0)
         If nUnZip <= -1 Then
@@ -303,7 +303,7 @@ Public Class forFilesIn
         Dim nIsCom As Integer
         Dim k_Blob As DataTable = Nothing
         Dim k_Blob_1c As DataTable = Nothing
-        Dim xmlFile As String = lc_UniPath & "\" & "001.xml"
+        Dim xmlFile As String = lc_UniPath & "/" & "001.xml"
         ' "001.xml" holds the main records and must have at least one row, otherwise the file is
         ' rejected as not a package. "Wj1c.xml" is optional, and k_Blob_1c stays Nothing without
         ' it; the code below checks for Nothing before using it.
@@ -325,7 +325,7 @@ Public Class forFilesIn
             forThreadMdi.z_close()
             Return 0
         End If
-        xmlFile = lc_UniPath & "\" & "Wj1c.xml"
+        xmlFile = lc_UniPath & "/" & "Wj1c.xml"
         If File.Exists(xmlFile) Then
             k_Blob_1c = modXmlFile.XmlToTable(xmlFile)
         End If
@@ -528,7 +528,7 @@ Public Class forFilesIn
                     ' are then ignored.
                     If l_Xzfs <> 2 Then
                         Dim FileDir As String
-                        FileDir = lc_UniPath & "\" & lc_Rqsj_1
+                        FileDir = lc_UniPath & "/" & lc_Rqsj_1
                         ' The folder name comes from the record id read out of the package XML.
                         ' The folder is only used if it resolves inside the unpacked temp folder
                         ' and exists. Rows whose folder is missing are still added, just without
@@ -603,7 +603,7 @@ Public Class forFilesIn
                     lc_Rqsj = k_RowVar_a("rqsj").Trim
                     If k_RowVar_a("filenames").Length > 0 Then
                         Dim FileDir As String
-                        FileDir = lc_UniPath & "\" & lc_Rqsj
+                        FileDir = lc_UniPath & "/" & lc_Rqsj
                         If z_IsInsideDir(lc_UniPath, FileDir) AndAlso Directory.Exists(FileDir) Then
                             Dim lc_0TiTip As String
                             lc_0TiTip = claDatumBusi.LocaltoLjwjJ(FileDir, zo_Wj8RowV, zc_Bmc, lc_Rqsj)
@@ -780,7 +780,7 @@ Public Class forFilesIn
     ''' </summary>
     Private Function z_IsInsideDir(ByVal cBase As String, ByVal cPath As String) As Boolean
         Try
-            Dim lc_Base As String = Path.GetFullPath(cBase).TrimEnd("\"c) & "\"
+            Dim lc_Base As String = Path.GetFullPath(cBase).TrimEnd("/"c) & "/"
             Dim lc_Full As String = Path.GetFullPath(cPath)
             Return lc_Full.Length > lc_Base.Length AndAlso lc_Full.StartsWith(lc_Base, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
@@ -1199,7 +1199,7 @@ Public Class forFilesIn
         Dim lb_IsBMc_98 As Boolean = False
         Dim lc_FileDir As String
         lc_FileDir = tex3Dire.Text.Trim
-        If lc_FileDir.Substring(lc_FileDir.Length - 1) = "\" Then
+        If lc_FileDir.Substring(lc_FileDir.Length - 1) = "/" Then
             lc_FileDir = lc_FileDir.Substring(0, lc_FileDir.Length - 1)
         End If
 
@@ -1235,7 +1235,7 @@ Public Class forFilesIn
         lo_ClaExtract = New claExtractTex
         lc_H = ""
         Dim lc_TmpConName As String
-        lc_TmpConName = shaDataConllPath & "\Temp\答案.doc"
+        lc_TmpConName = shaDataConllPath & "/Temp/答案.doc"
 
         nCount = 0
         For Each lo_Item In ListView3.SelectedItems
@@ -1265,7 +1265,7 @@ Public Class forFilesIn
                 End If
             End If
             conWjxm = lo_Item.Text
-            lc_Wjnr = lc_FileDir & "\" & conWjxm
+            lc_Wjnr = lc_FileDir & "/" & conWjxm
             lc_FileTitle = System.IO.Path.GetFileNameWithoutExtension(conWjxm)
             ' nCount rises only for files stored successfully, so the keys of the added records
             ' follow on from lL_Max without gaps.
@@ -1378,7 +1378,7 @@ Public Class forFilesIn
             Dim ConDaFileName As String
             Dim lc_TmpConDaName As String
             ConDaFileName = modLjwjManager.z_GetFjybFName("Word文档.doc")
-            lc_TmpConDaName = modLjwjManager.z_GetFjybPath() & "\" & ConDaFileName
+            lc_TmpConDaName = modLjwjManager.z_GetFjybPath() & "/" & ConDaFileName
             If lc_TmpConDaName IsNot Nothing AndAlso lc_TmpConDaName <> "" Then
                 Dim lc_err As String
                 lc_err = dllLihe_cj.modFileSystem.FileSysOperation(lc_TmpConDaName, cFile, dllLihe_cj.Enums.DatumOperDetail.复制文件, False)

@@ -40,7 +40,7 @@ Public Class forLjwjManager
     Private zn_RowPosition As Integer = -1
     Private zo_forFileMana As forFileMana_
     Private zl_IsNew As Boolean = False
-    Private zc_TempPath As String = modGlobal.shaDataConllPath & "\Temp\NewFj"
+    Private zc_TempPath As String = modGlobal.shaDataConllPath & "/Temp/NewFj"
 
     Public Sub New(ByRef oForm As Form)
 
@@ -378,7 +378,7 @@ Public Class forLjwjManager
             ReDim aFj(Me.combFjmc.Items.Count - 1)
             Dim i As Integer
             For i = 0 To Me.combFjmc.Items.Count - 1
-                aFj(i) = zc_TempPath & "\" & Me.combFjmc.Items(i).ToString
+                aFj(i) = zc_TempPath & "/" & Me.combFjmc.Items(i).ToString
             Next
         End If
         Return aFj
@@ -441,7 +441,7 @@ Public Class forLjwjManager
         If modLiheJudge.IsWebPath(cYdataPath) Then
             cFjFile = cYdataPath & "/" & cRqsj & "/" & cFileName
         Else
-            cFjFile = cYdataPath & "\" & cRqsj & "\" & cFileName
+            cFjFile = cYdataPath & "/" & cRqsj & "/" & cFileName
         End If
         Return cFjFile
     End Function
@@ -500,7 +500,7 @@ Public Class forLjwjManager
         End If
 
         Dim cPathFj2 As String
-        cPathFj2 = Me.zc_TempPath & "\" & cFjName1
+        cPathFj2 = Me.zc_TempPath & "/" & cFjName1
         If IO.File.Exists(cPathFj2) Then
 
         Else
@@ -514,11 +514,11 @@ Public Class forLjwjManager
                 Me.combFjmc.Text = cFjName1
             End If
 
-            cPathFj2 = Me.zc_TempPath & "\" & cFjName1
+            cPathFj2 = Me.zc_TempPath & "/" & cFjName1
             If IO.File.Exists(cPathFj2) Then
 
             Else
-                cPathFjyb = modLjwjManager.z_GetFjybPath & "\" & cFjybName1
+                cPathFjyb = modLjwjManager.z_GetFjybPath & "/" & cFjybName1
                 Dim cTest1 As String
                 cTest1 = modFileSystem.FileSysOperation(cPathFjyb, cPathFj2, 23, True)
                 ' A non-empty result is an error message from the copy.
@@ -626,7 +626,7 @@ Public Class forLjwjManager
                     If i = 0 Then
                         cSourcefile = cPathFrom
                     Else
-                        cSourcefile = cPathFrom & "\" & aRowv(0)("filename").ToString.Trim
+                        cSourcefile = cPathFrom & "/" & aRowv(0)("filename").ToString.Trim
                     End If
 
                     aRowv(0)("sourcefile") = cSourcefile
@@ -788,7 +788,7 @@ Public Class forLjwjManager
 
         Dim cPathFj As String
 
-        cPathFj = modLjwjManager.z_GetFjybPath & "\" & Me.combFjyb.Text
+        cPathFj = modLjwjManager.z_GetFjybPath & "/" & Me.combFjyb.Text
 
         Dim oForLjwj_yb As New forLjwj_yb(cPathFj)
 

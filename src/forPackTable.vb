@@ -99,7 +99,7 @@ Public Class forPackTable
 
         ' JL.sdf is compacted on every run, whatever is selected, and is not counted in the result
         ' list.
-        cJlFile = shaDataConllPath & "\JL.sdf"
+        cJlFile = shaDataConllPath & "/JL.sdf"
         Call PackXxk_sdf(cJlFile)
 
 
@@ -140,7 +140,7 @@ Public Class forPackTable
             Exit Function
         End If
 
-        cSjkFile = oWj8RowV.Item("xxklj").ToString.Trim & "\Zalvofen_wj.sdf"
+        cSjkFile = oWj8RowV.Item("xxklj").ToString.Trim & "/Zalvofen_wj.sdf"
         z_PackXxk = PackXxk_sdf(cSjkFile)
 
     End Function

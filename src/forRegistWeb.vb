@@ -10,7 +10,7 @@ Public Class forRegistWeb
     Public zc_ZcResult As String = ""
     Private Sub forRegistWeb_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         za_Zcwz(0, 0) = "示例软件工作室"
-        za_Zcwz(0, 1) = dllLihe_cj.modGlobal.shaDefaultPath & "\RegistMm"
+        za_Zcwz(0, 1) = dllLihe_cj.modGlobal.shaDefaultPath & "/RegistMm"
         Dim y As Integer
         For y = 0 To za_Zcwz.GetLength(0) - 1
             combZcwz.Items.Add(za_Zcwz(y, 0))

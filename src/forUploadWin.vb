@@ -170,8 +170,8 @@ Public Class forUploadWin
                 Me.z_NoteShow("上传过程完毕。")
             End If
         Else '上载下一个 子文件
-            Dim c_RelaF As String = zc_TargetPath & "\" & za_RelaChild(zn_ChildIndex) '下一个子文件的相对路径
-            Dim c_SourceF As String = zc_SourcePath & "\" & za_RelaChild(zn_ChildIndex)
+            Dim c_RelaF As String = zc_TargetPath & "/" & za_RelaChild(zn_ChildIndex) '下一个子文件的相对路径
+            Dim c_SourceF As String = zc_SourcePath & "/" & za_RelaChild(zn_ChildIndex)
             If zl_IsFolder Then
                 Me.labFoldMess.Text = Path.GetFileName(c_RelaF)
             End If
@@ -222,7 +222,7 @@ Public Class forUploadWin
     Private Function z_HtmChildPath(ByVal cFile As String, ByVal cFolderName As String) As String
         ' For example, "a\b\f.txt" with "x" gives "a\b\x".
         Dim c_Path As String = Path.GetDirectoryName(cFile) '路径的最后一个'\'前的部分 
-        Return c_Path & "\" & cFolderName
+        Return c_Path & "/" & cFolderName
     End Function
     Private Function z_UniqTmpName() As String
         Dim c_Name As String = UniqueLong.ToString
@@ -437,7 +437,7 @@ Public Class forUploadWin
                 zn_Index += 1
                 ReDim Preserve aFiles_rela(zn_Index)
                 aFiles_rela(zn_Index) = c_RandName & zn_Index.ToString & ".tmp"
-                c_TargetSon = cTargetPath & "\" & aFiles_rela(zn_Index)
+                c_TargetSon = cTargetPath & "/" & aFiles_rela(zn_Index)
                 If n_LeftLen > nBaseLen Then
                     c_StreamByte = o_BReader.ReadBytes(nBaseLen)
                     BinaryToFile(c_StreamByte, c_TargetSon)

@@ -335,7 +335,7 @@ Public Class forXxkEdit
         ' If the menu path ends with this text, the current row is the template. Otherwise a
         ' detached copy of the current row takes the template path, empty credentials and server
         ' fields, and the SqlExpress type.
-        If namStrings.GetLastFgfRight(cModXxkPath, "\") = "以当前行信息库为模板" Then
+        If namStrings.GetLastFgfRight(cModXxkPath, "/") = "以当前行信息库为模板" Then
             cModXxkPath = ""
             oModWj8RowV = Me.BindingContext.Item(shaWJ8_v).Current
         Else
@@ -364,7 +364,7 @@ Public Class forXxkEdit
         End If
         ' The order list gets its extra item before the new row is added.
         z_CombXxksxSet(1)
-        cNewXxklj = namFiles.UniqueDir(shaDataConllPath & "\LH_xxk", False)
+        cNewXxklj = namFiles.UniqueDir(shaDataConllPath & "/LH_xxk", False)
         Dim oWj8RowV_New As DataRowView = z_Wj8NewRow(cNewXxklj, 1)
 
         oForm = New forWj6Edit(oWj6RowV, 1, oWj8RowV_New("xxklj").ToString.Trim, oWj8RowV_New("Yhname").ToString.Trim, oWj8RowV_New("AccessMm").ToString.Trim)
@@ -420,9 +420,9 @@ Public Class forXxkEdit
             Return Nothing
         End If
         Dim cErrMess As String
-        Dim cCopyDir As String = shaDefaultPath & "\modelXxk_copy"
+        Dim cCopyDir As String = shaDefaultPath & "/modelXxk_copy"
         Dim cXxkName As String = Path.GetFileName(cModXxkPath)
-        Dim cCopyPath As String = cCopyDir & "\" & cXxkName
+        Dim cCopyPath As String = cCopyDir & "/" & cXxkName
         If IsLocalXxk(cCopyPath, SjkTYpe.SqlExpress) Then
             Return cCopyPath
         End If
@@ -459,7 +459,7 @@ Public Class forXxkEdit
             MessageBox.Show(cOutMess, "提示 forXxkEdit.z_CreateXxk_1")
         Else
             '-- 删除log文件  
-            Dim cSlwlwj_Log As String = cXxklj_New & "\" & "Slwl_wj_log.LDF"
+            Dim cSlwlwj_Log As String = cXxklj_New & "/" & "Slwl_wj_log.LDF"
             If File.Exists(cSlwlwj_Log) Then
                 File.Delete(cSlwlwj_Log)
             End If
@@ -1041,8 +1041,8 @@ Public Class forXxkEdit
 
         ' The report is written to the same folder as shaDataConllPath and is opened once it is
         ' written.
-        Dim cReportFi As String = shaDataConllPath & "\" & "信息库管理报告.htm"
-        Dim cReportFile As String = shaDataConllPath & "\" & "信息库管理报告.files"
+        Dim cReportFi As String = shaDataConllPath & "/" & "信息库管理报告.htm"
+        Dim cReportFile As String = shaDataConllPath & "/" & "信息库管理报告.files"
         Dim cXmReportDi As String = cMc_Xxk & "管理报告.files"
         Dim erroMess As String
         cOText = ""
@@ -1082,7 +1082,7 @@ Public Class forXxkEdit
             ' Project report files are numbered by their place in the view, which is sorted by
             ' xxksx. Example: the third row gives a name ending in "表_3.htm".
             cXmReportname = cMc_Xm & "表_" & (nCount).ToString & ".htm"
-            ccXmReportname = cXmReportDi & "\" & cXmReportname
+            ccXmReportname = cXmReportDi & "/" & cXmReportname
             ' The link path is relative to the main .htm file, which sits in the same folder as
             ' the .files folder.
             oHref = "<a target=""_blank"" href=""" & ccXmReportname & """>" & cXmReportname & "</a>"
@@ -1090,7 +1090,7 @@ Public Class forXxkEdit
             cTb &= "<tr>" & cBxxkc & cBXxklj & cBXmReportname & "</tr>" & j
 
             '-1 
-            z_XmReport(cReportFile & "\" & cXmReportname, oDtRowV)
+            z_XmReport(cReportFile & "/" & cXmReportname, oDtRowV)
         Next
         NoShow(zo_WaitMess)
 
@@ -1148,7 +1148,7 @@ Public Class forXxkEdit
                         '例如选中了‘信息库’下属的某下信息库菜单
                         If oMeb2.Selected Then
                             Dim oTSItem2 As ToolStripMenuItem = CType(oMeb2, ToolStripMenuItem)
-                            zc_ModXxkPath = cPath2 & "\" & oTSItem2.Name
+                            zc_ModXxkPath = cPath2 & "/" & oTSItem2.Name
                             ' When a submenu is used, it is remembered so that creation waits
                             ' until the submenu itself closes.
                             zo_TSDropDown = oTSItem.DropDown

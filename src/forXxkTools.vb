@@ -254,7 +254,7 @@ Public Class forXxkTools
         If Not loWj1View Is Nothing AndAlso loWj1View.Count > 0 Then
             For Each loWj1RowV As DataRowView In loWj1View
                 ' A record's attachments live in the folder <section path>\<rqsj>.
-                lcRqsjpath = lcBmlj & "\" & loWj1RowV.Item("rqsj").Trim
+                lcRqsjpath = lcBmlj & "/" & loWj1RowV.Item("rqsj").Trim
                 If System.IO.Directory.Exists(lcRqsjpath) Then
                     '有附件 -- 更新附件索引
                     Dim lcFileNames_cur As String = DirToFilenames(lcRqsjpath)
@@ -339,7 +339,7 @@ Public Class forXxkTools
         lcRqsj = oWj1RowV.Item("rqsj").Trim
         '
         '更新附件索引
-        Dim lcRqsjPath As String = lcBmlj & "\" & lcRqsj
+        Dim lcRqsjPath As String = lcBmlj & "/" & lcRqsj
         '
         Dim lcFileNames_wj3 As String = oWj1RowV.Item("filenames")
         Dim lnIndex, nCount_re As Int32
@@ -359,7 +359,7 @@ Public Class forXxkTools
             If Not lbChangFile_wj3 Then lbChangFile_wj3 = True
 
             For Xh_File = 0 To lcAr_wj3_name.Length - 1
-                lcPath = lcRqsjPath & "\" & lcAr_wj3_name(Xh_File)
+                lcPath = lcRqsjPath & "/" & lcAr_wj3_name(Xh_File)
                 claDatumBusi.Wj1cUpdate(oWj8RowV, cBmc, lcRqsj, lcPath, oExtractTex)
             Next
         Else
@@ -386,7 +386,7 @@ Public Class forXxkTools
                         forThreadMdi.z_AddNote(lcNote, True)
                         '
                         If Not lbChangFile_wj3 Then lbChangFile_wj3 = True
-                        lcPath = lcRqsjPath & "\" & lcAr_wj3_name(Xh_File)
+                        lcPath = lcRqsjPath & "/" & lcAr_wj3_name(Xh_File)
 
                         claDatumBusi.Wj1cUpdate(oWj8RowV, cBmc, lcRqsj, lcPath, oExtractTex)
                         nCount_Fjsy += 1
@@ -427,7 +427,7 @@ Public Class forXxkTools
         If nCount_re > 0 Then '无修改
             For lnIndex = 0 To lacFileNames_re.Length - 1
                 '核查附件预览是否正常
-                lcFilePath = lcRqsjPath & "\" & lacFileNames_re(lnIndex)
+                lcFilePath = lcRqsjPath & "/" & lacFileNames_re(lnIndex)
                 Dim lcPrevFilepath As String = oExtractTex.z_GetPrevFile(lcFilePath, nCount_prev)
                 ' An empty preview path counts as an error for that file.
                 If lcPrevFilepath Is Nothing OrElse lcPrevFilepath = "" Then
@@ -500,7 +500,7 @@ Public Class forXxkTools
             Return 0
         End If
         '
-        lcNote = shaDataConllPath & "\JL.sdf"
+        lcNote = shaDataConllPath & "/JL.sdf"
         Me.PackXxk_sdf(lcNote, "")
         '
         lcNote = ""
@@ -525,7 +525,7 @@ Public Class forXxkTools
         If oWj8RowV.Item("DaType_n") = SjkTYpe.mdf Then
             Return PackXxk_mdf(oWj8RowV)
         Else
-            Dim lcSjkFile As String = oWj8RowV.Item("xxklj").ToString.Trim & "\Slwl_wj.sdf"
+            Dim lcSjkFile As String = oWj8RowV.Item("xxklj").ToString.Trim & "/Slwl_wj.sdf"
             Return PackXxk_sdf(lcSjkFile, "")
         End If
     End Function
@@ -619,7 +619,7 @@ Public Class forXxkTools
             Return -1
         End If
         '
-        Dim lcSjkFile As String = lcXxklj & "\Slwl_wj.sdf"
+        Dim lcSjkFile As String = lcXxklj & "/Slwl_wj.sdf"
         Dim lcError As String = z_RepareSjk_sdf(lcSjkFile)
         If lcError <> "" Then
             MessageBox.Show(lcError, "提示")
@@ -637,7 +637,7 @@ Public Class forXxkTools
 
         Dim lcPath As String = IO.Path.GetDirectoryName(cSjkFile1)
         ' A leftover copy is deleted first so that Repair writes to a fresh file.
-        Dim strCopy As String = lcPath & "\Temp_copy.sdf"
+        Dim strCopy As String = lcPath & "/Temp_copy.sdf"
         If IO.File.Exists(strCopy) Then
             IO.File.Delete(strCopy)
         End If

@@ -10,7 +10,7 @@ Public Class modAutoBackup_s
     ''' </summary>
     Public Shared Function ReportOper(ByVal oWj8RowV As DataRowView, ByVal cSourceFile As String, ByVal cRelaTarget As String) As String
         If Not oWj8RowV.Item("zdbf") Then Return ""
-        Dim cTarget As String = oWj8RowV.Item("bfklj").ToString.Trim() + "\" + cRelaTarget
+        Dim cTarget As String = oWj8RowV.Item("bfklj").ToString.Trim() + "/" + cRelaTarget
 
         Return modFileSystem.FileSysOperation(cSourceFile, cTarget, Enums.DatumOperDetail.AutoBackup_file, True)
 
@@ -31,7 +31,7 @@ Public Class modAutoBackup_s
     ''' </summary>
     Private Shared Function z_GetBackConnPara(ByVal oWj8RowV As DataRowView) As String
         Dim cXxkPara As String
-        cXxkPara = oWj8RowV.Item("bfklj").ToString.Trim + "\" + "Slwl_wj.sdf"
+        cXxkPara = oWj8RowV.Item("bfklj").ToString.Trim + "/" + "Slwl_wj.sdf"
         Return cXxkPara
     End Function
     Public Shared Function FjOperate(ByVal oWj8RowV As DataRowView, ByVal cFjFile As String, ByVal nDetail As Enums.DatumOperDetail) As String
@@ -72,7 +72,7 @@ Public Class modAutoBackup_s
         Dim cPath As String = modBmc_Xmml.BmcToLjwjPath(oWj8RowV.Item("xxklj").ToString.Trim(), cBmc)
         Dim cFileName As String
         For K As Integer = 0 To aRqsj.Length - 1
-            cFileName = cPath + "\" + aRqsj(K)
+            cFileName = cPath + "/" + aRqsj(K)
             FjOperate(oWj8RowV, cFileName, nDeasil)
         Next
         Return ""

@@ -31,7 +31,7 @@ Public Module modBackup
             End If
 
             '执行实际备份操作
-            Dim cSdfFile As String = cXxklj & "\Slwl_wj.sdf"
+            Dim cSdfFile As String = cXxklj & "/Slwl_wj.sdf"
 
             ' Whether Slwl_wj.sdf exists in the target folder decides the mode. Without it, a full
             ' backup is made first; with it, only changes are copied.
@@ -89,17 +89,17 @@ Public Module modBackup
                 Return "备份操作被取消！"
             End If
 
-            cSdfFile = cBfklj1 & "\Slwl_wj.sdf"
+            cSdfFile = cBfklj1 & "/Slwl_wj.sdf"
             cRes = claDatumBusi.BackupMdfSjk(oWj8RowV, cBfklj1, aryBackLog, nFlag)
         Else
             '复制sdf
-            cSdfFile = cBfklj1 & "\Slwl_wj.sdf"
+            cSdfFile = cBfklj1 & "/Slwl_wj.sdf"
             cRes = z_BackSjk_sdf(oWj8RowV, cBfklj1)
             ' With nFlag 0 the attachment folder is emptied first, so files removed at the source
             ' do not remain in the backup.
             If cRes = "" AndAlso nFlag = 0 Then
                 'sdf型，附件文件夹先清空再复制
-                Dim cFjFolder_mb As String = cBfklj1 & "\Slwl_fj"
+                Dim cFjFolder_mb As String = cBfklj1 & "/Slwl_fj"
                 Dim cSjXmml As String
                 Dim cMsg As String = vbCrLf & "清空备份库附件文件夹 …"
                 forThreadMdi.z_AddNote(cMsg, True)
@@ -157,7 +157,7 @@ Public Module modBackup
 
         Else
             Dim tBfrq As Date = oWj8RowV("bfrq")
-            Dim cFjFolder_mb As String = cBfklj1 & "\Slwl_fj"
+            Dim cFjFolder_mb As String = cBfklj1 & "/Slwl_fj"
             cRes = claDatumBusi.LjwjJtoLocal(oWj8RowV, cFjFolder_mb, tBfrq)
             ' An attachment failure returns at once, without the mismatch advice and without
             ' copying the database file.
@@ -194,9 +194,9 @@ Public Module modBackup
         Dim cRes As String = ""
         Dim cMsg As String
         'sdf型 直接复制文件
-        Dim cSdfFile_mb As String = cBfklj1 & "\Slwl_wj.sdf"
+        Dim cSdfFile_mb As String = cBfklj1 & "/Slwl_wj.sdf"
         Dim cSjXmml As String = oWj8RowV("xxklj").ToString.Trim
-        Dim cSdfFile As String = cSjXmml & "\Slwl_wj.sdf"
+        Dim cSdfFile As String = cSjXmml & "/Slwl_wj.sdf"
         If modLiheJudge.IsWebPath(cSdfFile) Then
             '对web信息库 做备份操作的消息
             cRes = cSdfFile & vbCrLf & "当信息库是sdf型时，不支持‘Web信息库’的‘备份’操作！。"
@@ -233,7 +233,7 @@ Public Module modBackup
         Dim cSql As String
 
         Dim nRes As Integer
-        cSdfFile = cBfklj1 & "\Slwl_wj.sdf"
+        cSdfFile = cBfklj1 & "/Slwl_wj.sdf"
         tBfrq1 = File.GetLastWriteTime(cSdfFile)
         cBFkId = NamFiles.GetFileId(cSdfFile)
 
@@ -312,8 +312,8 @@ Public Module modBackup
                     Dim cTargetFile As String
                     ' rqsj is used as a folder name below the project path, and the same relative
                     ' path is used under the backup root.
-                    cMdfFile = cTableWj5 & "\" & oRow1("rqsj").Trim
-                    cTargetFile = cMdfFile_mb & "\" & oRow1("rqsj").Trim
+                    cMdfFile = cTableWj5 & "/" & oRow1("rqsj").Trim
+                    cTargetFile = cMdfFile_mb & "/" & oRow1("rqsj").Trim
                     cRes = z_CopyFiles(cMdfFile, cTargetFile, tBfrq1, "")
                 Next
             End If
@@ -357,14 +357,14 @@ Public Module modBackup
             For Each cFPathName As String In My.Computer.FileSystem.GetFiles( _
                 cSourcePath, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, "*.*")
                 cFName = Path.GetFileName(cFPathName)
-                cElm1 = cSourcePath & "\" & cFName
+                cElm1 = cSourcePath & "/" & cFName
 
                 ' An empty cExcept excludes nothing, and the prefix match ignores case.
                 If cExcept.Length = 0 OrElse Not cFName.StartsWith(cExcept, StringComparison.CurrentCultureIgnoreCase) Then
                     ' Creation time is checked as well, so a file that arrived after tBfrq with an
                     ' older write time is still copied.
                     If File.GetLastWriteTime(cElm1) > tBfrq OrElse File.GetCreationTime(cElm1) > tBfrq Then
-                        cElm2 = cTargetPath & "\" & cFName
+                        cElm2 = cTargetPath & "/" & cFName
                         cRes1 = modFileSystem.FileSysOperation(cElm1, cElm2, Enums.DatumOperDetail.覆盖, True)
                         ' Per-file errors are collected one per line while the loop goes on.
                         If cRes1.Length > 0 Then
@@ -383,8 +383,8 @@ Public Module modBackup
 
     Private Function z_GetBackLogFile(ByVal oWj8RowV As DataRowView) As String
         ' One log per xxkbh, e.g. xxkbh 12 gives BackLog_12.txt.
-        Dim cPath As String = shaDataConllPath & "\PriPara"
-        Dim cBackLogFile As String = cPath & "\BackLog_" & oWj8RowV("xxkbh").ToString & ".txt"
+        Dim cPath As String = shaDataConllPath & "/PriPara"
+        Dim cBackLogFile As String = cPath & "/BackLog_" & oWj8RowV("xxkbh").ToString & ".txt"
         Return cBackLogFile
     End Function
 

@@ -105,7 +105,7 @@ Module modCMStripCrea
         Dim nType As Integer = Val(oTSMItem.Name.Substring(0, 1))
         Dim oXxkPath As String = oTSMItem.Name.Substring(2)
 
-        ModXxkPath = dllLihe2.modGloba2.Model_Path(nType) & "\" & oXxkPath
+        ModXxkPath = dllLihe2.modGloba2.Model_Path(nType) & "/" & oXxkPath
     End Function
     Public Function RowDistanceStrip() As modXxkCMStripCrea.claXxkCMStrip
         Dim nItemIndex As Integer = 0

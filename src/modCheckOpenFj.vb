@@ -141,9 +141,9 @@ Module modCheckOpenFj
 
                 Dim cLjwj_ As String
                 If dllLihe.modLiheJudge.IsWebPath(cBmlj_er) Then
-                    cLjwj_ = dllLihe.modGlobal.shaDataConllPath & "\TempWebModify\" & cRqsj_er & "\" & cWjmc_er
+                    cLjwj_ = dllLihe.modGlobal.shaDataConllPath & "/TempWebModify/" & cRqsj_er & "/" & cWjmc_er
                 Else
-                    cLjwj_ = dllLihe2.modBmc_Xmml.BmcToLjwjPath(cBmlj_er, cBmc) & "\" & cRqsj_er & "\" & cWjmc_er
+                    cLjwj_ = dllLihe2.modBmc_Xmml.BmcToLjwjPath(cBmlj_er, cBmc) & "/" & cRqsj_er & "/" & cWjmc_er
                 End If
 
                 Dim tXgrq_s As DateTime
@@ -206,7 +206,7 @@ Module modCheckOpenFj
         Return cReturn
     End Function
     Private Sub z_DeleWebTmpF()
-        Dim cTmpFile_Path As String = dllLihe.modGlobal.shaDataConllPath & "\TempWebModify"
+        Dim cTmpFile_Path As String = dllLihe.modGlobal.shaDataConllPath & "/TempWebModify"
         If Not IO.Directory.Exists(cTmpFile_Path) Then Exit Sub
 
         ' Only top-level folders are cleared. Files lying directly in TempWebModify stay.

@@ -53,7 +53,7 @@ Public Class modCheckUpdate
             Return "当前软件已是最新版本。"
         End If
 
-        Dim cTargetPath1 As String = shaDefaultPath & "\EvrerelUpdate_new"
+        Dim cTargetPath1 As String = shaDefaultPath & "/EvrerelUpdate_new"
 
         Dim cStmt As String = "《" & dllLihe_cj2.claPubuni2.MainCaption & "》 升级提示：" & vbCrLf & vbCrLf & _
                                 "已经检查到本软件的新升级文件，是否开始下载？" & vbCrLf
@@ -94,7 +94,7 @@ Public Class modCheckUpdate
         Dim cMess1 As String = ""
         Dim aUrlFiles_ As String() = dllCommon_cj.namArrays.StrToArr(cUrlFiles_jh, False)
         For Each cUrlFile As String In aUrlFiles_
-            cSaveFile = cTargetPath1 & "\" & Path.GetFileName(cUrlFile)
+            cSaveFile = cTargetPath1 & "/" & Path.GetFileName(cUrlFile)
             cMess1 = claDatumBusi.z_DownUpdateFile(cUrlFile, cSaveFile)
             If cMess1 <> "" Then
                 Exit For
@@ -155,7 +155,7 @@ Public Class modCheckUpdate
     Public Shared Sub z_CreaDownOkFile()
 
         Try
-            Dim cFileName As String = shaDefaultPath & "\EvrerelUpdate_new\DownOk_all.cj"
+            Dim cFileName As String = shaDefaultPath & "/EvrerelUpdate_new/DownOk_all.cj"
             Dim sw As System.IO.StreamWriter = File.CreateText(cFileName)
             sw.Close()
 

@@ -27,7 +27,7 @@ Imports dllLihe_cj2.modGloba2
 
 Module modDataConll
 
-    Private zc_DataConllFile As String = shaDefaultPath & "\" & "DataConllSet.ini"
+    Private zc_DataConllFile As String = shaDefaultPath & "/" & "DataConllSet.ini"
 
     ''' <summary>
     ''' 获取数据集
@@ -103,11 +103,11 @@ Module modDataConll
     Public Function DTConllExist(ByVal DataConllPath As String) As Boolean
         Dim bRet As Boolean = False
 
-        Dim oConnStr As String = DataConllPath & "\JL.sdf"
+        Dim oConnStr As String = DataConllPath & "/JL.sdf"
         If File.Exists(oConnStr) Then
             bRet = True
         Else
-            oConnStr = DataConllPath & "\JL.mdf"
+            oConnStr = DataConllPath & "/JL.mdf"
             If File.Exists(oConnStr) Then
                 bRet = True
             End If
@@ -134,7 +134,7 @@ Module modDataConll
         Try
             bTrue = True
 
-            Dim DataDefault1 As String = Model_Path(SjkTYpe.AccessType) & "\_modDataGroup"
+            Dim DataDefault1 As String = Model_Path(SjkTYpe.AccessType) & "/_modDataGroup"
             My.Computer.FileSystem.CopyDirectory(DataDefault1, DataConllPath, False)
 
         Catch ex As IOException
@@ -185,10 +185,10 @@ Module modDataConll
             Dim SetupPath As String = dllLihe_cj2.modGloba2.InstallPath()
             Dim ProgramPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
             Dim DataConllPath As String
-            If SetupPath.StartsWith(ProgramPath, StringComparison.CurrentCultureIgnoreCase) Then
+            If ProgramPath <> "" AndAlso SetupPath.StartsWith(ProgramPath, StringComparison.CurrentCultureIgnoreCase) Then
                 DataConllPath = "C:\Evrerel_c\DataGroup1"
             Else
-                DataConllPath = SetupPath & "\DataGroup1"
+                DataConllPath = SetupPath & "/DataGroup1"
             End If
             Dim DataConllName As String = "数据集_1"
 

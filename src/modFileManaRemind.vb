@@ -72,7 +72,7 @@ Public Class modFileManaRemind
 
     cArr_txt = Nothing
 
-    cFileNamePa_txt = modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.ini"
+    cFileNamePa_txt = modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.ini"
 
     If File.Exists(cFileNamePa_txt) Then
       cArr_txt = FileToArr(cFileNamePa_txt, True)
@@ -88,7 +88,7 @@ Public Class modFileManaRemind
 
     oTable1 = Nothing
 
-    cFileName = modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.xml"
+    cFileName = modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.xml"
 
     If Not File.Exists(cFileName) Then
       Return Nothing
@@ -165,7 +165,7 @@ Public Class modFileManaRemind
     ' rewritten only when a row was removed or renamed.
     If lExist Then
       oTable1.AcceptChanges()
-      Dim cFileName As String = modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemin_1.xml"
+      Dim cFileName As String = modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.xml"
       modXmlFile.TableToXml(oTable1, cFileName)
     End If
 
@@ -324,7 +324,7 @@ Public Class modFileManaRemind
 
     cArr_txt = Nothing
 
-    cFileNamePa_tx = modGlobal.shaDataConllPath & "\PriPara\ParaFileManaRemind.ini"
+    cFileNamePa_tx = modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemind.ini"
 
     If File.Exists(cFileNamePa_tx) Then
       cArr_txt = FileToArr(cFileNamePa_tx, True)

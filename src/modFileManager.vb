@@ -347,7 +347,7 @@ Public Class modFileManager
         ' Local paths are joined with "\" and web paths with "/".
         If Not IsWebPath(cLjwjPath) Then
             Dim cWjPath As String = BmcToLjwjPath(cLjwjPath, cBmc)
-            cFile1 = cWjPath & "\" & cRqsj & "\" & cFjName
+            cFile1 = cWjPath & "/" & cRqsj & "/" & cFjName
         Else
             cLjwjJ_url = claDatumBusi.GetLjwjJ_url(oWj8RowV, cBmc, cRqsj)
             cFile1 = cLjwjJ_url & "/" & cFjName

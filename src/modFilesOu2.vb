@@ -21,7 +21,7 @@ Public Class modFilesOu2
       ByVal cYbTmpPath As String, _
       ByVal cYbmc As String _
       ) As String
-    Return cYbTmpPath & "\" & cYbmc & ".xls"
+    Return cYbTmpPath & "/" & cYbmc & ".xls"
   End Function
 
 

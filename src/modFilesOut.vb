@@ -109,7 +109,7 @@ Public Class modFilesOut
             Next
         End If
 
-        Dim ljwjTemp As String = cTargFjPath_tmp & "\001.xml"
+        Dim ljwjTemp As String = cTargFjPath_tmp & "/001.xml"
         Dim lResult As Boolean = dllLihe_cj2.modXmlFile.TableToXml(oWj1View_bmc.Table, _
                                                                    ljwjTemp)
         If lResult = True Then
@@ -162,7 +162,7 @@ Public Class modFilesOut
                             Else
                                 ' Each record's files go to <staging>\<rqsj>, the same folder
                                 ' names that the batched download uses.
-                                Dim ljwjSourPath_wj1 As String = cTargFjPath_tmp & "\" & cRqsj_jh
+                                Dim ljwjSourPath_wj1 As String = cTargFjPath_tmp & "/" & cRqsj_jh
                                 Dim cError2 As String = claDatumBusi.LjwjJtoLocal(oWj1RowV.Row, oWj8RowV1, ljwjSourPath_wj1)
                                 If cError2.Length > 0 Then
                                     Dim oDiaReturn As DialogResult = MessageBox.Show("复制（或下载）附件有误：" & vbCrLf & _
@@ -236,7 +236,7 @@ Public Class modFilesOut
                     ' Wj1c.xml is written only when some attachment text was found.
                     If Not oWj1cTable0 Is Nothing AndAlso _
                                     oWj1cTable0.Rows.Count > 0 Then
-                        Dim cOutXml As String = cTargFjPath_tmp & "\Wj1c.xml"
+                        Dim cOutXml As String = cTargFjPath_tmp & "/Wj1c.xml"
                         Call dllLihe_cj2.modXmlFile.TableToXml(oWj1cTable0, cOutXml)
                     End If
                     ' Errors the user chose to pass over are shown together once, after all files
@@ -263,7 +263,7 @@ Public Class modFilesOut
             nState = 0
         Else
             Dim cErrMess3 As String = ""
-            nState = modPkzip.Compress(cTargetFile, cTargFjPath_tmp & "\*.*", SearchOption.AllDirectories, cErrMess3)
+            nState = modPkzip.Compress(cTargetFile, cTargFjPath_tmp & "/*.*", SearchOption.AllDirectories, cErrMess3)
         End If
 
         If Not oFileManaForm.zc_ChiBxm Is Nothing Then
@@ -1044,7 +1044,7 @@ Public Class modFilesOut
         Dim cLihe_ljwj As String
         oWj1View_bmc = claDatumBusi.CreaTbView(oWj1Table0, "bmc")
         ' GetRandomFileName keeps successive batch files apart.
-        cLihe_ljwj = modGlobal.shaDataConllPath & "\Temp\" & _
+        cLihe_ljwj = modGlobal.shaDataConllPath & "/Temp/" & _
                                System.IO.Path.GetRandomFileName & ".lihe"
         nResult = modFilesOut.z_OutputLih2(oWj8RowV1, oWj1View_bmc, cLihe_ljwj, _
                            InclLjwj, oFileManaForm)
@@ -1641,7 +1641,7 @@ Public Class modFilesOut
         Dim cbmc_loc As String
         For Each cRqsj_left As String In arrRqsj_jh
             cbmc_loc = dllCommon_cj.namStrings.GetFgfLeft(cRqsj_left, ",")
-            cLjwjPath_loc = cLjwjPath & "\" & cbmc_loc
+            cLjwjPath_loc = cLjwjPath & "/" & cbmc_loc
             If Not IO.Directory.Exists(cLjwjPath_loc) Then
                 Continue For
             End If
@@ -1660,9 +1660,9 @@ Public Class modFilesOut
                     End If
                     ReDim Preserve aSourFiles(nCount)
                     aSourFiles(nCount) = aFiles(i1)
-                    Dim cDir_tar As String = cRqsj_loc & "\" & aFiles(i1).Substring(nSourSubLen + 1)
+                    Dim cDir_tar As String = cRqsj_loc & "/" & aFiles(i1).Substring(nSourSubLen + 1)
                     ReDim Preserve aRelaFiles(nCount)
-                    aRelaFiles(nCount) = cRqsj_loc & "\" & aFiles(i1).Substring(nSourSubLen + 1)
+                    aRelaFiles(nCount) = cRqsj_loc & "/" & aFiles(i1).Substring(nSourSubLen + 1)
                     nCount += 1
                 Next
             End If
@@ -1698,8 +1698,8 @@ Public Class modFilesOut
         For Each cRqsj_jh As String In arrRqsj_jh
             cRqsj_left = dllCommon_cj.namStrings.GetFgfLeft(cRqsj_jh, ",")
             cRqsj_right = dllCommon_cj.namStrings.GetFgfRight(cRqsj_jh, ",")
-            cSour = cLjwjPath & "\" & cRqsj_left
-            cTarget = cTargFjPath_tmp & "\" & cRqsj_right
+            cSour = cLjwjPath & "/" & cRqsj_left
+            cTarget = cTargFjPath_tmp & "/" & cRqsj_right
             nMaxFjSize = 40
             If enXmqx0 <> Enums.XmAccessQx.管理员 AndAlso _
                            z_IsLargeFile(cSour, 40) = True Then
@@ -2060,12 +2060,12 @@ Public Class modFilesOut
                 cTemp2 = vbCrLf & c2 & ": " & cResult
                 forThreadMdi.z_AddNote(cTemp2, True)
                 If oOneRowV("filenames").ToString.Length > 0 Then
-                    cDirPath_tar = zc_Target & "\" & oOneRowV.Row("rqsj").ToString
+                    cDirPath_tar = zc_Target & "/" & oOneRowV.Row("rqsj").ToString
                     cError2 = claDatumBusi.LjwjJtoLocal(oOneRowV.Row, oWj8RowV1, _
                                                        cDirPath_tar)
                     If cError2 = "" Then
                         '去掉刷新附件预览时，存的临时文件（不显示在输出目标中）
-                        cAbandPath = cDirPath_tar & "\_TempFjPreview"
+                        cAbandPath = cDirPath_tar & "/_TempFjPreview"
                         If System.IO.Directory.Exists(cAbandPath) = True Then
                             Call modFileSystem.FileSysOperation(cAbandPath, "", 22, True)
                         End If

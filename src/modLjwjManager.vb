@@ -49,7 +49,7 @@ Module modLjwjManager
             If bSignalFile = True Then
                 cBaseFile = cTargetF
             Else
-                cBaseFile = cTargetF & "\" & cFjName
+                cBaseFile = cTargetF & "/" & cFjName
             End If
             cMess = claDatumBusi.OperLjwjFile(oWj8RowV, cBmc, cRqsj, cFjName, cBaseFile, DatumOperDetail.CopyOut)
             If cMess <> "" Then
@@ -286,7 +286,7 @@ Module modLjwjManager
     End Function
     '获取附件样本目录
     Friend Function z_GetFjybPath() As String
-        Return shaDataConllPath & "\_Fjyb"
+        Return shaDataConllPath & "/_Fjyb"
     End Function
     '获取附件样本文件名
     Friend Function z_GetFjybFName(ByVal cYbName As String) As String
@@ -297,7 +297,7 @@ Module modLjwjManager
 
         cFjybPath = z_GetFjybPath()
         If Not cYbName Is Nothing AndAlso cYbName <> "" AndAlso _
-            IO.File.Exists(cFjybPath & "\" & cYbName) Then
+            IO.File.Exists(cFjybPath & "/" & cYbName) Then
             Return cYbName
         Else
             cSou = "*" & IO.Path.GetExtension(cYbName)

@@ -341,7 +341,7 @@ Public Class modSearCondi
         '如果没有检索记录。
         If oSearRecnoTable Is Nothing OrElse oSearRecnoTable.Rows.Count = 0 Then
             '检索设置。
-            MainMdiForm.M1WJGLQ.DropDown = Nothing
+            MainMdiForm.M1WJGLQ.DropDown = New ToolStripDropDownMenu
             ' The menu and the toolbar button share one drop-down object, so changes made through
             ' M1WJGLQ show on both. With no records, both lose their drop-down.
             MainMdiForm.TD1WJGLQ.DropDown = MainMdiForm.M1WJGLQ.DropDown

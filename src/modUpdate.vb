@@ -679,7 +679,7 @@ Public Class modUpdate
             Return 0
         End If
         cSele = "Select * From Wjtsxx Where TSBH>=" & nTop.ToString
-        cSdfPath = shaDefaultPath & "\model_sdf" & "\_modDataGroup\JL.sdf"
+        cSdfPath = shaDefaultPath & "/model_sdf" & "/_modDataGroup/JL.sdf"
         cConnString = claDatumBusi.LocaConnPara_jh(cSdfPath)
         '单一数据库
         '执行查询操作.创建DataTable
@@ -1036,19 +1036,19 @@ Public Class modUpdate
     Public Shared Function CreaJlSjk_s() As Boolean
         Dim cSdfNewPath, cNaoeFJM, cNameMDF As String
 
-        cSdfNewPath = shaDataConllPath & "\JL.sdf"
+        cSdfNewPath = shaDataConllPath & "/JL.sdf"
         If File.Exists(cSdfNewPath) Then
             CreaWj1b_sq()
             Return True
         End If
-        cNameMDF = Model_Path(SjkTYpe.sqlCe) & "\_JL.sdf"
+        cNameMDF = Model_Path(SjkTYpe.sqlCe) & "/_JL.sdf"
         cNaoeFJM = FileSysOperation(cNameMDF, cSdfNewPath, DatumOperDetail.CopyAs, True)
         If cNaoeFJM <> "" Then
             MessageBox.Show(cNaoeFJM, "modUpdate.CreaJlSjk --创建数据库（JL.sdf）有误！", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End If
 
-        cNameMDF = shaDataConllPath & "\JL.mdf"
+        cNameMDF = shaDataConllPath & "/JL.mdf"
         Dim nReturn As Integer = 0
         Dim cSelString As String
         Dim cConnString As String = claDatumBusi.LocaConnPara_jh(cNameMDF)

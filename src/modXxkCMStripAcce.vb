@@ -345,7 +345,7 @@ Public Class modXxkCMStripAcce
                         ' A library with no projects gets its item disabled. The lookups above
                         ' only follow enabled items, so it is then treated as absent.
                         If oCMStrip Is Nothing Then
-                            CType(oCon, ToolStripMenuItem).DropDown = Nothing
+                            CType(oCon, ToolStripMenuItem).DropDown = New ToolStripDropDownMenu
                             CType(oCon, ToolStripMenuItem).Enabled = False
                         Else
                             CType(oCon, ToolStripMenuItem).DropDown = oCMStrip
@@ -665,9 +665,9 @@ Public Class modXxkCMStripAcce
                         ' nFontColor holds the strip's font size rounded by CInt, so 9.75 becomes
                         ' 10. It is passed as the size argument.
                         nFontColor = CInt(oXmFlCMStrip.Font.Size)
-                        oXmitem.DropDown = modXxkCMStripCrea.CreaFl_CMStrip(nFontColor, cTmpBmc, oWj5Rv("Wj2View"))
+                        oXmitem.DropDown = If(modXxkCMStripCrea.CreaFl_CMStrip(nFontColor, cTmpBmc, oWj5Rv("Wj2View")), New ToolStripDropDownMenu)
                     Else
-                        oXmitem.DropDown = Nothing
+                        oXmitem.DropDown = New ToolStripDropDownMenu
                     End If
                     ' When refreshing one project, the loop stops after its item.
                     If IsAllXm = False Then Exit For

@@ -226,9 +226,9 @@ Public Class modXxkCMStripCrea
                     ' When nXxkFlCMStrip is not 0, the item stays enabled but gets no category
                     ' submenu.
                     If dllLihe_cj2.claPubuni2.nXxkFlCMStrip = 0 Then
-                        oTSMItem.DropDown = CreaFl_CMStrip(nFontSize, cBmc, oWj5RowV("Wj2View"))
+                        oTSMItem.DropDown = If(CreaFl_CMStrip(nFontSize, cBmc, oWj5RowV("Wj2View")), New ToolStripDropDownMenu)
                     Else
-                        oTSMItem.DropDown = Nothing
+                        oTSMItem.DropDown = New ToolStripDropDownMenu
                     End If
                 End If
             End If
@@ -278,7 +278,7 @@ Public Class modXxkCMStripCrea
                     Else
                         oCopyFlCMStrip = Nothing
                     End If
-                    oTSMItem.DropDown = CopyFlCMStrip(oCopyFlCMStrip, nWidth, nFontSize)
+                    oTSMItem.DropDown = If(CopyFlCMStrip(oCopyFlCMStrip, nWidth, nFontSize), New ToolStripDropDownMenu)
                 End If
                 oCopyXmFlCMStrip.Items.Add(oTSMItem)
             Else

@@ -99,7 +99,8 @@ Namespace dllLihe_cj2
                     For r As Integer = 1 To CInt(oRange.Rows.Count)
                         For c As Integer = 1 To CInt(oRange.Columns.Count)
                             Dim oValue As Object = oRange.Cells(r, c).Value
-                            If oValue IsNot Nothing Then sb.Append(oValue.ToString).Append(vbTab)
+                            If oValue IsNot Nothing Then sb.Append(oValue.ToString)
+                            sb.Append(vbTab)
                         Next
                         sb.Append(vbCrLf)
                     Next
