@@ -55,7 +55,7 @@ Partial Public Class claDatumBusi
             ' cached cBmc_c is reused for the following rows of the same department.
             If cBmc <> myRow.Item("bmc").ToString.Trim Then		'部门不同时，取子部门
                 cBmc = myRow.Item("bmc").ToString.Trim
-                oWj5Row = GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
+                oWj5Row = modXxkCMStripAcce.GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
                 If (oWj5Row IsNot Nothing) AndAlso (oWj5Row.Item("bmc_c").ToString.Trim() <> "") Then
                     cBmc_c = oWj5Row.Item("bmc_c").ToString.Trim()
                 Else
@@ -174,7 +174,7 @@ Partial Public Class claDatumBusi
                     If cAllErrMess <> "" Then Return cAllErrMess
                 End If
                 cBmc = myRowView.Item("bmc").Trim
-                myRowView1 = GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
+                myRowView1 = modXxkCMStripAcce.GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
                 If myRowView1 IsNot Nothing Then
                     cBmc_c = myRowView1.Item("bmc_c").ToString.Trim()
                 Else
@@ -334,7 +334,7 @@ Partial Public Class claDatumBusi
             cRqsj = myRow.Item("rqsj").ToString.Trim
             If cBmc <> myRow.Item("bmc").Trim Then		'部门不同时，取子部门
                 cBmc = myRow.Item("bmc").Trim
-                oWj5RowV = GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
+                oWj5RowV = modXxkCMStripAcce.GetWj5RowV(oWj8RowV.Item("xxkbh"), cBmc)
                 If oWj5RowV IsNot Nothing AndAlso oWj5RowV.Item("bmc_c").ToString.Trim() <> "" Then
                     cBmc_c = oWj5RowV.Item("bmc_c").ToString.Trim()
                 Else

@@ -11,5 +11,5 @@ INSERT INTO Wj1b (bmc, sx_mc, sx_zd, uniquekey, sx_bz, sx_sx, sx_cd, sx_kd, sx_y
 INSERT INTO Wj2 (bmc, wjfl, flsm, flsx, bkey) VALUES
   ('002', '', '不分类型', '', '000000000000000005'),
   ('002', 'zzzzzz', '废纸篓', 'zzzzzz', '000000000000000006');
-CREATE TABLE wj1_002 (rqsj nvarchar(30) NOT NULL DEFAULT '', bmc nvarchar(3) NOT NULL DEFAULT '', wjfl nvarchar(62) NOT NULL DEFAULT '', wjzy ntext NOT NULL DEFAULT '', filenames ntext NOT NULL DEFAULT '', wj1mtime datetime NULL, rowfcolor int NOT NULL DEFAULT 0, wjdj int NOT NULL DEFAULT 0, rqsj_p nvarchar(30) NOT NULL DEFAULT '', WJ1_C01 nvarchar(60) NOT NULL DEFAULT '', WJ1_T01 datetime NULL);
+CREATE TABLE wj1_002 (rqsj nvarchar(30) NOT NULL DEFAULT '', bmc nvarchar(3) NOT NULL DEFAULT '', wjfl nvarchar(62) NOT NULL DEFAULT '', wjzy ntext NOT NULL DEFAULT '', filenames ntext NOT NULL DEFAULT '', wj1mtime datetime NULL, rowfcolor int NOT NULL DEFAULT 0, wjdj int NOT NULL DEFAULT 0, rqsj_p nvarchar(30) NOT NULL DEFAULT '', WJ1_C01 nvarchar(60) NOT NULL DEFAULT '', WJ1_T01 datetime NULL, PRIMARY KEY (rqsj));
 CREATE TABLE wj1_002c (uniquekey nvarchar(18) NOT NULL DEFAULT '', rqsj_1c nvarchar(30) NOT NULL DEFAULT '', wjmc_1c nvarchar(255) NOT NULL DEFAULT '', wbnr_1c ntext NOT NULL DEFAULT '', wbnr_sy nvarchar(99) NOT NULL DEFAULT '', xgrq_1c datetime NULL, wjcc_1c int NOT NULL DEFAULT 0);

@@ -37,8 +37,8 @@ Namespace dllLihe_cj
             Return cDef & If(oType Is GetType(String), " NOT NULL DEFAULT ''", If(oType Is GetType(Date), " NULL", " NOT NULL DEFAULT 0"))
         End Function
 
-        Private Function z_CreateStr(ByVal cTable As String, ByVal aDefs As IEnumerable(Of String)) As String
-            Return "CREATE TABLE " & cTable & " (" & String.Join(", ", aDefs.Select(AddressOf z_ColDef)) & ")"
+        Private Function z_CreateStr(ByVal cTable As String, ByVal aDefs As IEnumerable(Of String), Optional ByVal cKey As String = "") As String
+            Return "CREATE TABLE " & cTable & " (" & String.Join(", ", aDefs.Select(AddressOf z_ColDef)) & If(cKey = "", "", ", PRIMARY KEY (" & cKey & ")") & ")"
         End Function
 
         ''' <summary>An empty DataTable of these columns; new rows start with '' and 0.</summary>
@@ -74,10 +74,10 @@ Namespace dllLihe_cj
             Return aDefs
         End Function
 
-        ''' <summary>CREATE TABLE of record table wj1_&lt;cBmc&gt;: the base columns and the user fields of the wj1b rows.</summary>
+        ''' <summary>CREATE TABLE of record table wj1_&lt;cBmc&gt;: the base columns and the user fields of the wj1b rows; rqsj is the key.</summary>
         Public Function Wj1CreateStr(ByVal oWj1bTable As DataTable, ByVal cBmc As String) As String
             Dim aRows As IEnumerable(Of DataRow) = If(oWj1bTable Is Nothing, New DataRow() {}, oWj1bTable.Rows.Cast(Of DataRow))
-            Return z_CreateStr("wj1_" & Trim(cBmc), zaWj1.Concat(z_UserDefs(aRows)))
+            Return z_CreateStr("wj1_" & Trim(cBmc), zaWj1.Concat(z_UserDefs(aRows)), "rqsj")
         End Function
 
         ''' <summary>CREATE TABLE of the attachment text index wj1_&lt;cBmc&gt;c.</summary>

@@ -19,7 +19,8 @@ Namespace dllLihe_cj
                          DatumOperDetail.TEM_FOLDEL, DatumOperDetail.DeletingFile, DatumOperDetail.DeleteFolder, DatumOperDetail.删除文件夹_all,
                          DatumOperDetail.SysFileDeleteWhole_FjDir, DatumOperDetail.SysFileDeleteWhole_Path, DatumOperDetail.Ljwj_Del,
                          DatumOperDetail.OnlyDelFj_Sub, DatumOperDetail.DeleteOut, DatumOperDetail.DelFjFile, DatumOperDetail.DelFjFolder,
-                         DatumOperDetail.TClientWork_XmDel, DatumOperDetail.TClientWork_XmXgmc
+                         DatumOperDetail.TClientWork_XmDel, DatumOperDetail.TClientWork_XmXgmc,
+                         DatumOperDetail.ytDelete, DatumOperDetail.DeleteWj1
                         If File.Exists(cSource) Then
                             File.SetAttributes(cSource, FileAttributes.Normal)
                             File.Delete(cSource)

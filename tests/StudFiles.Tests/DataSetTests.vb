@@ -1,0 +1,90 @@
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+''' <summary>
+''' A new data set in a temporary folder, made as the program makes one (modDataConll.CreateDTConll copies the template
+''' model_sdf/_modDataGroup) and opened as its start opens it (CurrDataConllSet, then wj8 as MainMdiForm.z_Shown reads it).
+''' Each test gets its own, removed afterwards.
+''' </summary>
+Public MustInherit Class DataSetBase
+    Implements IDisposable
+    Protected ReadOnly zc_Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "StudFilesTests-" & Guid.NewGuid.ToString("N"))
+    Protected ReadOnly zc_DataSet As String = zc_Root & "/DataGroup1"
+    ' A dialog that a failing path shows is closed (and the test fails) instead of waiting for a click.
+    Private ReadOnly zo_Watch As New Timer With {.Interval = 5000}
+    Private zc_Dialogs As String = ""
+
+    Protected Sub New()
+        AddHandler zo_Watch.Tick, Sub()
+                                      For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+                                          zc_Dialogs &= "[" & oForm.Text & "] " : oForm.Close()
+                                      Next
+                                  End Sub
+        zo_Watch.Start()
+        ' Model_Path looks in the program's folder; here that is the tests' folder, which the build gives model_sdf.
+        modGlobal.shaDefaultPath = IO.Path.GetDirectoryName(GetType(DataSetBase).Assembly.Location)
+        Using oForm As New Form
+            Assert.True(modDataConll.CreateDTConll(zc_DataSet, oForm))
+        End Using
+        modDataConll.CurrDataConllSet(0, New String(,) {{"数据集_1", zc_DataSet}})
+        modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        zo_Watch.Dispose()
+        modGloba2.shaWJ8_v = Nothing
+        modDataConll.CurrDataConllSet(0, New String(,) {{"", ""}})     ' closes the data set's connection
+        IO.Directory.Delete(zc_Root, True)
+        Assert.Equal("", zc_Dialogs)
+    End Sub
+End Class
+
+' The data set: made from the template, opened, and the cases where there is none.
+Public Class DataSetTests
+    Inherits DataSetBase
+
+    <Fact>
+    Public Sub NewDataSetOpensWithItsStudentLibrary()
+        Dim oWj8 As DataView = modGloba2.shaWJ8_v
+        Assert.Equal(1, oWj8.Count)
+        Assert.Equal("学生档案库", oWj8(0)("xxkmc").ToString.Trim)
+        ' <Sjjlj> in the stored path stands for the data set's folder.
+        Assert.Equal(zc_DataSet & "/学生档案库", oWj8(0)("xxklj"))
+        Assert.True(IO.File.Exists(oWj8(0)("xxklj") & "/Slwl_wj.sdf"))
+    End Sub
+
+    <Fact>
+    Public Sub DataSetIsNeverMadeOverAnExistingOne()
+        claDatumBusi.ChangeJlTable("Update wj8 Set xxkmc='改名' Where xxkbh=1")
+        Using oForm As New Form
+            Assert.False(modDataConll.CreateDTConll(zc_DataSet, oForm))
+        End Using
+        Assert.Equal("改名", claDatumBusi.GetJlScalar("Select xxkmc From wj8 Where xxkbh=1").ToString.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub FolderWithoutDataSetIsNotReadNorMadeOne()
+        ' MainMdiForm.z_Shown reports the failure; no empty JL.sdf may appear in its place.
+        modDataConll.CurrDataConllSet(0, New String(,) {{"空", zc_Root}})
+        Assert.False(modDataConll.DTConllExist(zc_Root))
+        Assert.ThrowsAny(Of Exception)(Function() claDatumBusi.GetJlView("wj8", ""))
+        Assert.False(IO.File.Exists(zc_Root & "/JL.sdf"))
+    End Sub
+
+    <Fact>
+    Public Sub DataManagerReopensTheLastSavedSearch()
+        ' Saved as the data manager saves a search (ChangeSearRec), found again by its Top (1) … Order By creadate Desc.
+        For Each cWjfl As String In {"旧", "新"}
+            Dim oRow As DataRow = modSearCondi.CreaSearRow()
+            oRow("xxkbh") = 1 : oRow("bmc") = "002" : oRow("wjfl") = cWjfl : oRow("sortzd") = "" : oRow("jstjms") = ""
+            oRow("jsfwms") = "学生档案库→学生档案" : oRow("Bmc_c") = "" : oRow("Unique_c") = ""
+            oRow("CreaDate") = If(cWjfl = "旧", Now.AddHours(-1), Now)
+            Assert.Equal(2, claDatumBusi.ChangeSearRec(oRow, Nothing, Nothing))
+        Next
+        Dim oFound As DataRow = Nothing
+        claDatumBusi.GetSearRecnoRow(oFound, Nothing)
+        Assert.Equal("新", oFound("wjfl").ToString.Trim)
+    End Sub
+End Class
