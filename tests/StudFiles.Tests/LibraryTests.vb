@@ -58,6 +58,16 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub RepairKeepsTheRecords()
+        ' 信息库工具 → 修复: forXxkTools.z_RepareSjk_sdf rebuilds the library's Slwl_wj.sdf with SqlCeEngine.Repair.
+        AddRecord("王五", "")
+        Using oTools As New forXxkTools
+            Assert.Equal("", oTools.z_RepareSjk_sdf(modGlobal.shaDataConllPath & "/学生档案库/Slwl_wj.sdf"))
+        End Using
+        Assert.Equal("王五", Records()(0)("WJ1_C82"))
+    End Sub
+
+    <Fact>
     Public Sub FieldEditorAddsAndWidensFields()
         AddRecord("王五", "")
         ' As forWj1bEdit.z_InsertDt and z_UpdateDt send them (z_AlterWj1Zdcd_1), through ChangeTable.
