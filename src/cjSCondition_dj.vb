@@ -11,7 +11,7 @@ Public Class cjSCondition_dj
 
     Public Sub z_New()
         CjComboBox1.Items.Clear()
-        CjComboBox1.Items.AddRange(New Object() {"大于等于", "小于等于", "等于", "不等于", "大于", "小于", "介于"})
+        CjComboBox1.Items.AddRange(modSearCondi.za_JsgxMc)
         CjComboBox1.SelectedIndex = 2
     End Sub
 

@@ -6,7 +6,7 @@ Public Class cjSCondition_i
 
     Public Sub z_New()
         CjComboBox1.Items.Clear()
-        CjComboBox1.Items.AddRange(New Object() {"大于等于", "小于等于", "等于", "不等于", "大于", "小于", "介于"})
+        CjComboBox1.Items.AddRange(modSearCondi.za_JsgxMc)
         ' The value boxes sit at the left of the editors; their own captions are not used.
         For Each oNum As dllLihe_cj2.cjCombNumeric In New dllLihe_cj2.cjCombNumeric() {CjCombNumeric1, CjCombNumeric2}
             oNum.CjLabel1.Visible = False

@@ -5,7 +5,7 @@ Public Class cjSCondition_t
 
     Public Sub z_New()
         CjComboBox1.Items.Clear()
-        CjComboBox1.Items.AddRange(New Object() {"大于等于", "小于等于", "等于", "不等于", "大于", "小于", "介于"})
+        CjComboBox1.Items.AddRange(modSearCondi.za_JsgxMc)
         For Each oPicker As dllLihe_cj2.cjCombTPicker In New dllLihe_cj2.cjCombTPicker() {CjCombTPicker1, CjCombTPicker2}
             oPicker.CjLabel1.Visible = False
             oPicker.CjDateTimePicker1.Left = 0

@@ -249,6 +249,9 @@ Public Class modSearCondi
         Return cResult
     End Function
 
+    ''' <summary>The relation names of the condition inputs, in jsgx order (0 to 5 as in GetGxysf, 6 a range).</summary>
+    Public Shared ReadOnly za_JsgxMc As Object() = {"大于等于", "小于等于", "等于", "不等于", "大于", "小于", "介于"}
+
     Private Shared Function GetGxysf(ByVal nJsgx As Integer, ByVal cSxmc_pre As String, ByVal cSxmc_cur As String, _
                                     ByVal cJsnr1 As String, ByVal cJsnr2 As String, ByVal cZdmc As String) As String
         Dim arrGxysf As String()
