@@ -128,7 +128,7 @@ Public Class cjWebBrowsEdit
         Dim D_text_select, D_text_all As String
 
         z_AllSelected = False
-        D_DomDocument = WebBrowser1.Document.DomDocument
+        D_DomDocument = Mono.WebKit.WebDom.DomDocument(WebBrowser1)
         D_select = D_DomDocument.selection
         If D_select.type <> "Text" Then Exit Function
 
@@ -217,9 +217,9 @@ Public Class cjWebBrowsEdit
         End While
 
         If WebBrowser1.Document Is Nothing Then Exit Sub
-        If WebBrowser1.Document.DomDocument Is Nothing Then Exit Sub
+        If Mono.WebKit.WebDom.DomDocument(WebBrowser1) Is Nothing Then Exit Sub
 
-        D_DomDocument = WebBrowser1.Document.DomDocument
+        D_DomDocument = Mono.WebKit.WebDom.DomDocument(WebBrowser1)
         If IsEditMode = True Then
             If D_DomDocument.designMode = "On" Then Exit Sub
             ' Body HTML is saved first because switching designMode can leave the body empty. If
@@ -277,9 +277,9 @@ Public Class cjWebBrowsEdit
         Dim D_Elem As IHTMLElement
         Dim D_att, D_att_value As String
         If WebBrowser1.Document Is Nothing Then Exit Sub
-        If WebBrowser1.Document.DomDocument Is Nothing Then Exit Sub
+        If Mono.WebKit.WebDom.DomDocument(WebBrowser1) Is Nothing Then Exit Sub
 
-        D_DomDocument = WebBrowser1.Document.DomDocument
+        D_DomDocument = Mono.WebKit.WebDom.DomDocument(WebBrowser1)
 
         D_att = "target"
         D_att_value = "_blank"
@@ -306,9 +306,9 @@ Public Class cjWebBrowsEdit
         Dim D_Elem As IHTMLElement
         Dim D_lineHeight As String = ""
         If WebBrowser1.Document Is Nothing Then Exit Sub
-        If WebBrowser1.Document.DomDocument Is Nothing Then Exit Sub
+        If Mono.WebKit.WebDom.DomDocument(WebBrowser1) Is Nothing Then Exit Sub
 
-        D_DomDocument = WebBrowser1.Document.DomDocument
+        D_DomDocument = Mono.WebKit.WebDom.DomDocument(WebBrowser1)
 
         For Each D_Elem In D_DomDocument.all
             If D_Elem IsNot Nothing AndAlso D_Elem.tagName.ToUpper = "FONT" Then
@@ -338,7 +338,7 @@ Public Class cjWebBrowsEdit
         Application.DoEvents()
         AddHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
         AddHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
-        WebBrowser1.Document.ExecCommand("LiveResize", False, Nothing)  '编辑时调整图片
+        Mono.WebKit.WebDom.ExecCommand(WebBrowser1, "LiveResize", False, Nothing)  '编辑时调整图片
         EndUpdate()
 
     End Sub

@@ -31,7 +31,7 @@ Public Class claWebBrowsCMStrip
     ''' </summary>
     Private Sub claWebBrowsCMStrip_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Opening
         Dim oIHTMLDocument2 As IHTMLDocument2
-        oIHTMLDocument2 = zo_WebBrows.Document.DomDocument
+        oIHTMLDocument2 = Mono.WebKit.WebDom.DomDocument(zo_WebBrows)
         If oIHTMLDocument2.queryCommandEnabled("Undo") Then Me.Items.Item(0).Enabled = True Else Me.Items.Item(0).Enabled = False
         If oIHTMLDocument2.queryCommandEnabled("Redo") Then Me.Items.Item(1).Enabled = True Else Me.Items.Item(1).Enabled = False
         If oIHTMLDocument2.queryCommandEnabled("Cut") Then Me.Items.Item(2).Enabled = True Else Me.Items.Item(2).Enabled = False
@@ -55,19 +55,19 @@ Public Class claWebBrowsCMStrip
             Dim cEmpty As Object = Nothing
             Select Case zn_SelIndex
                 Case 0
-                    zo_WebBrows.Document.ExecCommand("Undo", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Undo", False, cEmpty)
                 Case 1
-                    zo_WebBrows.Document.ExecCommand("Redo", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Redo", False, cEmpty)
                 Case 2
-                    zo_WebBrows.Document.ExecCommand("Cut", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Cut", False, cEmpty)
                 Case 3
-                    zo_WebBrows.Document.ExecCommand("Copy", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Copy", False, cEmpty)
                 Case 4
-                    zo_WebBrows.Document.ExecCommand("Paste", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Paste", False, cEmpty)
                 Case 5
-                    zo_WebBrows.Document.ExecCommand("Delete", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "Delete", False, cEmpty)
                 Case 7
-                    zo_WebBrows.Document.ExecCommand("SelectAll", False, cEmpty)
+                    Mono.WebKit.WebDom.ExecCommand(zo_WebBrows, "SelectAll", False, cEmpty)
             End Select
             ' The delegate receives the item index after the page command has already run.
             z_DelegSub(DelegDeliver, zn_SelIndex)

@@ -131,7 +131,7 @@ Public Class forWebBrowsMdi
     ''' </summary>
     Private Sub z_TStripEnabled()
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-        Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(oForm.zo_WebBrowsEdit1.WebBrowser1.Document.DomDocument, mshtml.IHTMLDocument2)
+        Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(Mono.WebKit.WebDom.DomDocument(oForm.zo_WebBrowsEdit1.WebBrowser1), mshtml.IHTMLDocument2)
         Dim lflag As Boolean = Not oDocument.queryCommandState("BrowseMode")
 
         For Each oTScontrol As Object In ToolStrip1.Items
@@ -475,7 +475,7 @@ Public Class forWebBrowsMdi
 
     Private Sub M1Print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M1Print.Click
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Print", True, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Print", True, Nothing)
     End Sub
 
     Private Sub M1SCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M1SCode.Click
@@ -734,7 +734,7 @@ Public Class forWebBrowsMdi
             Else
 
 
-                Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(oForm.zo_WebBrowsEdit1.WebBrowser1.Document.DomDocument, mshtml.IHTMLDocument2)
+                Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(Mono.WebKit.WebDom.DomDocument(oForm.zo_WebBrowsEdit1.WebBrowser1), mshtml.IHTMLDocument2)
 
                 TScomType.Text = CType(oDocument.queryCommandValue("FontName"), Object).ToString
                 TScomSize.SelectedItem = FontSize.Find(CType(oDocument.queryCommandValue("FontSize"), Integer))
@@ -790,7 +790,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("FontName", False, TScomType.Text)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontName", False, TScomType.Text)
 
     End Sub
     Private Sub TScomSize_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TScomSize.SelectedIndexChanged
@@ -807,7 +807,7 @@ Public Class forWebBrowsMdi
             nfon = CType(TScomSize.SelectedItem, FontSize).Value
         End If
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("FontSize", False, nfon)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontSize", False, nfon)
         oForm.zo_WebBrowsEdit1.z_SetLineHeight()
 
     End Sub
@@ -817,7 +817,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Bold", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Bold", False, Nothing)
 
         RefreshToolBar()
     End Sub
@@ -827,7 +827,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Italic", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Italic", False, Nothing)
 
         RefreshToolBar()
 
@@ -838,7 +838,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Underline", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Underline", False, Nothing)
 
         RefreshToolBar()
     End Sub
@@ -847,7 +847,7 @@ Public Class forWebBrowsMdi
         If Updating Then Exit Sub
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-        Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(oForm.zo_WebBrowsEdit1.WebBrowser1.Document.DomDocument, mshtml.IHTMLDocument2)
+        Dim oDocument As mshtml.IHTMLDocument2 = DirectCast(Mono.WebKit.WebDom.DomDocument(oForm.zo_WebBrowsEdit1.WebBrowser1), mshtml.IHTMLDocument2)
 
         Dim oDia As New ColorDialog
 
@@ -871,7 +871,7 @@ Public Class forWebBrowsMdi
                 c_hex = "#" & c_hex.Remove(0, 2)
             End If
 
-            oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("ForeColor", False, c_hex)
+            Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "ForeColor", False, c_hex)
         End If
     End Sub
 
@@ -880,7 +880,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("InsertOrderedList", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "InsertOrderedList", False, Nothing)
 
         RefreshToolBar()
 
@@ -891,7 +891,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("InsertUnorderedList", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "InsertUnorderedList", False, Nothing)
 
         RefreshToolBar()
 
@@ -902,7 +902,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Outdent", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Outdent", False, Nothing)
 
         RefreshToolBar()
 
@@ -913,7 +913,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("Indent", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "Indent", False, Nothing)
 
         RefreshToolBar()
 
@@ -924,7 +924,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("JustifyLeft", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "JustifyLeft", False, Nothing)
 
         RefreshToolBar()
 
@@ -935,7 +935,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("JustifyCenter", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "JustifyCenter", False, Nothing)
 
         RefreshToolBar()
 
@@ -946,7 +946,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("JustifyRight", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "JustifyRight", False, Nothing)
 
         RefreshToolBar()
 
@@ -957,7 +957,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("JustifyFull", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "JustifyFull", False, Nothing)
 
         RefreshToolBar()
 
@@ -978,7 +978,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("InsertHorizontalRule", False, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "InsertHorizontalRule", False, Nothing)
 
     End Sub
 
@@ -989,7 +989,7 @@ Public Class forWebBrowsMdi
 
         ' showUI = True lets the browser's own dialog collect the link URL. The same applies to
         ' InsertImage below.
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("CreateLink", True, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "CreateLink", True, Nothing)
 
     End Sub
 
@@ -998,7 +998,7 @@ Public Class forWebBrowsMdi
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
 
-        oForm.zo_WebBrowsEdit1.WebBrowser1.Document.ExecCommand("InsertImage", True, Nothing)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "InsertImage", True, Nothing)
 
     End Sub
 #End Region

@@ -136,14 +136,18 @@ Namespace Mono.WebKit
 
     ''' <summary>
     ''' What Mono's HtmlDocument does not hand on to the engine (DomDocument and ExecCommand throw there), for the
-    ''' program to reach the held document through its WebBrowser control.
+    ''' program to reach the held document through its WebBrowser control; under another engine they ask the control.
     ''' </summary>
     Public Module WebDom
         Public Function DomDocument(ByVal oBrowser As Global.System.Windows.Forms.WebBrowser) As mshtml.IHTMLDocument2
-            Return WebBrowser.FromControl(oBrowser).zo_Doc
+            Dim oEngine As WebBrowser = WebBrowser.FromControl(oBrowser)
+            Return If(oEngine Is Nothing, DirectCast(oBrowser.Document.DomDocument, mshtml.IHTMLDocument2), oEngine.zo_Doc)
         End Function
         Public Function ExecCommand(ByVal oBrowser As Global.System.Windows.Forms.WebBrowser, ByVal cmdID As String, ByVal showUI As Boolean, ByVal value As Object) As Boolean
-            Return WebBrowser.FromControl(oBrowser).zo_Doc.execCommand(cmdID, showUI, value)
+            Dim oEngine As WebBrowser = WebBrowser.FromControl(oBrowser)
+            If oEngine IsNot Nothing Then Return oEngine.zo_Doc.execCommand(cmdID, showUI, value)
+            oBrowser.Document.ExecCommand(cmdID, showUI, value)
+            Return True
         End Function
     End Module
 End Namespace
