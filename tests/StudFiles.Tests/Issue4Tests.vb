@@ -81,12 +81,12 @@ Public Class Issue4Tests
     Public Sub StoreReturnsAPageInTheTablesOrder()
         ' The data manager's page: GetWj1View → DatumBusin.GetWj1DataSet with the table's sort spec (wj5.bpxzd) and the
         ' page's first record and size (forFileMana_.NewGridView), on the library's Slwl_wj.sdf.
-        For Each cName As String In {"c", "a", "e", "b", "d"}
+        For Each cName As String In {"c", "a", "f", "e", "b", "d"}
             AddRecord(cName)
         Next
         Dim oPage As DataView = claDatumBusi.GetWj1View(StudLib, "wj1_002", "rqsj, WJ1_C82", "WJ1_C82<>'d'", "WJ1_C82_DES", 2, 2)
-        Assert.Equal({"c", "b"}, oPage.Cast(Of DataRowView).Select(Function(v) v("WJ1_C82").ToString).ToArray)
-        Assert.Equal(4, CInt(claDatumBusi.GetXmTbScalar(StudLib, "Select Count(*) From wj1_002 Where WJ1_C82<>'d'")))
+        Assert.Equal({"e", "c"}, oPage.Cast(Of DataRowView).Select(Function(v) v("WJ1_C82").ToString).ToArray)
+        Assert.Equal(5, CInt(claDatumBusi.GetXmTbScalar(StudLib, "Select Count(*) From wj1_002 Where WJ1_C82<>'d'")))
     End Sub
 
     <Fact>
