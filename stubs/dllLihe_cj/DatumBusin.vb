@@ -10,9 +10,10 @@ Namespace dllLihe_cj.DatumBusin
     ''' One library's store. cMm is the library password "YhName~,~AccessMm~,~DaType_n", cConnPara the path of the database
     ''' file. A local library (cUrlDatumFile "") is served here: a ".sdf" file through DatumDea_s (SQL Server Compact), any
     ''' other (Slwl_wj.mdf) through DatumDea_m (SQL Server). A web library (cUrlDatumFile = the address of its data service,
-    ''' …/WebDatumDeal.asmx) is served by that service; its client is not written yet, so for now each call on a web
-    ''' library answers as an unreachable service does — Nothing, an empty data set, -1001 or 0 — which the callers
-    ''' already report ("网络不通" and the like). Those answers are the lines marked "web:".
+    ''' …/WebDatumDeal.asmx) is served by that service: each call is posted to it (z_Web) and the service runs it as a
+    ''' local call on its own folder (cConnPara and attachment paths relative to the service's folder). When the service
+    ''' cannot be reached a call answers as the lines marked "web:" say — Nothing, an empty data set, -1001 or 0 — which the
+    ''' callers report ("网络不通" and the like).
     ''' </summary>
     Public Class DatumBusin
         ''' <summary>Records an unregistered installation may keep in one library (the limit RegiNote and modFilesIn state).</summary>
@@ -38,6 +39,57 @@ Namespace dllLihe_cj.DatumBusin
             Return DatumDea_m.GetConnectObj(cConnPara)
         End Function
 
+        ''' <summary>The answer of the data service to call cMethod with aArgs; oNoAnswer when it cannot be reached.</summary>
+        Private Function z_Web(ByVal oNoAnswer As Object, ByVal cMethod As String, ByVal ParamArray aArgs As Object()) As Object
+            Try
+                Using oWeb As New Net.WebClient
+                    Return z_ReadResult(oWeb.UploadData(zc_UrlDatumFile, Text.Encoding.UTF8.GetBytes(z_WireCall(cMethod, aArgs))))
+                End Using
+            Catch ex As Exception       ' no service, or no result in its answer
+                Return oNoAnswer
+            End Try
+        End Function
+
+        ''' <summary>A call as posted to the data service: the method's name, then one line per argument: "~" for Nothing, the
+        ''' Base64 of its UTF-8 text (an enum as its number), or for a String() "*" followed by ",element" for each element.</summary>
+        Public Shared Function z_WireCall(ByVal cMethod As String, ByVal aArgs As Object()) As String
+            Dim fOne As Func(Of Object, String) = Function(o) If(o Is Nothing, "~", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(If(TypeOf o Is [Enum], CInt(o), o).ToString)))
+            Return cMethod & String.Concat(aArgs.Select(Function(o) vbLf & If(TypeOf o Is String(), "*" & String.Concat(CType(o, String()).Select(Function(c) "," & fOne(c))), fOne(o))))
+        End Function
+
+        ''' <summary>The method's name and arguments of a call made by z_WireCall.</summary>
+        Public Shared Function z_ReadCall(ByVal cWire As String, ByRef cMethod As String) As Object()
+            Dim fOne As Func(Of String, String) = Function(c) If(c = "~", Nothing, Text.Encoding.UTF8.GetString(Convert.FromBase64String(c)))
+            Dim aLine As String() = cWire.Split(ChrW(10))
+            cMethod = aLine(0)
+            Return aLine.Skip(1).Select(Function(c) If(c.StartsWith("*"), CObj(c.Split(","c).Skip(1).Select(fOne).ToArray), fOne(c))).ToArray
+        End Function
+
+        ''' <summary>A call's result as XML with its schema: a data set as it is, any other value as the one row of table "v" of
+        ''' data set "LiheValue" (no row for Nothing). Line ends are written as character references, so that they come back
+        ''' as they were.</summary>
+        Public Shared Function z_WireResult(ByVal oResult As Object) As Byte()
+            Dim oDs As DataSet = TryCast(oResult, DataSet)
+            If oDs Is Nothing Then
+                oDs = New DataSet("LiheValue")
+                oDs.Tables.Add("v").Columns.Add("v", If(oResult Is Nothing, GetType(String), oResult.GetType))
+                If oResult IsNot Nothing Then oDs.Tables(0).Rows.Add(oResult)
+            End If
+            Using oStream As New IO.MemoryStream
+                Using oWriter As Xml.XmlWriter = Xml.XmlWriter.Create(oStream, New Xml.XmlWriterSettings With {.NewLineHandling = Xml.NewLineHandling.Entitize})
+                    oDs.WriteXml(oWriter, XmlWriteMode.WriteSchema)
+                End Using
+                Return oStream.ToArray
+            End Using
+        End Function
+
+        Private Shared Function z_ReadResult(ByVal aXml As Byte()) As Object
+            Dim oDs As New DataSet
+            oDs.ReadXml(New IO.MemoryStream(aXml), XmlReadMode.ReadSchema)
+            If oDs.DataSetName <> "LiheValue" Then Return oDs
+            Return If(oDs.Tables(0).Rows.Count = 0, Nothing, oDs.Tables(0).Rows(0)(0))
+        End Function
+
         Private Shared Function z_DataSet(ByVal oTable As DataTable) As DataSet
             If oTable Is Nothing Then Return Nothing
             Dim oDs As New DataSet
@@ -48,7 +100,7 @@ Namespace dllLihe_cj.DatumBusin
 #Region "data"
         ''' <summary>Rows of cCommand ("" = the whole table) as a data set of one table cTableName; Nothing when it cannot be read.</summary>
         Public Function DatumDealAcce_ds(ByVal cMm As String, ByVal cConnPara As String, ByVal cCommand As String, ByVal cTableName As String) As DataSet
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(DatumDealAcce_ds), cMm, cConnPara, cCommand, cTableName)        ' web: Nothing
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Return z_DataSet(DatumDea_.z_Fill(oConn, cCommand, cTableName))
             End Using
@@ -57,7 +109,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' <summary>The selects of aSql as one data set, each table named by the table it reads (those that cannot be read left out).</summary>
         Public Function GetDataSet(ByVal cMm As String, ByVal cConnPara As String, ByVal aSql As String(), ByVal nFlag As Integer) As DataSet
             Dim oDs As New DataSet
-            If IsWeb Then Return oDs                ' web:
+            If IsWeb Then Return z_Web(oDs, NameOf(GetDataSet), cMm, cConnPara, aSql, nFlag)     ' web: empty
             Using oConn As DbConnection = z_Conn(cConnPara)
                 For Each cSql As String In aSql
                     Dim cTable As String = namStrings.GetFgfRight(cSql, " From ").Trim.Split(" "c, ","c)(0)
@@ -77,7 +129,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' Nothing for what the store does not do (GetSoftZchm: no registration number is made).
         ''' </summary>
         Public Function DatumDealOper(ByVal cMm As String, ByVal cConnPara As String, ByVal cPara As String, ByVal nDetail As DatumOperDetail) As Object
-            If IsWeb Then Return If(zaNonQuery.Contains(nDetail), CObj(DatumDea_.ErrRows), Nothing)     ' web:
+            If IsWeb Then Return z_Web(If(zaNonQuery.Contains(nDetail), CObj(DatumDea_.ErrRows), Nothing), NameOf(DatumDealOper), cMm, cConnPara, cPara, nDetail)   ' web: -1001 or Nothing
             Select Case nDetail
                 Case DatumOperDetail.DelFjFile To DatumOperDetail.DelFjFolder, DatumOperDetail.CopyFjToFj To DatumOperDetail.MoveFjToFj
                     Dim aPath As String() = cPara.Split(New String() {"~,~"}, StringSplitOptions.None)
@@ -117,7 +169,7 @@ Namespace dllLihe_cj.DatumBusin
 
         ''' <summary>One statement with value cParaValue for its "?" marker: rows affected, or -1001.</summary>
         Public Function DatumDealPara(ByVal cMm As String, ByVal cConnPara As String, ByVal cSql As String, ByVal cParaValue As String, ByVal nFlag As Integer) As Integer
-            If IsWeb Then Return DatumDea_.ErrRows  ' web:
+            If IsWeb Then Return z_Web(DatumDea_.ErrRows, NameOf(DatumDealPara), cMm, cConnPara, cSql, cParaValue, nFlag)      ' web: -1001
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Return DatumDea_.z_NonQuery(oConn, {cSql}, {New Object() {cParaValue}})
             End Using
@@ -133,7 +185,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' "i" when it finds nothing, else "i,first value". Download packages (DownPackFj, DownPackLjwjJ) are made by a data
         ''' service only: Nothing.</summary>
         Public Function DatumOpera3(ByVal cMm As String, ByVal cConnPara As String, ByVal aCommands As String(), ByVal aParas As String(), ByVal nDetail As DatumOperDetail) As String
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(DatumOpera3), cMm, cConnPara, aCommands, aParas, nDetail)      ' web: Nothing
             Select Case nDetail
                 Case DatumOperDetail.FjGetDiffFiles
                     Return String.Join(vbCrLf, aCommands.Select(Function(c) z_FilesTime(c, z_FjRoot(c))).Where(Function(c) c <> ""))
@@ -160,7 +212,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' </summary>
         Public Function GetWj1DataSet(ByVal cMm As String, ByVal cConnPara As String, ByVal cTable As String, ByVal cFields As String, ByVal cWhere As String,
                                       ByVal cOrderBy As String, ByVal nStart As Integer, ByVal nCount As Integer) As DataSet
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(GetWj1DataSet), cMm, cConnPara, cTable, cFields, cWhere, cOrderBy, nStart, nCount)     ' web: Nothing
             Dim cOrder As String = DatumDea_.z_OrderBy(cOrderBy, "")
             Using oConn As DbConnection = z_Conn(cConnPara)
                 If Not cTable.Trim.Equals("wj1_001", StringComparison.OrdinalIgnoreCase) Then
@@ -190,7 +242,7 @@ Namespace dllLihe_cj.DatumBusin
 
         ''' <summary>Number of records the merged search (table 001) finds with search spec cWhere.</summary>
         Public Function GetHbjsCount(ByVal cMm As String, ByVal cConnPara As String, ByVal cWhere As String) As Integer
-            If IsWeb Then Return 0                  ' web:
+            If IsWeb Then Return z_Web(0, NameOf(GetHbjsCount), cMm, cConnPara, cWhere)     ' web: 0
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Return z_HbjsWhere(oConn, cMm, cWhere).Sum(Function(p)
                                                                Dim oValue As Object = DatumDea_.z_Scalar(oConn, "Select Count(*) From wj1_" & p.Key & " Where " & p.Value)
@@ -232,7 +284,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' parent tables, 4 only child tables; nFlag 1 adds each readable table's categories as Wj2_&lt;bmc&gt; (hidden ones left out).
         ''' </summary>
         Public Function GetXmDataSet(ByVal cMm As String, ByVal cConnPara As String, ByVal cNoBmcList As String, ByVal nFlag As Integer) As DataSet
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(GetXmDataSet), cMm, cConnPara, cNoBmcList, nFlag)     ' web: Nothing
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Dim oUser As DataRow = z_User(oConn, cMm)
                 Dim oWj6 As DataTable = DatumDea_.z_Fill(oConn, "Select * From wj6", "Wj6")
@@ -375,7 +427,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' <summary>Copies or moves (nDetail) an attachment file or folder of one library to another.</summary>
         Public Function DatumFjToFj(ByVal cMm1 As String, ByVal cPara1 As String, ByVal cSourceF As String, ByVal cMm2 As String, ByVal cPara2 As String,
                                     ByVal cTargetF As String, ByVal nDetail As DatumOperDetail) As String
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(DatumFjToFj), cMm1, cPara1, cSourceF, cMm2, cPara2, cTargetF, nDetail)     ' web: Nothing
             Return modFileSystem.FileSysOperation(cSourceF, cTargetF, nDetail, True)
         End Function
 
@@ -389,7 +441,7 @@ Namespace dllLihe_cj.DatumBusin
         ''' (yyyy-MM-dd HH:mm:ss), the identification code is this installation's; parameters that only a data service has
         ''' give Nothing.</summary>
         Public Function ServerPara(ByVal enPara As ServerPara, ByVal cPara As String) As String
-            If IsWeb Then Return Nothing            ' web:
+            If IsWeb Then Return z_Web(Nothing, NameOf(ServerPara), enPara, cPara)     ' web: Nothing
             Select Case enPara
                 Case Enums.ServerPara.服务器时间, Enums.ServerPara.ServTime, Enums.ServerPara.ServerTime, Enums.ServerPara.g台服务器系统时间, Enums.ServerPara.Now, Enums.ServerPara.DateTime,
                      Enums.ServerPara.NowDateString, Enums.ServerPara.LocalTime, Enums.ServerPara.ManageTime, Enums.ServerPara.sjkTime, Enums.ServerPara.在线时间,
