@@ -52,7 +52,7 @@ Namespace dllLihe_cj.DatumBusin
 
         ''' <summary>A call as posted to the data service: the method's name, then one line per argument: "~" for Nothing, the
         ''' Base64 of its UTF-8 text (an enum as its number), or for a String() "*" followed by ",element" for each element.</summary>
-        Public Shared Function z_WireCall(ByVal cMethod As String, ByVal aArgs As Object()) As String
+        Private Shared Function z_WireCall(ByVal cMethod As String, ByVal aArgs As Object()) As String
             Dim fOne As Func(Of Object, String) = Function(o) If(o Is Nothing, "~", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(If(TypeOf o Is [Enum], CInt(o), o).ToString)))
             Return cMethod & String.Concat(aArgs.Select(Function(o) vbLf & If(TypeOf o Is String(), "*" & String.Concat(CType(o, String()).Select(Function(c) "," & fOne(c))), fOne(o))))
         End Function

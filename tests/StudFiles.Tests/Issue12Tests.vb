@@ -75,8 +75,10 @@ Public Class Issue12Tests
         Transfer(oDown, Function() oDown.zc_ErrMess)
         Assert.Equal("版本 5.0.0.2", IO.File.ReadAllText(cTarget))
 
+        ' The version the program asks about, and shows (forCheckUpdate, Application.ProductVersion), is its own.
         UpdateOffers("5.0.0.1")
         Assert.Equal("当前软件已是最新版本。", modCheckUpdate.z_CheckUpdate())
+        Assert.Equal("5.0.0.1", GetType(modCheckUpdate).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False).Cast(Of Reflection.AssemblyInformationalVersionAttribute).Single.InformationalVersion)
     End Sub
 
     ''' <summary>A library of the service's folder (a copy of the data set's student library) added as the web library
