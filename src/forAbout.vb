@@ -36,12 +36,12 @@ Public Class forAbout
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         ' The label text is the link target, so editing it changes the destination.
-        System.Diagnostics.Process.Start(LinkLabel1.Text)
+        dllLihe_cj2.modOpenFile.OpenFileID(LinkLabel1.Text)
     End Sub
 
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
         Dim shaStr As String = "mailto:" & LinkLabel2.Text & "; service@mail.example"
-        System.Diagnostics.Process.Start(shaStr)
+        dllLihe_cj2.modOpenFile.OpenFileID(shaStr)
     End Sub
 
     '-------------------------------------------------------------------------------------------------------------

@@ -29,6 +29,7 @@ Public Class forRegister
             Dim i_ZcResult As String = texZchm.Text.Trim
             Call z_Zc(i_ZcResult)
         End If
+        Me.Close()
     End Sub
 
     Private Sub forRegister_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked

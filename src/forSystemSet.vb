@@ -279,6 +279,7 @@ Public Class forSystemSet
         End If
 
         cjFontSize = fs
+        claPubuni2.SavePubunit()
 
         ' combSjj is rebuilt with the new size because it uses cjFontSize.
         combSjj.Font = New Drawing.Font(cjFontType, cjFontSize)

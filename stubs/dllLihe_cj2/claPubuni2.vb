@@ -12,7 +12,7 @@ Namespace dllLihe_cj2
             End Get
         End Property
 
-        ''' <summary>Loads all settings.</summary>
+        ''' <summary>Loads all settings, the UI font size (claPubunit.cjFontSize) among them.</summary>
         Public Sub InitPropValue()
             zo_Set = New Dictionary(Of String, String)
             If Not File.Exists(zc_File) Then Return
@@ -20,11 +20,13 @@ Namespace dllLihe_cj2
                 Dim n As Integer = cLine.IndexOf(vbTab)
                 If n > 0 Then zo_Set(cLine.Substring(0, n)) = cLine.Substring(n + 1)
             Next
+            If zo_Set.ContainsKey("cjFontSize") Then dllLihe_cj.claPubunit.cjFontSize = CSng(Val(zo_Set("cjFontSize")))
         End Sub
 
         ''' <summary>Writes all settings.</summary>
         Public Sub SavePubunit()
             If zo_Set Is Nothing Then InitPropValue()
+            zo_Set("cjFontSize") = Str(dllLihe_cj.claPubunit.cjFontSize).Trim     ' the UI font size (forSystemSet) is kept here too
             Directory.CreateDirectory(Path.GetDirectoryName(zc_File))
             File.WriteAllLines(zc_File, zo_Set.Select(Function(o) o.Key & vbTab & o.Value).ToArray)
         End Sub

@@ -72,14 +72,16 @@ Namespace dllLihe_cj2
 
         Public Sub New()
             SuspendLayout()
-            ClientSize = New Size(400, 300)
+            ' The size of the smallest derived dialogs (forToolStrip places nothing itself): Mono does not move anchored
+            ' controls when a derived form shrinks its ClientSize inside InitializeComponent.
+            ClientSize = New Size(292, 266)
             cjLine1.Name = "cjLine1" : cjLine1.BorderStyle = BorderStyle.Fixed3D : cjLine1.AutoSize = False
-            cjLine1.Location = New Point(4, 256) : cjLine1.Size = New Size(392, 2)
+            cjLine1.Location = New Point(4, 222) : cjLine1.Size = New Size(284, 2)
             cjLine1.Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Bottom
             butConfirm.Name = "butConfirm" : butConfirm.Text = "确定" : butConfirm.TabIndex = 100
-            butConfirm.Location = New Point(234, 266) : butConfirm.Size = New Size(75, 23)
+            butConfirm.Location = New Point(126, 232) : butConfirm.Size = New Size(75, 23)
             butCancel.Name = "butCancel" : butCancel.Text = "取消" : butCancel.TabIndex = 101
-            butCancel.Location = New Point(315, 266) : butCancel.Size = New Size(75, 23)
+            butCancel.Location = New Point(207, 232) : butCancel.Size = New Size(75, 23)
             For Each oBut As Button In {butConfirm, butCancel}
                 oBut.Anchor = AnchorStyles.Right Or AnchorStyles.Bottom : oBut.UseVisualStyleBackColor = True
             Next
