@@ -115,10 +115,10 @@ Public Class forWj1bEdi_2
         Next
         '
         Me.DataGridView1.AutoGenerateColumns = False
-        Me.DataGridView1.DataSource = zo_wj1bView
         Me.DataGridView1.Columns.Item("sx_mc").DataPropertyName = "sx_mc"
         Me.DataGridView1.Columns.Item("sx_kd").DataPropertyName = "sx_kd"
         Me.DataGridView1.Columns.Item("sx_sx").DataPropertyName = "sx_sx"
+        Me.DataGridView1.DataSource = zo_wj1bView
         '
         Dim oBindMgr As BindingManagerBase = Me.BindingContext.Item(zo_wj1bView)
         AddHandler oBindMgr.PositionChanged, AddressOf BindingManagerBase_PositionChanged

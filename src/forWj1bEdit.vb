@@ -178,11 +178,11 @@ Public Class forWj1bEdit
         Dim oBindManager As BindingManagerBase = BindingContext.Item(zo_wj1bView)
         AddHandler oBindManager.PositionChanged, AddressOf Me.BindingManagerBase_PositionChanged
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.DataSource = zo_wj1bView
         DataGridView1.Columns("sx_mc").DataPropertyName = "sx_mc"
         DataGridView1.Columns("tmp_sxtype").DataPropertyName = "tmp_sxtype"
         DataGridView1.Columns("sx_cd").DataPropertyName = "sx_cd"
         DataGridView1.Columns("sx_sx").DataPropertyName = "sx_sx"
+        DataGridView1.DataSource = zo_wj1bView
         '----- pan
         Pan1texSxmc.DataBindings.Add("text", zo_wj1bView, "sx_mc")
         Pan1texSxlx.DataBindings.Add("text", zo_wj1bView, "tmp_sxtype")

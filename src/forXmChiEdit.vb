@@ -77,8 +77,8 @@ Public Class forXmChiEdit
         ' twice per move.
         AddHandler bmg.PositionChanged, AddressOf BindingManagerBase_PositionChanged
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.DataSource = zo_wj5View
         DataGridView1.Columns(0).DataPropertyName = "bxm"
+        DataGridView1.DataSource = zo_wj5View
         Pan1texXmId.DataBindings.Add("text", zo_wj5View, "bmc")
         Pan1texXmmc.DataBindings.Add("text", zo_wj5View, "bxm")
         ' If the view is empty or RowIndex is past its end, Position is left as it is (-1 when

@@ -243,9 +243,9 @@ Public Class forXmEdit
         AddHandler oBindingMan.PositionChanged, AddressOf BindingManagerBase_PositionChanged
 
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.DataSource = zo_wj5View
         DataGridView1.Columns(0).DataPropertyName = "bxm"
         DataGridView1.Columns(1).DataPropertyName = "xmsx"
+        DataGridView1.DataSource = zo_wj5View
 
         Pan1texXmId.DataBindings.Add("text", zo_wj5View, "bmc")
         Pan1texXmmc.DataBindings.Add("text", zo_wj5View, "bxm")

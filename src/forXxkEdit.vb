@@ -145,8 +145,8 @@ Public Class forXxkEdit
         AddHandler oBm.PositionChanged, AddressOf BindingManagerBase_PositionChanged
         '----以下序列不可变
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.DataSource = shaWJ8_v
         DataGridView1.Columns(0).DataPropertyName = "xxkmc"
+        DataGridView1.DataSource = shaWJ8_v
         Pan1FolderBrowser1.texDirectory.DataBindings.Add("text", shaWJ8_v, "xxklj")
         Pan1texXxkmc.DataBindings.Add("text", shaWJ8_v, "xxkmc")
         Pan1texYhmc.DataBindings.Add("text", shaWJ8_v, "yhname")

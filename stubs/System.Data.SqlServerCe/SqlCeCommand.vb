@@ -188,6 +188,14 @@ Namespace System.Data.SqlServerCe
             Next
             Dim cName As String = "[" & CStr(oSchema.Rows(0)("name")).Replace("]", "]]") & "]"
             Dim cTemp As String = "[" & CStr(oSchema.Rows(0)("name")).Replace("]", "]]") & "_alter]"
+            ' A text column made shorter than a value it holds is refused, as SQL Server Compact refuses it.
+            Dim oLength As Match = Regex.Match(cDefinition, "^n?(var)?char\s*\(\s*(\d+)", RegexOptions.IgnoreCase)
+            If oLength.Success Then
+                Using oCmd As New SqliteCommand("SELECT COUNT(*) FROM " & cName & " WHERE length(" & cColumn & ") > @length", oCn)
+                    oCmd.Parameters.AddWithValue("@length", CInt(oLength.Groups(2).Value))
+                    If CLng(oCmd.ExecuteScalar()) > 0 Then Throw New SqlCeException("String or binary data would be truncated. [ " & cColumn & " ]")
+                End Using
+            End If
             Exec(oCn, "SAVEPOINT alter_column")
             Try
                 Exec(oCn, "CREATE TABLE " & cTemp & " (" & String.Join(",", aDefs) & ")")

@@ -44,9 +44,10 @@ Namespace dllCommon_cj
             Return cStri
         End Function
 
-        ''' <summary>Writes (or appends) cText to cFile, UTF-8 without BOM unless oEnc is given. False when it cannot be written.</summary>
+        ''' <summary>Writes (or appends) cText to cFile, making its folder, UTF-8 without BOM unless oEnc is given. False when it cannot be written.</summary>
         Public Function StrToFile(ByVal cText As String, ByVal cFile As String, ByVal lAppend As Boolean, Optional ByVal oEnc As Text.Encoding = Nothing) As Boolean
             Try
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(cFile))
                 Using oWriter As New IO.StreamWriter(cFile, lAppend, If(oEnc, New Text.UTF8Encoding(False)))
                     oWriter.Write(cText)
                 End Using
