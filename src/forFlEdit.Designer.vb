@@ -24,6 +24,8 @@ Partial Class forFlEdit
         Me.butAddChild = New dllLihe_cj.cjButton()
         Me.butRename = New dllLihe_cj.cjButton()
         Me.butDelete = New dllLihe_cj.cjButton()
+        Me.butUp = New dllLihe_cj.cjButton()
+        Me.butDown = New dllLihe_cj.cjButton()
         Me.CjCheckBox1 = New dllLihe_cj.cjCheckBox()
         Me.labNote = New dllLihe_cj.cjLabel()
         Me.SpliForm.Panel1.SuspendLayout()
@@ -56,6 +58,8 @@ Partial Class forFlEdit
         '
         'panEdit
         '
+        Me.panEdit.Controls.Add(Me.butDown)
+        Me.panEdit.Controls.Add(Me.butUp)
         Me.panEdit.Controls.Add(Me.butDelete)
         Me.panEdit.Controls.Add(Me.butRename)
         Me.panEdit.Controls.Add(Me.butAddChild)
@@ -114,6 +118,22 @@ Partial Class forFlEdit
         Me.butDelete.TabIndex = 5
         Me.butDelete.Text = "删除分类"
         '
+        'butUp
+        '
+        Me.butUp.Location = New System.Drawing.Point(120, 114)
+        Me.butUp.Name = "butUp"
+        Me.butUp.Size = New System.Drawing.Size(52, 23)
+        Me.butUp.TabIndex = 6
+        Me.butUp.Text = "上移"
+        '
+        'butDown
+        '
+        Me.butDown.Location = New System.Drawing.Point(120, 144)
+        Me.butDown.Name = "butDown"
+        Me.butDown.Size = New System.Drawing.Size(52, 23)
+        Me.butDown.TabIndex = 7
+        Me.butDown.Text = "下移"
+        '
         'CjCheckBox1
         '
         Me.CjCheckBox1.AutoSize = True
@@ -154,6 +174,8 @@ Partial Class forFlEdit
     Friend WithEvents butAddChild As dllLihe_cj.cjButton
     Friend WithEvents butRename As dllLihe_cj.cjButton
     Friend WithEvents butDelete As dllLihe_cj.cjButton
+    Friend WithEvents butUp As dllLihe_cj.cjButton
+    Friend WithEvents butDown As dllLihe_cj.cjButton
     Friend WithEvents CjCheckBox1 As dllLihe_cj.cjCheckBox
     Friend WithEvents labNote As dllLihe_cj.cjLabel
 End Class

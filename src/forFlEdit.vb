@@ -64,6 +64,8 @@ Public Class forFlEdit
         Dim lFixed As Boolean = z_IsFixed(oRowV("wjfl").ToString.Trim)
         butAddChild.Enabled = Not lFixed
         butDelete.Enabled = Not lFixed
+        butUp.Enabled = Not lFixed
+        butDown.Enabled = Not lFixed
     End Sub
 
     Private Sub butAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butAddSame.Click, butAddChild.Click
@@ -93,11 +95,13 @@ Public Class forFlEdit
         Dim cBkey As String = modUniqueId.UniqueStr()
         ' The name goes as the statement's parameter; the codes are made here. bmc comes last
         ' so that a bookmark table (998) is routed to the data set's own database.
-        Dim cSql As String = "Insert Into Wj2 (wjfl, flsm, flsx, bkey, bmc) Values ('" & cWjfl & "', ?, '" & cWjfl & "', '" & _
+        ' It sorts (flsx) under its parent, wherever that was moved.
+        Dim cFlsx As String = If(cUp = "", "", zo_Wj2View.Table.Select("wjfl='" & cUp & "'")(0)("flsx").ToString.Trim) & cWjfl.Substring(cUp.Length)
+        Dim cSql As String = "Insert Into Wj2 (wjfl, flsm, flsx, bkey, bmc) Values ('" & cWjfl & "', ?, '" & cFlsx & "', '" & _
                              cBkey.Replace("'", "''") & "', '" & zc_Bmc.Replace("'", "''") & "')"
         If Not z_Change(cSql, cFlsm) Then Return
         Dim oRow As DataRow = zo_Wj2View.Table.NewRow
-        oRow("bmc") = zc_Bmc : oRow("wjfl") = cWjfl : oRow("flsm") = cFlsm : oRow("flsx") = cWjfl : oRow("bkey") = cBkey
+        oRow("bmc") = zc_Bmc : oRow("wjfl") = cWjfl : oRow("flsm") = cFlsm : oRow("flsx") = cFlsx : oRow("bkey") = cBkey
         zo_Wj2View.Table.Rows.Add(oRow)
         zo_Wj2View.Table.AcceptChanges()
         For nIndex As Integer = 0 To zo_Wj2View.Count - 1
@@ -116,6 +120,30 @@ Public Class forFlEdit
         oRowV("flsm") = cFlsm
         oRowV.Row.AcceptChanges()
         z_ListInit(nIndex)
+    End Sub
+
+    ''' <summary>上移/下移: the category changes places (flsx) with its neighbour under the same parent; the categories
+    ''' under each go with it, their flsx starting with their parent's.</summary>
+    Private Sub butMove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butUp.Click, butDown.Click
+        Dim oRowV As DataRowView = z_SeleRowV()
+        If oRowV Is Nothing OrElse z_IsFixed(oRowV("wjfl").ToString.Trim) Then Return
+        Dim cWjfl As String = oRowV("wjfl").ToString.Trim, cUp As String = z_UpWjfl(cWjfl)
+        Dim aSame As List(Of DataRowView) = zo_Wj2View.Cast(Of DataRowView).Where(Function(r) Not z_IsFixed(r("wjfl").ToString.Trim) AndAlso _
+            r("wjfl").ToString.Trim.Length = cWjfl.Length AndAlso z_UpWjfl(r("wjfl").ToString.Trim) = cUp).ToList
+        Dim nOther As Integer = aSame.FindIndex(Function(r) r("wjfl").ToString.Trim = cWjfl) + If(sender Is butUp, -1, 1)
+        If nOther < 0 OrElse nOther >= aSame.Count Then Return
+        Dim cFlsx1 As String = oRowV("flsx").ToString.Trim, cFlsx2 As String = aSame(nOther)("flsx").ToString.Trim
+        For Each oRow As DataRow In zo_Wj2View.Table.Select("flsx Like '" & cFlsx1 & "%' OR flsx Like '" & cFlsx2 & "%'")
+            Dim cFlsx As String = oRow("flsx").ToString.Trim
+            cFlsx = If(cFlsx.StartsWith(cFlsx1), cFlsx2 & cFlsx.Substring(cFlsx1.Length), cFlsx1 & cFlsx.Substring(cFlsx2.Length))
+            If Not z_Change("Update Wj2 Set flsx= ? Where bmc='" & zc_Bmc.Replace("'", "''") & "' AND bkey='" & _
+                            oRow("bkey").ToString.Trim.Replace("'", "''") & "'", cFlsx) Then Return
+            oRow("flsx") = cFlsx
+        Next
+        zo_Wj2View.Table.AcceptChanges()
+        For nIndex As Integer = 0 To zo_Wj2View.Count - 1
+            If zo_Wj2View(nIndex)("wjfl").ToString.Trim = cWjfl Then z_ListInit(nIndex) : Exit For
+        Next
     End Sub
 
     Private Sub butDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butDelete.Click

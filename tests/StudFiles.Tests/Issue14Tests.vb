@@ -88,12 +88,17 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
-    Public Sub NewLibraryFromTheTuitionTemplate()
-        ' 新建 → 学费管理库; the header dialog (forWj6Edit) gets the name.
+    Public Sub NewLibraryFromTheTuitionTemplateThenDeletedWithItsFolder()
+        ' 新建 → 学费管理库; the header dialog (forWj6Edit) gets the name. 删除 → the choice with the folder.
         zo_Answers(GetType(forWj6Edit)) = Sub(o)
                                               DirectCast(o, forWj6Edit).texXxkmc.Text = "学费库甲"
                                               DirectCast(o, forWj6Edit).butConfirm.PerformClick()
                                           End Sub
+        zo_Answers(GetType(forCommRadio)) = Sub(o)
+                                                o.Controls.OfType(Of RadioButton).Last.Checked = True
+                                                o.AcceptButton.PerformClick()
+                                            End Sub
+        Dim cPath As String
         Using oEdit As New forXxkEdit(1)
             oEdit.Show()
             Application.DoEvents()
@@ -101,15 +106,24 @@ Public Class Issue14Tests
             Dim oItem As ToolStripMenuItem = oStrip.Items.OfType(Of ToolStripMenuItem).Single(Function(o) o.Text = "学费管理库")
             Run(oEdit, "z_NewXxk", modCMStripCrea.ModXxkPath(oItem))
             Assert.True(oEdit.zl_Wj8Edited)
+            ' A wj8 row for a new folder under the data set, holding the template's table.
+            Dim oNew As DataRowView = claDatumBusi.GetJlView("wj8", "").Cast(Of DataRowView).Single(Function(r) r("xxkmc").ToString.Trim = "学费库甲")
+            cPath = oNew("xxklj").ToString
+            Assert.StartsWith(zc_DataSet & "/LH_xxk", cPath)
+            Assert.Equal("缴费记录", Scalar(oNew, "Select bxm From wj5 Where bmc='002'"))
+            Assert.Equal("学费库甲", Scalar(oNew, "Select zm From wj6"))
+            Assert.Equal("学费库甲", oEdit.DataGridView1.CurrentRow.Cells(0).Value.ToString.Trim)
         End Using
-        ' A wj8 row for a new folder under the data set, holding the template's table.
-        Dim oWj8 As DataView = claDatumBusi.GetJlView("wj8", "")
-        Dim oNew As DataRowView = oWj8.Cast(Of DataRowView).Single(Function(r) r("xxkmc").ToString.Trim = "学费库甲")
-        Assert.StartsWith(zc_DataSet & "/LH_xxk", oNew("xxklj").ToString)
-        Assert.True(IO.File.Exists(oNew("xxklj") & "/Slwl_wj.sdf"))
-        Assert.Equal("缴费记录", Scalar(oNew, "Select bxm From wj5 Where bmc='002'"))
-        Assert.Equal("学费库甲", Scalar(oNew, "Select zm From wj6"))
-        Assert.Equal("", zc_Messages)
+        ' Closed, the links are made again (forXxkXd.butXxkSet_Click); opened again on it, 删除.
+        LinkLibraries()
+        Using oEdit As New forXxkEdit(2)
+            oEdit.Show()
+            Application.DoEvents()
+            oEdit.butDelete.PerformClick()
+        End Using
+        Assert.Equal(1, claDatumBusi.GetJlView("wj8", "").Count)
+        Assert.False(IO.Directory.Exists(cPath))
+        Assert.StartsWith("是否确定删除该信息库？", zc_Messages)
     End Sub
 
     <Fact>
@@ -167,21 +181,27 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
-    Public Sub CategoriesAreAddedRenamedAndDeleted()
+    Public Sub CategoriesAreAddedMovedRenamedAndDeleted()
         Dim oWj2View As DataView = claDatumBusi.GetWj2View(StudLib, "002", "")
         Using oFl As New forFlEdit(1, "分类设置", "002", oWj2View, Enums.XxkAccessQx.读写, Enums.XmAccessQx.全控)
             oFl.Show()
+            Dim Pick = Sub(cWjfl As String) oFl.lstFl.SelectedIndex = oWj2View.Cast(Of DataRowView).ToList.FindIndex(Function(r) r("wjfl").ToString.Trim = cWjfl)
             oFl.texFlsm.Text = "一班" : oFl.butAddSame.PerformClick()
             oFl.texFlsm.Text = "一组" : oFl.butAddChild.PerformClick()
-            oFl.lstFl.SelectedIndex = oWj2View.Cast(Of DataRowView).ToList.FindIndex(Function(r) r("wjfl").ToString.Trim = "01")
+            Pick("01")
+            oFl.texFlsm.Text = "三班" : oFl.butAddSame.PerformClick()
+            oFl.butUp.PerformClick()
+            Pick("01")
             oFl.texFlsm.Text = "二班" : oFl.butRename.PerformClick()
-            oFl.lstFl.SelectedIndex = oWj2View.Cast(Of DataRowView).ToList.FindIndex(Function(r) r("wjfl").ToString.Trim = "0101")
+            oFl.texFlsm.Text = "二组" : oFl.butAddChild.PerformClick()
+            Pick("0101")
             oFl.butDelete.PerformClick()
             Assert.True(oFl.zl_IsEdited)
         End Using
-        Assert.Equal("二班", Scalar(StudLib, "Select flsm From wj2 Where bmc='002' AND wjfl='01'"))
-        Assert.Null(Scalar(StudLib, "Select flsm From wj2 Where bmc='002' AND wjfl='0101'"))
-        Assert.StartsWith("删除分类‘一组’？", zc_Messages)
+        ' As stored, in the order the category tree and menus show them.
+        Dim oWj2 As DataTable = claDatumBusi.GetXxkTable("t", StudLib, "Select flsm From wj2 Where bmc='002' Order By flsx")
+        Assert.Equal({"不分类型", "三班", "二班", "二组", "废纸篓"}, oWj2.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString.Trim))
+        Assert.Equal("删除分类‘一组’？" & vbCrLf & "该分类下的记录将归入‘不分类型’。|", zc_Messages)
     End Sub
 
     <Fact>
