@@ -549,12 +549,12 @@ Public Class forXxkEdit
             '首先组合成‘部门目录’
             For Each oDtRowV In oDtView
                 cBmcc = "<td>" + oDtRowV("bxm").Trim + "</td>"
-                ' Project "001" has no subfolder. Any other project maps to Slwl_fj\Ljwj_ plus its
-                ' code, for example "003" gives Slwl_fj\Ljwj_003.
+                ' Project "001" has no subfolder. Any other project maps to Slwl_fj/Ljwj_ plus its
+                ' code, for example "003" gives Slwl_fj/Ljwj_003.
                 If oDtRowV("bmc").Trim = "001" Then
                     cXmlj = ""
                 Else
-                    cXmlj = "Slwl_fj\Ljwj_" + oDtRowV("bmc").Trim
+                    cXmlj = "Slwl_fj/Ljwj_" + oDtRowV("bmc").Trim
                 End If
                 cBmehtml = "<td>" & cXmlj & "</td>"
                 oOtherFiles &= "<tr>" & cBmcc & cBmehtml & "</tr>" & j

@@ -243,7 +243,7 @@ Public Class Issue14Tests
         Assert.Contains("<td>学生档案库</td>", cReport)
         Assert.Contains("href=""信息库管理报告.files/数据表表_1.htm""", cReport)
         Dim cPage As String = IO.File.ReadAllText(zc_DataSet & "/信息库管理报告.files/数据表表_1.htm")
-        Assert.Contains("<td>学生档案</td>", cPage)
+        Assert.Contains("<td>学生档案</td><td>Slwl_fj/Ljwj_002</td>", cPage)
     End Sub
 
     <Fact>
