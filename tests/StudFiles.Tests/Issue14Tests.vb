@@ -33,6 +33,7 @@ Public Class Issue14Tests
     Private Sub DisposeForms() Implements IDisposable.Dispose
         zo_Answer.Dispose()
         Forms.forFileManager = Nothing
+        Forms.forThreadMdi = Nothing
         Forms.MainMdiForm = Nothing
         modGloba2.shaXxkFlCMStrip = Nothing
         MyBase.Dispose()
@@ -148,16 +149,23 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
-    Public Sub NewChildTableTakesTheFirstChildCode()
+    Public Sub ChildTableIsMadeWithTheFirstChildCodeAndDeletedWithItsLink()
         Using oChi As New forXmChiEdit(1, "002", 1, "数据表")
             oChi.Show()
             Application.DoEvents()
             oChi.butAdd.PerformClick()
             Type(oChi.Pan1texXmmc, "奖惩")
             oChi.butSave.PerformClick()
+            Assert.Equal("奖惩", Scalar(StudLib, "Select bxm From wj5 Where bmc='901' AND bzx=1"))
+            Assert.True(claDatumBusi.GetXxkTable("t", StudLib, "Select * From wj1_901").Columns.Contains("rqsj_p"))
+            ' Linked to 学生档案 (its 子数据表 combo), then 删除 (confirmed).
+            claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='901' Where bmc='002'")
+            oChi.butDelete.PerformClick()
         End Using
-        Assert.Equal("奖惩", Scalar(StudLib, "Select bxm From wj5 Where bmc='901' AND bzx=1"))
-        Assert.True(claDatumBusi.GetXxkTable("t", StudLib, "Select * From wj1_901").Columns.Contains("rqsj_p"))
+        Assert.Null(Scalar(StudLib, "Select bxm From wj5 Where bmc='901'"))
+        Assert.Null(claDatumBusi.GetXxkTable("t", StudLib, "Select * From wj1_901"))
+        Assert.Equal("", Scalar(StudLib, "Select bmc_c From wj5 Where bmc='002'"))
+        Assert.StartsWith("奖惩" & vbCrLf & " --删除当前行的项目？", zc_Messages)
     End Sub
 
     <Fact>
@@ -247,20 +255,27 @@ Public Class Issue14Tests
     End Sub
 
     <Fact>
-    Public Sub CleaningTheLibrariesKeepsTheirRecords()
+    Public Sub ToolsRebuildTheIndexAndCleanTheLibrariesKeepingTheirRecords()
         Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
         oRow("bmc") = "002" : oRow("WJ1_C82") = "张三"
         Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        IO.File.WriteAllText(zc_Root & "/成绩单.txt", "数学 90")
+        Assert.Equal(1, modLjwjManager.z_AddLjwj(StudLib, "002", oRow("rqsj").ToString, New ArrayList, {zc_Root & "/成绩单.txt"}, 0, ""))
+        claDatumBusi.ChangeTable(StudLib, "Delete From wj1_002c")
         LinkLibraries()
-        ' 信息库清理 of the student library (and JL.sdf).
-        Using oTools As New forXxkTools
-            oTools.Show()
-            Application.DoEvents()
-            oTools.TabControl1.SelectedIndex = 1
-            Assert.Equal("学生档案库", oTools.DataGridView1.SelectedRows(0).Cells("xxkmc").Value.ToString.Trim)
-            oTools.butConfirm.PerformClick()
-        End Using
-        Assert.StartsWith("完成清理操作的信息库如下：" & vbCrLf & vbCrLf & "学生档案库|已经完成‘信息库清理’。", zc_Messages)
+        zo_Answers(GetType(forThreadMdi)) = Sub(o) o.Close()
+        ' 更新信息库附件索引 of the student library, then 信息库清理 of it (and JL.sdf).
+        For Each nTab As Integer In {0, 1}
+            Using oTools As New forXxkTools
+                oTools.Show()
+                Application.DoEvents()
+                oTools.TabControl1.SelectedIndex = nTab
+                If nTab = 1 Then Assert.Equal("学生档案库", oTools.DataGridView1.SelectedRows(0).Cells("xxkmc").Value.ToString.Trim)
+                oTools.butConfirm.PerformClick()
+            End Using
+        Next
+        Assert.Equal("数学 90", Scalar(StudLib, "Select wbnr_1c From wj1_002c"))
+        Assert.Equal("已经完成‘更新信息库附件索引’。" & vbCrLf & "是否退出本对话框？|完成清理操作的信息库如下：" & vbCrLf & vbCrLf & "学生档案库|已经完成‘信息库清理’。", zc_Messages.Substring(0, zc_Messages.LastIndexOf("。") + 1))
         Assert.Equal("张三", Scalar(StudLib, "Select WJ1_C82 From wj1_002"))
         Assert.Equal(1, claDatumBusi.GetJlView("wj8", "").Count)
     End Sub
