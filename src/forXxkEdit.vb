@@ -145,8 +145,8 @@ Public Class forXxkEdit
         AddHandler oBm.PositionChanged, AddressOf BindingManagerBase_PositionChanged
         '----以下序列不可变
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.DataSource = shaWJ8_v
         DataGridView1.Columns(0).DataPropertyName = "xxkmc"
+        DataGridView1.DataSource = shaWJ8_v
         Pan1FolderBrowser1.texDirectory.DataBindings.Add("text", shaWJ8_v, "xxklj")
         Pan1texXxkmc.DataBindings.Add("text", shaWJ8_v, "xxkmc")
         Pan1texYhmc.DataBindings.Add("text", shaWJ8_v, "yhname")
@@ -549,12 +549,12 @@ Public Class forXxkEdit
             '首先组合成‘部门目录’
             For Each oDtRowV In oDtView
                 cBmcc = "<td>" + oDtRowV("bxm").Trim + "</td>"
-                ' Project "001" has no subfolder. Any other project maps to Slwl_fj\Ljwj_ plus its
-                ' code, for example "003" gives Slwl_fj\Ljwj_003.
+                ' Project "001" has no subfolder. Any other project maps to Slwl_fj/Ljwj_ plus its
+                ' code, for example "003" gives Slwl_fj/Ljwj_003.
                 If oDtRowV("bmc").Trim = "001" Then
                     cXmlj = ""
                 Else
-                    cXmlj = "Slwl_fj\Ljwj_" + oDtRowV("bmc").Trim
+                    cXmlj = "Slwl_fj/Ljwj_" + oDtRowV("bmc").Trim
                 End If
                 cBmehtml = "<td>" & cXmlj & "</td>"
                 oOtherFiles &= "<tr>" & cBmcc & cBmehtml & "</tr>" & j
