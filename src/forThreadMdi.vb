@@ -6,7 +6,7 @@ Public Class forThreadMdi
     Inherits for_Mod1
     Public zc_Show As String = Nothing '锁定
     Private zn_Num As Integer = 0 '改变一次则加1
-    Private zt_TimeStart As DateTime
+    Private zt_TimeStart As DateTime = Now
     Private zn_Second As Integer = 0
 
     Public Sub New()

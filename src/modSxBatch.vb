@@ -256,7 +256,7 @@ Public Class modThreadMdi
             .Text = cMess_proc
             ' The note text is copied from the form referenced through its type name into this new
             ' dialog instance.
-            .ediNote.Rtf = forThreadMdi.ediNote.Rtf
+            .ediNote.Text = forThreadMdi.ediNote.Text     ' Text: Mono writes Chinese into Rtf as \'XXXX, which reads back garbled
             .z_AddEndNote(cMess_end, True, nFlag)
             .butCancel.Enabled = True
 
@@ -278,7 +278,7 @@ Public Class modThreadMdi
             ' Text and note are copied before z_close, so the final content survives closing the
             ' running form.
             .Text = forThreadMdi.Text
-            .ediNote.Rtf = forThreadMdi.ediNote.Rtf
+            .ediNote.Text = forThreadMdi.ediNote.Text
             .zc_Show = "IsEnd"
             forThreadMdi.z_close()
             .butCancel.Enabled = True

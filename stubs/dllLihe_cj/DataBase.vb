@@ -154,7 +154,8 @@ Namespace dllLihe_cj
             Return String.Join(", ", aNames)
         End Function
 
-        ''' <summary>A new record (not yet added) of oTable: text '', numbers 0, a new key rqsj, wj1mtime now, owner WJ1_C99 = cYhname.</summary>
+        ''' <summary>A new record added to oTable (the imports fill the table row by row and hand it to Wj1AddFromTb): text '',
+        ''' numbers 0, a new key rqsj, wj1mtime now, owner WJ1_C99 = cYhname.</summary>
         Public Function Wj1NewRow(ByVal oTable As DataTable, ByVal cYhname As String) As DataRow
             Dim oRow As DataRow = oTable.NewRow
             For Each oCol As DataColumn In oTable.Columns
@@ -171,6 +172,7 @@ Namespace dllLihe_cj
             If oTable.Columns.Contains("rqsj") Then oRow("rqsj") = modUniqueId.UniqueStr
             If oTable.Columns.Contains("wj1mtime") Then oRow("wj1mtime") = Now
             If oTable.Columns.Contains("WJ1_C99") Then oRow("WJ1_C99") = If(cYhname, "")
+            oTable.Rows.Add(oRow)
             Return oRow
         End Function
 
@@ -266,6 +268,7 @@ Namespace dllLihe_cj
         ''' <summary>"f1=v1, f2=v2" of an UPDATE: the fields changed since the row was read (all of a new row), leaving out
         ''' cExceptFields; "" when nothing changed.</summary>
         Public Function UpdateFdValExpe(ByVal oRow As DataRow, ByVal cExceptFields As String) As String
+            If oRow Is Nothing Then Return Nothing     ' no search row yet (forFileManager.z_UpdateSortZd before the first table)
             Dim lOriginal As Boolean = oRow.HasVersion(DataRowVersion.Original)
             Return String.Join(", ", z_StoredCols(oRow, cExceptFields).Where(Function(c) Not lOriginal OrElse Not Object.Equals(oRow(c, DataRowVersion.Original), oRow(c))) _
                                                                      .Select(Function(c) c.ColumnName & "=" & z_SqlValue(oRow(c))))
