@@ -4,10 +4,11 @@ Namespace dllLihe_cj
     Public Module modNoWaitMess
         ''' <summary>
         ''' Shows cMess. oHost is either the label a former call returned (its text is changed) or the control
-        ''' the label is made on (forms and panels: ShowMess("", Me) makes it hidden, to be used later).
+        ''' the label is made on (forms and panels: ShowMess("", Me) makes it hidden, to be used later); Nothing shows nothing.
         ''' The label sits centred over its parent; an empty message hides it.
         ''' </summary>
         Public Function ShowMess(ByVal cMess As String, ByVal oHost As Control) As Label
+            If oHost Is Nothing Then Return Nothing     ' no label (modFilesOut.z_OutputLihe deletes moved records without one)
             Dim oLabel As Label = TryCast(oHost, Label)
             If oLabel Is Nothing Then
                 oLabel = New Label With {.AutoSize = True, .BorderStyle = BorderStyle.FixedSingle, .Padding = New Padding(12, 8, 12, 8),

@@ -1,0 +1,153 @@
+Imports System.Reflection
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+' Export, import, backup and restore (jobs 24, 25, 35, 37): records with attachments of the data set's student library
+' go out through forFilesOut's functions and come in through forFilesIn, backups through forBakAndRes. The dialogs
+' these jobs show on the way (choices, confirmations, the progress window's last page) are answered as a user would.
+Public Class Issue17Tests
+    Inherits DataSetBase
+
+    Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
+    Private ReadOnly za_Seen As New List(Of String)        ' title and text of every dialog answered
+    Private zc_Press As String() = {"OK", "Yes", "确定", "关闭"}
+
+    Public Sub New()
+        AddHandler zo_Answer.Tick, AddressOf z_Answer
+        zo_Answer.Start()
+        ' The libraries' table/category menus, as the main window builds them on its start (z_AddXmFlLink).
+        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
+        z_Link(StudLib)
+    End Sub
+
+    Private Sub z_Link(ByVal oWj8RowV As DataRowView)
+        Dim oItem As New ToolStripMenuItem With {.Name = "Xxk" & oWj8RowV("xxkbh").ToString, .Text = oWj8RowV("xxkmc").ToString.Trim}
+        oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", oWj8RowV, claPubunit.cjFontSize, 0)
+        modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
+    End Sub
+
+    ''' <summary>Presses the first button of zc_Press on a modal dialog and notes what it said.</summary>
+    Private Sub z_Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+            Dim oText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim cText As String = If(oText IsNot Nothing, CStr(oText.GetValue(oForm)),
+                String.Join(" ", oForm.Controls.OfType(Of TextBoxBase).Select(Function(o) o.Text)))
+            If TypeOf oForm Is forThreadMdi Then cText = CType(oForm, forThreadMdi).ediNote.Text
+            za_Seen.Add("[" & oForm.Text & "] " & cText)
+            Dim oButtons As List(Of Button) = z_Buttons(oForm)
+            For Each cPress As String In zc_Press
+                Dim oButton As Button = oButtons.FirstOrDefault(Function(o) o.Text = cPress AndAlso o.Visible)
+                If oButton IsNot Nothing Then oButton.PerformClick() : Exit For
+            Next
+        Next
+    End Sub
+
+    Private Function z_Buttons(ByVal oParent As Control) As List(Of Button)
+        Dim aList As New List(Of Button)
+        For Each oCtrl As Control In oParent.Controls
+            If TypeOf oCtrl Is Button Then aList.Add(CType(oCtrl, Button))
+            aList.AddRange(z_Buttons(oCtrl))
+        Next
+        Return aList
+    End Function
+
+    Private Function Seen(ByVal cPart As String) As Boolean
+        Return za_Seen.Any(Function(c) c.Contains(cPart))
+    End Function
+
+    Private ReadOnly Property StudLib As DataRowView
+        Get
+            Return modGloba2.shaWJ8_v(0)
+        End Get
+    End Property
+
+    ''' <summary>A new library from the student library's tables (信息库设置 → 新建), linked as at start.</summary>
+    Private Function NewLibrary(ByVal cName As String) As DataRowView
+        Dim oWj8 As DataView = modGloba2.shaWJ8_v
+        Dim cPath As String = dllCommon_cj.namFiles.UniqueDir(modGlobal.shaDataConllPath & "/LH_xxk", False)
+        Dim oRow As DataRow = modXxkEdit.NewWj8Row(modXxkEdit.z_GetNewXxkbh(), cName, cPath)
+        oWj8.Table.Rows.Add(oRow)
+        Dim oNew As DataRowView = oWj8(oWj8.Count - 1)
+        Assert.Equal("", claDatumBusi.CreateXxk(oNew, StudLib))
+        z_Link(oNew)
+        Return oNew
+    End Function
+
+    ''' <summary>输入文件 → 文件迁移 of the files cNames (each holding its name and "的成绩") into table 002 of oLib: one
+    ''' record each with its file attached. Returns the new records' keys in the order of cNames.</summary>
+    Private Function ImportFiles(ByVal oLib As DataRowView, ParamArray cNames() As String) As String()
+        Dim cDir As String = IO.Directory.CreateDirectory(zc_Root & "/in" & Guid.NewGuid.ToString("N")).FullName
+        For Each cName As String In cNames
+            IO.File.WriteAllText(cDir & "/" & cName & ".txt", cName & "的成绩")
+        Next
+        Using oForm As forFilesIn = FilesIn(oLib)
+            oForm.tex3Dire.Text = cDir
+            Call_(oForm, "z_RefreshFileList", cDir)
+            For Each oItem As ListViewItem In oForm.ListView3.Items : oItem.Selected = True : Next
+            Assert.Equal(cNames.Length, Call_(oForm, "z_InputFj"))
+        End Using
+        Dim oView As DataView = Records(oLib)
+        Return cNames.Select(Function(c) oView.Cast(Of DataRowView).Single(Function(o) o("filenames").ToString.StartsWith(c & ".txt"))("rqsj").ToString).ToArray
+    End Function
+
+    Private Function Records(ByVal oLib As DataRowView) As DataView
+        Return claDatumBusi.GetWj1View(oLib, "wj1_002", "*", "", "WJ1_C82", 1, 0)
+    End Function
+
+    Private Function FjFile(ByVal oLib As DataRowView, ByVal cRqsj As String, ByVal cName As String) As String
+        Return claDatumBusi.GetLjwjJ(oLib, "002", cRqsj) & "/" & cName & ".txt"
+    End Function
+
+    ''' <summary>A data manager on table 002 of oLib listing all its records.</summary>
+    Private Function Manager(ByVal oLib As DataRowView) As forFileMana_
+        Dim oMana As New forFileMana_
+        oMana.Wj8RowV = oLib
+        oMana.wj5RowV = claDatumBusi.GetWj5RowV(oLib, "002")
+        oMana.wj1View = Records(oLib)
+        oMana.zo_FjTextView = New cjFjTextView
+        oMana.zo_WaitMess = modNoWaitMess.ShowMess("", oMana)
+        Return oMana
+    End Function
+
+    ''' <summary>输入文件 from the main menu onto library oLib, table 002 (the combo starts at the current place).</summary>
+    Private Function FilesIn(ByVal oLib As DataRowView) As forFilesIn
+        claPubuni2.CurXxkbh = CInt(oLib("xxkbh")) : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        Dim oForm As New forFilesIn
+        oForm.Show()
+        Application.DoEvents()
+        Return oForm
+    End Function
+
+    Private Function Call_(ByVal oForm As Object, ByVal cName As String, ParamArray aArgs() As Object) As Object
+        Return oForm.GetType.GetMethod(cName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, aArgs)
+    End Function
+
+    <Fact>
+    Public Sub Job24_LihePackageCarriesRecordsAndAttachmentsIntoAnotherLibrary()
+        Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
+        Dim cPackage As String = zc_Root & "/学生.lihe"
+        ' 输出文件 → Lihe压缩包, with attachments, moving the records out.
+        Using oMana As forFileMana_ = Manager(StudLib)
+            Assert.True(modFilesOut.z_OutputLihe(StudLib, oMana.wj1View.ToTable.DefaultView, cPackage, True, True, False, oMana) > 0)
+        End Using
+        Assert.True(Seen("输出Lihe压缩包 --操作完毕"))
+        Assert.Equal(0, Records(StudLib).Count)
+        Assert.False(IO.File.Exists(FjFile(StudLib, aRqsj(0), "张三")))
+
+        ' 输入文件 → Lihe压缩包 into a new, empty library; 忽略记录标识相同的记录 (the proposed way) keeps the keys.
+        Dim oLib2 As DataRowView = NewLibrary("新信息库")
+        Using oForm As forFilesIn = FilesIn(oLib2)
+            Assert.Equal(2, Call_(oForm, "z_InputLihe", cPackage))
+            ' A file that is not a package is refused.
+            IO.File.WriteAllText(zc_Root & "/x.lihe", "不是压缩包")
+            Assert.True(CInt(Call_(oForm, "z_InputLihe", zc_Root & "/x.lihe")) <= 0)
+        End Using
+        Assert.Equal(2, Records(oLib2).Count)
+        Assert.Equal("张三的成绩", IO.File.ReadAllText(FjFile(oLib2, aRqsj(0), "张三")))
+        Assert.Equal("李四的成绩", IO.File.ReadAllText(FjFile(oLib2, aRqsj(1), "李四")))
+        ' The attachments' text index came along.
+        Assert.Equal(2, claDatumBusi.GetXxkTable("wj1_002c", oLib2, "Select * From wj1_002c Where wbnr_1c Like '%的成绩%'").Rows.Count)
+    End Sub
+End Class
