@@ -56,7 +56,6 @@ Namespace dllLihe_cj.Enums
         CopyFjToFj
         MoveFjToFj
         MoveFjFile
-        CopyLjwjJ
         DownPackFj
         DownPackLjwjJ
         FjGetDiffFiles
@@ -94,7 +93,6 @@ Namespace dllLihe_cj.Enums
         Ljwj_Modify
         TClientWork_XmDel
         TClientWork_XmXgmc
-        删除上层单位以上各级单位
         创建文件参考资料夹及其下文件
         创建文件参考资料夹及以下文件
         创建学习参考资料下的文件
@@ -102,7 +100,6 @@ Namespace dllLihe_cj.Enums
         重命名学习参考资料下的文件
         重命名学习参考资料下的文件夹
         文件夹所有文件夹和文件
-        路径文件_文件夹
         附件信息_文件内容
         附件_新建_dir
         附件_上传
@@ -115,6 +112,11 @@ Namespace dllLihe_cj.Enums
         其它_Wj2_复制附件相关的色
         其它_其它_更新数据
         其它_其它_综合用判别信息库是否注册或满额
+        ' Other names the program gives the same operations: the copy of a record's attachment folder (OperLjwjJ takes
+        ' only Copy_LJtoLJ/Move_LJtoLJ), and a batch of data changes that the automatic backup repeats (ChangeTable).
+        CopyLjwjJ = Copy_LJtoLJ
+        路径文件_文件夹 = Copy_LJtoLJ
+        删除上层单位以上各级单位 = ChangeDatum
     End Enum
 
     ''' <summary>Purpose of a library (wj6); -1 = unset. Names are shown to users.</summary>

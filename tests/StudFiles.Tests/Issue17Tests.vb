@@ -35,6 +35,7 @@ Public Class Issue17Tests
             Dim cText As String = If(oText IsNot Nothing, CStr(oText.GetValue(oForm)),
                 String.Join(" ", oForm.Controls.OfType(Of TextBoxBase).Select(Function(o) o.Text)))
             If TypeOf oForm Is forThreadMdi Then cText = CType(oForm, forThreadMdi).ediNote.Text
+            If TypeOf oForm Is forFilesOu3 Then CType(oForm, forFilesOu3).CjRadioButton1.Checked = True     ' 忽略
             za_Seen.Add("[" & oForm.Text & "] " & cText)
             Dim oButtons As List(Of Button) = z_Buttons(oForm)
             For Each cPress As String In zc_Press
@@ -106,6 +107,7 @@ Public Class Issue17Tests
         oMana.Wj8RowV = oLib
         oMana.wj5RowV = claDatumBusi.GetWj5RowV(oLib, "002")
         oMana.wj1View = Records(oLib)
+        oMana.wj1bView = claDatumBusi.GetWj1bView("wj1b", oLib, "Select * From wj1b Where bmc='002'", oMana.wj5RowV("Zdfw_m").ToString.Trim)
         oMana.zo_FjTextView = New cjFjTextView
         oMana.zo_WaitMess = modNoWaitMess.ShowMess("", oMana)
         Return oMana
@@ -149,5 +151,62 @@ Public Class Issue17Tests
         Assert.Equal("李四的成绩", IO.File.ReadAllText(FjFile(oLib2, aRqsj(1), "李四")))
         ' The attachments' text index came along.
         Assert.Equal(2, claDatumBusi.GetXxkTable("wj1_002c", oLib2, "Select * From wj1_002c Where wbnr_1c Like '%的成绩%'").Rows.Count)
+    End Sub
+
+    ''' <summary>A cell of the first sheet of an .xls, read through the program's Excel stand-in.</summary>
+    Private Function Cells(ByVal cFile As String) As String()
+        Dim oExcel As Object = CreateObject("Excel.Application")
+        Dim oSheet As Object = oExcel.Workbooks.Open(cFile).Sheets(1)
+        Dim aCells As New List(Of String)
+        For nRow As Integer = 1 To 8
+            For nCol As Integer = 1 To 4
+                aCells.Add(If(oSheet.Cells(nRow, nCol).Value, "").ToString)
+            Next
+        Next
+        oExcel.Quit()
+        Return aCells.ToArray
+    End Function
+
+    <Fact>
+    Public Sub Job24_CopyIntoLibraryAttachmentsToFolderAndExcelReport()
+        Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
+        claDatumBusi.ChangeTable(StudLib, "Update wj1_002 Set WJ1_C82='张同学' Where rqsj='" & aRqsj(0) & "'")
+        Dim oLib2 As DataRowView = NewLibrary("新信息库")
+        Using oMana As forFileMana_ = Manager(StudLib)
+            ' Into another library, with attachments; again, and the duplicates are ignored (forFilesOu3 → 忽略).
+            For i As Integer = 1 To 2
+                Assert.Equal(1, modFilesOut.z_OutputXxk(CInt(oLib2("xxkbh")), "002", "", True, False, False, True, oMana.zo_WaitMess, oMana))
+            Next
+            Assert.Equal(2, Records(oLib2).Count)
+            Assert.Equal("张三的成绩", IO.File.ReadAllText(FjFile(oLib2, Records(oLib2).Cast(Of DataRowView).Single(Function(o) o("WJ1_C82").ToString = "张同学")("rqsj").ToString, "张三")))
+            Assert.Equal(2, Records(StudLib).Count)
+
+            ' Attachments into a folder: <folder>/<rqsj>/<file>; the folder is not opened.
+            zc_Press = {"OK", "No", "确定", "关闭"}
+            Assert.Equal(1, modFilesOut.z_OutputFj(StudLib, oMana.wj1View, zc_Root & "/附件"))
+            Assert.Equal("李四的成绩", IO.File.ReadAllText(zc_Root & "/附件/" & aRqsj(1) & "/李四.txt"))
+
+            ' Excel without a template, then a template of one field saved and used.
+            Using oOut As New forFilesOut(oMana)
+                oOut.Show()
+                oOut.TabControl1.SelectedIndex = 3
+                oOut.texExcel.Text = zc_Root & "/报表.xls"
+                oOut.butConfirm.PerformClick()
+                Dim aCells() As String = Cells(zc_Root & "/报表.xls")
+                Assert.Contains("张同学", aCells)
+                For i As Integer = 0 To oOut.lstZd.Items.Count - 1
+                    oOut.lstZd.SetItemChecked(i, oOut.lstZd.Items(i).ToString = "姓名")
+                Next
+                oOut.texYbmc.Text = "名单"
+                oOut.butYbSave.PerformClick()
+                oOut.combYb.SelectedIndex = 1
+                oOut.texExcel.Text = zc_Root & "/名单.xls"
+                oOut.butConfirm.PerformClick()
+                oOut.Close()
+            End Using
+            Assert.Contains("张同学", Cells(zc_Root & "/名单.xls"))
+            ' The template keeps its name and field in wj1d.
+            Assert.Equal("WJ1_C82", claDatumBusi.GetXmTbScalar(StudLib, "Select ybgs From wj1d Where ybmc='名单'"))
+        End Using
     End Sub
 End Class
