@@ -9,6 +9,7 @@ Imports dllLihe_cj2
 ' these jobs show on the way (choices, confirmations, the progress window's last page) are answered as a user would.
 Public Class Issue17Tests
     Inherits DataSetBase
+    Implements IDisposable
 
     Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
     Private ReadOnly za_Seen As New List(Of String)        ' title and text of every dialog answered
@@ -20,6 +21,11 @@ Public Class Issue17Tests
         ' The libraries' table/category menus, as the main window builds them on its start (z_AddXmFlLink).
         modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
         z_Link(StudLib)
+    End Sub
+
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        zo_Answer.Dispose()
+        MyBase.Dispose()
     End Sub
 
     Private Sub z_Link(ByVal oWj8RowV As DataRowView)
@@ -208,5 +214,49 @@ Public Class Issue17Tests
             ' The template keeps its name and field in wj1d.
             Assert.Equal("WJ1_C82", claDatumBusi.GetXmTbScalar(StudLib, "Select ybgs From wj1d Where ybmc='名单'"))
         End Using
+    End Sub
+
+    ''' <summary>备份与恢复 opened from the main menu (modeless here), on the library oLib.</summary>
+    Private Function BakAndRes(ByVal oLib As DataRowView) As forBakAndRes
+        claPubuni2.CurXxkbh = CInt(oLib("xxkbh"))
+        Dim oForm As New forBakAndRes
+        oForm.Show()
+        Application.DoEvents()
+        Return oForm
+    End Function
+
+    Private Function Entries(ByVal cFolder As String) As String()
+        Return IO.Directory.GetFileSystemEntries(cFolder, "*", IO.SearchOption.AllDirectories).Select(Function(c) c.Substring(cFolder.Length)).OrderBy(Function(c) c).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Job35_FullBackupWithAttachmentsRestoresIntoAnotherLibrary()
+        Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
+        Dim cBackup As String = StudLib("xxklj").ToString & "_BackUp"
+        ' 备份数据: 全部备份, 包括附件, to the proposed folder <library>_BackUp.
+        Using oForm As forBakAndRes = BakAndRes(StudLib)
+            Assert.Equal(cBackup, oForm.CjFolderBrowser11.texDirectory.Text)
+            oForm.Radi11All.Checked = True
+            oForm.checInclFj1.Checked = True
+            oForm.butBack.PerformClick()
+        End Using
+        Assert.True(Seen("操作完毕"), String.Join(vbLf, za_Seen))
+        Assert.Contains("/Slwl_fj/Ljwj_002/" & aRqsj(0) & "/张三.txt", Entries(cBackup))
+        Assert.Contains("/Slwl_wj.sdf", Entries(cBackup))
+        ' Issue 8: the data set, its libraries and the backup are nested folders, no name holds "\".
+        Assert.Empty(IO.Directory.GetFileSystemEntries(zc_Root, "*", IO.SearchOption.AllDirectories).Where(Function(c) c.Contains("\")))
+        Assert.Equal("<Sjjlj>/学生档案库_BackUp", claDatumBusi.GetJlScalar("Select bfklj From wj8 Where xxkbh=1").ToString)
+        Assert.True(CDate(claDatumBusi.GetJlScalar("Select bfrq From wj8 Where xxkbh=1")) > #1/1/2000#)
+
+        ' 恢复数据 into another library from that backup folder, with attachments (z_Restore, after its questions; the
+        ' main window's library links it then renews are not here).
+        Dim oLib2 As DataRowView = NewLibrary("新信息库")
+        Using oForm As forBakAndRes = BakAndRes(StudLib)
+            oForm.TabControl1.SelectedIndex = 1
+            oForm.checInclFj2.Checked = True
+            Assert.Equal("", Call_(oForm, "z_RestoreXxk", oLib2, cBackup))
+        End Using
+        Assert.Equal(2, Records(oLib2).Count)
+        Assert.Equal("李四的成绩", IO.File.ReadAllText(FjFile(oLib2, aRqsj(1), "李四")))
     End Sub
 End Class
