@@ -885,7 +885,7 @@ Public Class forBakAndRes
             End If
         Else
             '修改了备份库
-            If oWj8RowV("zdbf") = 1 Then
+            If CBool(oWj8RowV("zdbf")) Then     ' a bit column: True = 1 is False in VB (True is -1)
                 oWj8RowV("zdbf") = 0
                 cSetfild &= "zdbf=0, "
 

@@ -50,12 +50,15 @@ Public Class modAutoBackup_s
         If nDetail = Enums.DatumOperDetail.AutoBackup_file OrElse nDetail = Enums.DatumOperDetail.AutoBackup_dir Then
             cSource = cFjFile
             cTarget = cTargetFile
-        ElseIf nDetail = Enums.DatumOperDetail.TClientWork_XmDel OrElse nDetail = Enums.DatumOperDetail.TClientWork_XmXgmc Then
+        ElseIf nDetail = Enums.DatumOperDetail.TClientWork_XmDel OrElse nDetail = Enums.DatumOperDetail.TClientWork_XmXgmc OrElse nDetail = Enums.DatumOperDetail.DelFjFile Then
             cSource = cTargetFile
             cTarget = ""
-        Else
+        ElseIf cFjFile.Contains("~,~") Then
             cSource = namStrings.GetFgfLeft(cTargetFile, "~,~")
             cTarget = namStrings.GetFgfRight(cTargetFile, "~,~")
+        Else    ' one file or folder added, copied or changed in the library: its copy in the backup follows
+            cSource = cFjFile
+            cTarget = cTargetFile
         End If
 
         cResult = modFileSystem.FileSysOperation(cSource, cTarget, nDetail, True)

@@ -35,7 +35,7 @@ Namespace dllLihe_cj
                         End If
 
                     Case DatumOperDetail.Move_LjToFile, DatumOperDetail.Move_LJtoLJ, DatumOperDetail.MoveOut, DatumOperDetail.MoveFjFile,
-                         DatumOperDetail.MoveFjToFj, DatumOperDetail.Ljwj_Modify
+                         DatumOperDetail.MoveFjToFj
                         z_Move(cSource, cTarget, lOverWrite)
 
                     Case DatumOperDetail.SysFileRename, DatumOperDetail.Rename, DatumOperDetail.Renamee

@@ -259,4 +259,47 @@ Public Class Issue17Tests
         Assert.Equal(2, Records(oLib2).Count)
         Assert.Equal("李四的成绩", IO.File.ReadAllText(FjFile(oLib2, aRqsj(1), "李四")))
     End Sub
+
+    ''' <summary>A full backup with attachments of the student library, then 自动备份 ticked (备份与恢复).</summary>
+    Private Function AutoBackupOn() As String
+        Using oForm As forBakAndRes = BakAndRes(StudLib)
+            oForm.Radi11All.Checked = True
+            oForm.checInclFj1.Checked = True
+            oForm.butBack.PerformClick()
+        End Using
+        Using oForm As forBakAndRes = BakAndRes(StudLib)
+            oForm.checZdbf.Checked = True
+            Call_(oForm, "checZdbf_Click", oForm.checZdbf, EventArgs.Empty)
+        End Using
+        Assert.True(CBool(claDatumBusi.GetJlScalar("Select zdbf From wj8 Where xxkbh=1")))
+        Return StudLib("bfklj").ToString
+    End Function
+
+    <Fact>
+    Public Sub Job37_AutomaticBackupFollowsNewRecordsAndAttachments()
+        ImportFiles(StudLib, "张三")
+        Dim cBackup As String = AutoBackupOn()
+        ' A record added afterwards, with its attachment, is repeated in the backup at once.
+        Dim cRqsj As String = ImportFiles(StudLib, "王五")(0)
+        Assert.Equal("王五的成绩", IO.File.ReadAllText(cBackup & "/Slwl_fj/Ljwj_002/" & cRqsj & "/王五.txt"))
+        Assert.Equal(2, CInt(DatumDea_s.ExeScalar(cBackup & "/Slwl_wj.sdf", "Select Count(*) From wj1_002")))
+        ' On exit (MainMdiForm_FormClosing) only SQL Server libraries are backed up; this one is kept up to date as above.
+        Assert.Equal("", modBackup.z_AutoBackUp(StudLib))
+    End Sub
+
+    <Fact>
+    Public Sub RestoreFromAnotherLibraryEndsAutomaticBackup()
+        ImportFiles(StudLib, "张三")
+        Dim cBackup As String = AutoBackupOn()
+        Dim oLib2 As DataRowView = NewLibrary("新信息库")
+        ' Restored from another library's folder, the old backup no longer matches: automatic backup goes off (the
+        ' offer to delete the old backup is declined).
+        zc_Press = {"OK", "No", "确定", "关闭"}
+        Using oForm As forBakAndRes = BakAndRes(StudLib)
+            Assert.Equal("", Call_(oForm, "z_RestoreXxk", StudLib, oLib2("xxklj").ToString))
+        End Using
+        Assert.Equal(0, Records(StudLib).Count)
+        Assert.False(CBool(claDatumBusi.GetJlScalar("Select zdbf From wj8 Where xxkbh=1")))
+        Assert.True(IO.Directory.Exists(cBackup))
+    End Sub
 End Class
