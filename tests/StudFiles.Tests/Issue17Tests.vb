@@ -302,4 +302,28 @@ Public Class Issue17Tests
         Assert.False(CBool(claDatumBusi.GetJlScalar("Select zdbf From wj8 Where xxkbh=1")))
         Assert.True(IO.Directory.Exists(cBackup))
     End Sub
+
+    <Fact>
+    Public Sub Job25_ExcelSheetOfScoresBecomesChildRecords()
+        Dim cRqsj As String = ImportFiles(StudLib, "张三")(0)
+        ' The score table 903 below table 002, with the fields the Excel表 import fills (subject WJ1_C01, score WJ1_I02).
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {DataBase.Wj1CreateStr(Nothing, "903"), "ALTER TABLE wj1_903 ADD bmc_p nvarchar(3)",
+            "ALTER TABLE wj1_903 ADD " & DataBase.Wj1FNameType("WJ1_C01", 20), "ALTER TABLE wj1_903 ADD " & DataBase.Wj1FNameType("WJ1_I02", 0)},
+            Enums.DatumOperDetail.enm2_DdWj))
+        ' The sheet: the subjects across row 1, the record's key (记录标识) last; one row per record.
+        Dim cFile As String = zc_Root & "/成绩.xls"
+        Dim oExcel As Object = CreateObject("Excel.Application")
+        Dim oSheet As Object = oExcel.Workbooks.Add().Sheets(1)
+        oSheet.Cells(1, 1).Value = "数学" : oSheet.Cells(1, 2).Value = "语文" : oSheet.Cells(1, 3).Value = "记录标识"
+        oSheet.Cells(2, 1).Value = 90 : oSheet.Cells(2, 2).Value = 80 : oSheet.Cells(2, 3).Value = cRqsj
+        oExcel.ActiveWorkbook.SaveAs(cFile)
+        oExcel.Quit()
+        Using oForm As forFilesIn = FilesIn(StudLib)
+            oForm.TabControl1.SelectedIndex = 1
+            oForm.numRowStart.Value = 1
+            Assert.Equal(1, Call_(oForm, "z_InputExce_903", cFile))
+        End Using
+        Dim oScores As DataTable = claDatumBusi.GetXxkTable("wj1_903", StudLib, "Select * From wj1_903 Order By WJ1_C01")
+        Assert.Equal({"数学 90 " & cRqsj, "语文 80 " & cRqsj}, oScores.Rows.Cast(Of DataRow).Select(Function(o) o("WJ1_C01").ToString & " " & CInt(o("WJ1_I02")) & " " & o("rqsj_p").ToString).OrderBy(Function(c) c).ToArray)
+    End Sub
 End Class
