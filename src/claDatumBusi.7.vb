@@ -384,12 +384,10 @@ Partial Public Class claDatumBusi
 
         Dim cLjwjPath, cXxkMM As String
         Dim struXxkLj As struXxkLj
-        Dim tCreateTime As Date
         Dim tWriteTime As Date = File.GetLastWriteTime(cLocalFile)
-        tCreateTime = File.GetCreationTime(cLocalFile)
 
-        '文件未被修改过----
-        If DateToStr_s(tWriteTime) = DateToStr_s(tCreateTime) OrElse tWriteTime < tOldTime Then Exit Function
+        '文件未被修改过----（不比创建时间：Mono 在 Linux 上把它报为最后修改时间）
+        If tWriteTime < tOldTime Then Exit Function
 
         cXxkMM = z_GetXxkMM(oWj8RowV)
         struXxkLj = SplitXxkLj(oWj8RowV)

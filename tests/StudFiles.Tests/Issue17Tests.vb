@@ -193,26 +193,26 @@ Public Class Issue17Tests
             Assert.Equal("李四的成绩", IO.File.ReadAllText(zc_Root & "/附件/" & aRqsj(1) & "/李四.txt"))
 
             ' Excel without a template, then a template of one field saved and used.
-            Using oOut As New forFilesOut(oMana)
-                oOut.Show()
-                oOut.TabControl1.SelectedIndex = 3
-                oOut.texExcel.Text = zc_Root & "/报表.xls"
-                oOut.butConfirm.PerformClick()
-                Dim aCells() As String = Cells(zc_Root & "/报表.xls")
-                Assert.Contains("张同学", aCells)
-                For i As Integer = 0 To oOut.lstZd.Items.Count - 1
-                    oOut.lstZd.SetItemChecked(i, oOut.lstZd.Items(i).ToString = "姓名")
-                Next
-                oOut.texYbmc.Text = "名单"
-                oOut.butYbSave.PerformClick()
-                oOut.combYb.SelectedIndex = 1
-                oOut.texExcel.Text = zc_Root & "/名单.xls"
-                oOut.butConfirm.PerformClick()
-                oOut.Close()
-            End Using
-            Assert.Contains("张同学", Cells(zc_Root & "/名单.xls"))
-            ' The template keeps its name and field in wj1d.
+            For Each cFile As String In {"报表", "名单"}
+                Using oOut As New forFilesOut(oMana)
+                    oOut.Show()
+                    oOut.TabControl1.SelectedIndex = 3
+                    If cFile = "名单" Then
+                        For i As Integer = 0 To oOut.lstZd.Items.Count - 1
+                            oOut.lstZd.SetItemChecked(i, oOut.lstZd.Items(i).ToString = "姓名")
+                        Next
+                        oOut.texYbmc.Text = "名单"
+                        oOut.butYbSave.PerformClick()
+                        oOut.combYb.SelectedIndex = 1
+                    End If
+                    oOut.texExcel.Text = zc_Root & "/" & cFile & ".xls"
+                    oOut.butConfirm.PerformClick()      ' the form closes after the output
+                End Using
+                Assert.Contains("张同学", Cells(zc_Root & "/" & cFile & ".xls"))
+            Next
+            ' The template keeps its name and field in wj1d, its workbook goes to the library on closing.
             Assert.Equal("WJ1_C82", claDatumBusi.GetXmTbScalar(StudLib, "Select ybgs From wj1d Where ybmc='名单'"))
+            Assert.True(IO.File.Exists(modBmc_Xmml.BmcToLjwjPath(StudLib("xxklj").ToString, "002") & "/ReportMod_1.xls"))
         End Using
     End Sub
 
