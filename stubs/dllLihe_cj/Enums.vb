@@ -184,7 +184,7 @@ Namespace dllLihe_cj.Enums
     Public Enum SjkTYpe
         SqlCe = 1
         enmSdf = 1
-        SQLeTabl = 1
+        SQLeTabl = 2     ' a SQL Server library (forBakAndRes restores it from Slwl_wj.Bakmdf or by rows, not by copying the file)
         Access = 1
         AccessType = 1
         accessfile = 1
