@@ -273,6 +273,10 @@ Partial Class forFilesIn
         '
         'ImageList1
         '
+        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImageList1.Images.SetKeyName(0, "CLSDFOLD.ICO")
+        Me.ImageList1.Images.SetKeyName(1, "file.ico")
         '
         'CjEditBox3
         '
