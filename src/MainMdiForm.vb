@@ -740,11 +740,10 @@ Public Class MainMdiForm
                 End If
 
                 If llCheRg Then
-                    If z_IsRemindXxk(loSetDcTb, ldRowView.Item("xxkbh")) Then
-                        Call z_AddXmFlLink(loLabel_a, 1)
-                    Else
-                        Call z_AddXmFlLink(loLabel_a, 0)
-                    End If
+                    ' The menus are made on the window's thread: Mono ties a window to the thread that makes it,
+                    ' and a menu made here would never be drawn (it showed blank at (0,0)).
+                    Dim lnFlag As Integer = If(z_IsRemindXxk(loSetDcTb, ldRowView.Item("xxkbh")), 1, 0)
+                    Me.Invoke(Sub() z_AddXmFlLink(loLabel_a, lnFlag))
                 End If
             Next
         Next

@@ -59,6 +59,24 @@ Public Class modXxkCMStripCrea
                 Me.Font = New Font(claPubunit.cjFontType, nFontSize)
             End If
         End Sub
+        ' The Closing handlers read the pick from the Selected flags as Windows leaves them: the item whose submenu is
+        ' open stays selected, and a click closes the open menu path from its first shown menu. Mono does neither (it
+        ' unselects that item, and closes only up to the library strip, which is never shown), so both are done here.
+        Protected Overrides Sub OnClosing(ByVal e As ToolStripDropDownClosingEventArgs)
+            For Each oItem As ToolStripMenuItem In Me.Items.OfType(Of ToolStripMenuItem)()
+                If oItem.HasDropDownItems AndAlso oItem.DropDown.Visible AndAlso Not oItem.Selected Then oItem.Select()
+            Next
+            MyBase.OnClosing(e)
+        End Sub
+        Protected Overrides Sub OnItemClicked(ByVal e As ToolStripItemClickedEventArgs)
+            MyBase.OnItemClicked(e)
+            If TypeOf e.ClickedItem Is ToolStripMenuItem AndAlso CType(e.ClickedItem, ToolStripMenuItem).HasDropDownItems Then Return
+            Dim oFirst As ToolStripDropDown = Me
+            Do While oFirst.OwnerItem IsNot Nothing AndAlso TypeOf oFirst.OwnerItem.Owner Is ToolStripDropDown AndAlso oFirst.OwnerItem.Owner.Visible
+                oFirst = oFirst.OwnerItem.Owner
+            Loop
+            oFirst.Close(ToolStripDropDownCloseReason.ItemClicked)
+        End Sub
     End Class
     Public Shared Function CreaFl_CMStrip(ByVal nFontSize As Single, ByVal cBmc As String, _
     ByVal oWj2View As DataView) _
