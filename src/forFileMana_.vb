@@ -597,11 +597,12 @@ Partial Public Class forFileMana_
         Dim nPageRowCount As Integer = CjWj1Grid1.Rows.Count
         Dim oRowGrid As DataGridViewRow
 
-        ' Every grid row must be bound to a DataRowView with a rowfcolor value.
+        ' Every grid row must be bound to a DataRowView with a rowfcolor value. Black is stored as 0, so the colour is
+        ' made opaque (Windows draws grid text without alpha, Mono would draw it invisible).
         For nRowNu = 0 To nPageRowCount - 1
             oRowGrid = CjWj1Grid1.Rows(nRowNu)
             oWj1RowV = oRowGrid.DataBoundItem
-            oRowGrid.DefaultCellStyle.ForeColor = Color.FromArgb(oWj1RowV.Item("rowfcolor"))
+            oRowGrid.DefaultCellStyle.ForeColor = Color.FromArgb(255, Color.FromArgb(oWj1RowV.Item("rowfcolor")))
         Next
     End Sub
     '更新单行颜色
@@ -614,7 +615,7 @@ Partial Public Class forFileMana_
             If modFileManager.z_CheckWjnrQx(oWj1RowV.Row, False) > 0 Then
                 GridRow1.DefaultCellStyle.ForeColor = Color.DarkGray
             Else
-                GridRow1.DefaultCellStyle.ForeColor = Color.FromArgb(oWj1RowV.Item("rowfcolor"))
+                GridRow1.DefaultCellStyle.ForeColor = Color.FromArgb(255, Color.FromArgb(oWj1RowV.Item("rowfcolor")))
             End If
 
             If oWj1RowV.Row.Table.Columns.Contains("Tmp_FonStyle") AndAlso oWj1RowV.Item("Tmp_FonStyle") = 1 Then

@@ -118,7 +118,7 @@ Public Class modFileManager
                     ' Recolours the current grid row of the current file form, so the row checked
                     ' here is expected to be that one.
                     Dim oDtgrRow As DataGridViewRow = forFileMana_.zo_FileMana_cur.CjWj1Grid1.CurrentRow
-                    oDtgrRow.DefaultCellStyle.ForeColor = Color.FromArgb(oWj1Row.Item("rowfcolor"))
+                    oDtgrRow.DefaultCellStyle.ForeColor = Color.FromArgb(255, Color.FromArgb(oWj1Row.Item("rowfcolor")))
 
                     '扩展色彩按判断是否成功，应该只由 wjzy 确定，改原判断的 wj5_O.ckpl！
                     '按逻辑是，如果有权限，且有 wjzy 则已经获取到内容，应该显示更新内容！
