@@ -1,0 +1,102 @@
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+' Issue 15: the main panel's library links, the data manager, search, saved searches, bookmarks, reminders and refresh,
+' through the main window and the forms as the program joins them, on the data set's student library (table 002).
+Public Class Issue15Tests
+    Inherits DataSetBase
+    Implements IDisposable
+
+    Private ReadOnly Forms As StudFiles.My.MyProject.MyForms = StudFiles.My.MyProject.Forms
+
+    Private ReadOnly Property StudLib As DataRowView
+        Get
+            Return modGloba2.shaWJ8_v(0)
+        End Get
+    End Property
+
+    Private Function AddRecord(ByVal cNo As String, ByVal cName As String, ByVal cNote As String) As DataRow
+        Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
+        oRow("bmc") = "002" : oRow("WJ1_C81") = cNo : oRow("WJ1_C82") = cName : oRow("wjzy") = cNote
+        Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        Return oRow
+    End Function
+
+    ''' <summary>The start's link pass (MainMdiForm.z_Shown → z_ShowXxkNew): labels drawn, libraries connected on the
+    ''' background thread, whose calls back into the window are served here.</summary>
+    Private Sub LinkLibraries()
+        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
+        Forms.MainMdiForm.zo_WaitMess = modNoWaitMess.ShowMess("", Forms.MainMdiForm)
+        Dim hWindow As IntPtr = Forms.MainMdiForm.Handle     ' the main window exists, as after the start
+        Forms.MainMdiForm.z_ShowXxkNew()
+        Do While Forms.MainMdiForm.zo_AsyncThread.IsAlive
+            Application.DoEvents()
+        Loop
+    End Sub
+
+    ''' <summary>The data manager on the student table as modSearCondi.OpenWjglq shows it, here outside the (hidden) main
+    ''' window, where Mono would hold an MDI child back.</summary>
+    Private Function OpenManager(ByVal cSearUnique As String) As forFileManager
+        If modGloba2.shaXxkFlCMStrip Is Nothing Then LinkLibraries()
+        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        modGloba2.shaSearUnique = cSearUnique
+        zo_Mana = New forFileManager
+        zo_Mana.Show()
+        Application.DoEvents()
+        Return zo_Mana
+    End Function
+    Private zo_Mana As forFileManager
+
+    Private Function GridNames(ByVal oMana As forFileMana_) As String
+        Return String.Join(",", oMana.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C82").ToString.Trim))
+    End Function
+
+    Private Sub DisposeForms() Implements IDisposable.Dispose
+        If zo_Mana IsNot Nothing Then zo_Mana.Dispose()
+        Forms.forFileManager = Nothing
+        Forms.MainMdiForm = Nothing
+        modGloba2.shaXxkFlCMStrip = Nothing
+        MyBase.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub LinkMenuOpensTheDataManagerOnTheCategory()
+        LinkLibraries()
+        Dim oLabel As cjLabel_a = Forms.MainMdiForm.Panel1.Controls("MFormXxkList_1")
+        Assert.True(oLabel.Enabled)
+        ' The menus are made on the window's thread: made on the link thread, Mono never drew them.
+        Dim oXmFl As modXxkCMStripCrea.claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(1)
+        Assert.False(oXmFl.InvokeRequired)
+
+        ' Click the label, point at the table, click the category 不分类型 (a mouse click raises ItemClicked).
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLabel.Label1, {EventArgs.Empty})
+        Dim oXmItem As ToolStripMenuItem = oXmFl.Items("XM002")
+        oXmItem.Select()
+        oXmItem.ShowDropDown()
+        Dim oFlItem As ToolStripItem = oXmItem.DropDownItems("FL")
+        oFlItem.Select()
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oXmItem.DropDown, {New ToolStripItemClickedEventArgs(oFlItem)})
+        Application.DoEvents()
+
+        ' The menu closed and the data manager was opened (OpenWjglq) on library 1, table 002, category 不分类型.
+        Assert.False(oXmFl.Visible)
+        Assert.Same(Forms.MainMdiForm, Forms.forFileManager.MdiParent)
+        Assert.Equal({1, "002", ""}, {claPubuni2.CurXxkbh, claPubuni2.CurBmc, claPubuni2.Curwjfl})
+    End Sub
+    <Fact>
+    Public Sub DataManagerShowsTheRecordsAndTheRemark()
+        Const cNote As String = "<P>评语：<B>优秀</B></P>"
+        AddRecord("2024001", "张三", cNote)
+        AddRecord("2024002", "李四", "")
+        Dim oMana As forFileManager = OpenManager("--NO")
+        Assert.Equal({"学号", "姓名"}, oMana.CjWj1Grid1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText))
+        Assert.Equal("张三,李四", GridNames(oMana))
+        Assert.Equal(" 1/2", oMana.tssCount.Text)
+        ' Text without a chosen colour (rowfcolor 0) is black, not transparent.
+        Assert.All(oMana.CjWj1Grid1.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(Color.Black.ToArgb, r.DefaultCellStyle.ForeColor.ToArgb))
+        ' The first record's remark in the preview pane, through the browser stand-in, as it was saved.
+        Assert.Equal(cNote, oMana.zo_DhtmlBrowse.CjWebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml)
+    End Sub
+End Class
