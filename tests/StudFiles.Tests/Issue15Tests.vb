@@ -49,6 +49,20 @@ Public Class Issue15Tests
     End Function
     Private zo_Mana As forFileManager
 
+    ''' <summary>数据检索 (forSearchFile) on the student table with one condition: nField 0 = full text (fields, remarks,
+    ''' attachments), 1 = 学号, 2 = 姓名; 确定 stores it (SearRecno, SCondi) and hands its key on in shaSearUnique.</summary>
+    Private Function Search(ByVal nField As Integer, ByVal cText As String) As String
+        Using oSear As New forSearchFile(1, "002", "", 0)
+            oSear.Show()
+            oSear.CjCheckBox1.Checked = True
+            Dim oCond As cjSCondition = oSear.CjSCondition_a1.CjSCondition1
+            oCond.CjComboBox1.SelectedIndex = nField
+            oCond.Controls.OfType(Of cjCombTex_zf)().First.CjTextBox1.Text = cText
+            oSear.butConfirm.PerformClick()
+        End Using
+        Return modGloba2.shaSearUnique
+    End Function
+
     Private Function GridNames(ByVal oMana As forFileMana_) As String
         Return String.Join(",", oMana.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C82").ToString.Trim))
     End Function
@@ -98,5 +112,33 @@ Public Class Issue15Tests
         Assert.All(oMana.CjWj1Grid1.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(Color.Black.ToArgb, r.DefaultCellStyle.ForeColor.ToArgb))
         ' The first record's remark in the preview pane, through the browser stand-in, as it was saved.
         Assert.Equal(cNote, oMana.zo_DhtmlBrowse.CjWebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml)
+    End Sub
+    <Fact>
+    Public Sub SearchShowsExactlyTheMatchingRecords()
+        AddRecord("2024001", "张三", "") : AddRecord("2024002", "李四", "") : AddRecord("2023005", "王五", "<P>转学</P>")
+        LinkLibraries()
+        Dim cKey As String = Search(1, "2024")
+        Dim oMana As forFileManager = OpenManager(cKey)
+        Assert.Equal("张三,李四", GridNames(oMana))
+        Assert.Equal("（学号→ 2024）", oMana.zo_SearRow("jstjms"))
+        ' Full text reaches the remarks.
+        oMana.Dispose()
+        Assert.Equal("王五", GridNames(OpenManager(Search(0, "转学"))))
+    End Sub
+
+    <Fact>
+    Public Sub SavedSearchesAreListedNewestFirstAndRerun()
+        AddRecord("2024001", "张三", "") : AddRecord("2023005", "王五", "")
+        LinkLibraries()
+        Dim cOld As String = Search(1, "2024")
+        Threading.Thread.Sleep(1100)        ' CreaDate is kept to the second
+        Search(2, "王")
+        ' The 数据管理器 dropdown as the start builds it; picking the older search opens the data manager on it.
+        modSearCondi.CreaJsjlStrip()
+        Dim oItems As ToolStripItemCollection = Forms.MainMdiForm.M1WJGLQ.DropDownItems
+        Assert.Equal({"学生档案库→学生档案→不分类型→（姓名→ 王）", "学生档案库→学生档案→不分类型→（学号→ 2024）"}, oItems.Cast(Of ToolStripItem).Select(Function(o) o.Text))
+        oItems(1).PerformClick()
+        Assert.Equal(cOld, modGloba2.shaSearUnique)
+        Assert.Equal("张三", GridNames(OpenManager(modGloba2.shaSearUnique)))
     End Sub
 End Class
