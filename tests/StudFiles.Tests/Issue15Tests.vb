@@ -141,4 +141,24 @@ Public Class Issue15Tests
         Assert.Equal(cOld, modGloba2.shaSearUnique)
         Assert.Equal("张三", GridNames(OpenManager(modGloba2.shaSearUnique)))
     End Sub
+    <Fact>
+    Public Sub BookmarksCopyTheSelectedRecordsAndFollowTheirSource()
+        ' The library's bookmark table 998, which no shipped template has (see the report).
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Insert Into wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) Values ('998', '书签', 998, '000000000000000998', '', 0, 0, 0, 0, '')"}, Enums.DatumOperDetail.enm2_DdWj))
+        Dim cRqsj As String = AddRecord("2024001", "张三", "")("rqsj")
+        AddRecord("2024002", "李四", "")
+        Dim oMana As forFileManager = OpenManager("--NO")
+        Assert.True(Forms.MainMdiForm.M2BookMark.Enabled)
+        ' 加入书签 on the selected row, as M2BookMark_Click hands the selection on.
+        oMana.CjWj1Grid1.ClearSelection()
+        oMana.CjWj1Grid1.Rows(0).Selected = True
+        Assert.Equal(1, claDatumBusi.AddReco_Sq(oMana.Wj8RowV, oMana.GetSeleDtView()))
+        Assert.Equal(1, claDatumBusi.GetJlTable("wj1_1", "Select * From wj1_1").Rows.Count)
+        ' The source record is edited later (修改数据 sets wj1mtime); table 998 (picked as a link picks it) shows the bookmark as it is now.
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Update wj1_002 Set WJ1_C82='张三丰', wj1mtime='2030-01-02 03:04:05' Where rqsj='" & cRqsj & "'"}, Enums.DatumOperDetail.enm2_DdWj))
+        modGloba2.shaSearUnique = "--NO"
+        oMana.z_ChangeXxk(1, "998", "")
+        Assert.Equal("张三丰", GridNames(oMana))
+        Assert.False(Forms.MainMdiForm.M2BookMark.Enabled)
+    End Sub
 End Class
