@@ -161,4 +161,41 @@ Public Class Issue15Tests
         Assert.Equal("张三丰", GridNames(oMana))
         Assert.False(Forms.MainMdiForm.M2BookMark.Enabled)
     End Sub
+    <Fact>
+    Public Sub ReminderWindowShowsTheRecordsThatAreDue()
+        ' The table gets a title and a reminder date (表字段 → 添加 → 字符型/日期型), two records, one due.
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"ALTER TABLE wj1_002 ADD " & DataBase.Wj1FNameType("WJ1_C01", 120),
+            "ALTER TABLE wj1_002 ADD " & DataBase.Wj1FNameType("WJ1_Tsta", 0),
+            "Insert Into Wj1b (bmc, sx_mc, sx_zd, uniquekey, sx_bz, sx_sx, sx_cd, sx_kd, sx_yh, sx_tp) Values ('002', '标题', 'WJ1_C01', '000000000000000101', '', 3, 120, 200, 0, 0)",
+            "Insert Into Wj1b (bmc, sx_mc, sx_zd, uniquekey, sx_bz, sx_sx, sx_cd, sx_kd, sx_yh, sx_tp) Values ('002', '提醒开始时间', 'WJ1_Tsta', '000000000000000102', '', 4, 8, 140, 0, 0)"}, Enums.DatumOperDetail.enm2_DdWj))
+        For Each oRec In {({"张三", "家访"}, Now.AddDays(-1)), ({"李四", "体检"}, Now.AddYears(1))}
+            Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
+            oRow("bmc") = "002" : oRow("WJ1_C82") = oRec.Item1(0) : oRow("WJ1_C01") = oRec.Item1(1) : oRow("WJ1_Tsta") = oRec.Item2
+            Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        Next
+        LinkLibraries()
+
+        ' 设置 → 添加: the date field chosen for the student table (forFileManaRemin_2), stored as 确定 stores it.
+        Dim aRq As String()
+        Using oPick As New forFileManaRemin_2(1, "002", "WJ1_Tsta")
+            aRq = oPick.z_GetValue_rq()
+        End Using
+        Assert.Equal({"提醒开始时间", "WJ1_Tsta", ""}, aRq)
+        Dim oSet As New DataTable
+        For Each cCol As String In {"Xxkmc", "xxkbh", "Bxm", "bmc", "QuerRq_mc", "QuerRq_zd", "EndRq_zd"}
+            oSet.Columns.Add(cCol, If(cCol = "xxkbh", GetType(Integer), GetType(String)))
+        Next
+        oSet.Rows.Add("学生档案库", 1, "学生档案", "002", aRq(0), aRq(1), aRq(2))
+        modXmlFile.TableToXml(oSet, modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.xml")
+
+        ' 帮助 → 近期信息窗.
+        Assert.True(modFileManaRemind.z_FileManaRemind(2))
+        Application.DoEvents()
+        Try
+            Assert.Equal({"家访"}, Forms.forFileManaRemind.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C01").ToString.Trim))
+        Finally
+            Forms.forFileManaRemind.Close()
+            Forms.forFileManaRemind = Nothing
+        End Try
+    End Sub
 End Class
