@@ -198,4 +198,28 @@ Public Class Issue15Tests
             Forms.forFileManaRemind = Nothing
         End Try
     End Sub
+    <Fact>
+    Public Sub RefreshRebuildsTheLinksStruckOutAndDisabled()
+        LinkLibraries()
+        Dim oLabel As cjLabel_a = Forms.MainMdiForm.Panel1.Controls("MFormXxkList_1")
+        Dim Refresh As Action = Sub()
+                                    Forms.MainMdiForm.M3Refresh.PerformClick()      ' no data manager: the links are rebuilt
+                                    Do While Forms.MainMdiForm.zo_AsyncThread.IsAlive
+                                        Application.DoEvents()
+                                    Loop
+                                    oLabel = Forms.MainMdiForm.Panel1.Controls("MFormXxkList_1")
+                                End Sub
+        ' A library set not to connect by itself (ConnState_n) is struck out; a click connects it.
+        StudLib("ConnState_n") = 1 : StudLib("Tmp_nConn") = DBNull.Value
+        Refresh()
+        Assert.True(oLabel.Enabled AndAlso oLabel.Label1.Font.Strikeout)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLabel.Label1, {EventArgs.Empty})
+        Dim oXmFl As modXxkCMStripCrea.claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(1)
+        Assert.True(oXmFl.Visible AndAlso oLabel.Label1.Font.Bold)
+        oXmFl.Close()
+        ' A library whose folder is gone is disabled.
+        StudLib("ConnState_n") = 0 : StudLib("xxklj") = zc_Root & "/不存在"
+        Refresh()
+        Assert.False(oLabel.Enabled)
+    End Sub
 End Class
