@@ -820,6 +820,8 @@ Partial Public Class cjXxkFlCombo
         zo_XmItem = Nothing
 
         If oCMStrip IsNot Nothing Then
+            ' The combo's own list is closed first: Mono can leave it open under the strip, holding the mouse.
+            oComboBox.DroppedDown = False
             ' The strip opens just below the combo.
             oCMStrip.Show(oComboBox, New Point(0, oComboBox.Height))
             oCMStrip.Focus()

@@ -363,6 +363,8 @@ Public Class cjXxkXmCombo : Inherits System.Windows.Forms.UserControl
         zo_XxkItem = Nothing
         zo_XmItem = Nothing
         If oCMStrip IsNot Nothing Then
+            ' The combo's own list is closed first: Mono can leave it open under the strip, holding the mouse.
+            oComboBox.DroppedDown = False
             oCMStrip.Show(oComboBox, _
             New System.Drawing.Point(0, oComboBox.Height))
             oCMStrip.Focus()
