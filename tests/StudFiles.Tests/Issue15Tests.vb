@@ -63,6 +63,12 @@ Public Class Issue15Tests
         Return modGloba2.shaSearUnique
     End Function
 
+    ''' <summary>A mouse click on a control (its Click event), also where PerformClick would refuse a control of a form
+    ''' that is not on the screen.</summary>
+    Private Shared Sub Click(ByVal oCtrl As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oCtrl, {EventArgs.Empty})
+    End Sub
+
     Private Function GridNames(ByVal oMana As forFileMana_) As String
         Return String.Join(",", oMana.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C82").ToString.Trim))
     End Function
@@ -85,7 +91,7 @@ Public Class Issue15Tests
         Assert.False(oXmFl.InvokeRequired)
 
         ' Click the label, point at the table, click the category 不分类型 (a mouse click raises ItemClicked).
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLabel.Label1, {EventArgs.Empty})
+        Click(oLabel.Label1)
         Dim oXmItem As ToolStripMenuItem = oXmFl.Items("XM002")
         oXmItem.Select()
         oXmItem.ShowDropDown()
@@ -99,11 +105,17 @@ Public Class Issue15Tests
         Assert.Same(Forms.MainMdiForm, Forms.forFileManager.MdiParent)
         Assert.Equal({1, "002", ""}, {claPubuni2.CurXxkbh, claPubuni2.CurBmc, claPubuni2.Curwjfl})
     End Sub
+
     <Fact>
     Public Sub DataManagerShowsTheRecordsAndTheRemark()
         Const cNote As String = "<P>评语：<B>优秀</B></P>"
         AddRecord("2024001", "张三", cNote)
-        AddRecord("2024002", "李四", "")
+        Dim cRqsj As String = AddRecord("2024002", "李四", "")("rqsj")
+        IO.File.WriteAllText(zc_Root & "/成绩单.txt", "数学 90")
+        ' Attached as 附件管理 attaches it: the file into the record's folder, its name list into filenames.
+        Dim aNames As New ArrayList
+        Assert.Equal(1, modLjwjManager.z_AddLjwj(StudLib, "002", cRqsj, aNames, {zc_Root & "/成绩单.txt"}, 0, ""))
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Update wj1_002 Set filenames='" & dllCommon_cj.namArrays.ArrToStr(aNames.ToArray(GetType(String)), False) & "' Where rqsj='" & cRqsj & "'"}, Enums.DatumOperDetail.enm2_DdWj))
         Dim oMana As forFileManager = OpenManager("--NO")
         Assert.Equal({"学号", "姓名"}, oMana.CjWj1Grid1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText))
         Assert.Equal("张三,李四", GridNames(oMana))
@@ -112,7 +124,14 @@ Public Class Issue15Tests
         Assert.All(oMana.CjWj1Grid1.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(Color.Black.ToArgb, r.DefaultCellStyle.ForeColor.ToArgb))
         ' The first record's remark in the preview pane, through the browser stand-in, as it was saved.
         Assert.Equal(cNote, oMana.zo_DhtmlBrowse.CjWebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml)
+        ' The second record's attachment in the status bar and the attachment pane, with its indexed text.
+        oMana.CjWj1Grid1.CurrentCell = oMana.CjWj1Grid1.Rows(1).Cells(oMana.CjWj1Grid1.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index)
+        Assert.Equal("附件: 成绩单.txt", oMana.tssLjwj.Text)
+        Assert.Equal("成绩单.txt", oMana.zo_FjTextView.combFj.Text)
+        Click(oMana.zo_FjTextView.butText)      ' 文本
+        Assert.Equal("数学 90", oMana.zo_FjTextView.texPrev.Text.Trim)
     End Sub
+
     <Fact>
     Public Sub SearchShowsExactlyTheMatchingRecords()
         AddRecord("2024001", "张三", "") : AddRecord("2024002", "李四", "") : AddRecord("2023005", "王五", "<P>转学</P>")
@@ -141,6 +160,7 @@ Public Class Issue15Tests
         Assert.Equal(cOld, modGloba2.shaSearUnique)
         Assert.Equal("张三", GridNames(OpenManager(modGloba2.shaSearUnique)))
     End Sub
+
     <Fact>
     Public Sub BookmarksCopyTheSelectedRecordsAndFollowTheirSource()
         ' The library's bookmark table 998, which no shipped template has (see the report).
@@ -161,6 +181,7 @@ Public Class Issue15Tests
         Assert.Equal("张三丰", GridNames(oMana))
         Assert.False(Forms.MainMdiForm.M2BookMark.Enabled)
     End Sub
+
     <Fact>
     Public Sub ReminderWindowShowsTheRecordsThatAreDue()
         ' The table gets a title and a reminder date (表字段 → 添加 → 字符型/日期型), two records, one due.
@@ -198,6 +219,7 @@ Public Class Issue15Tests
             Forms.forFileManaRemind = Nothing
         End Try
     End Sub
+
     <Fact>
     Public Sub RefreshRebuildsTheLinksStruckOutAndDisabled()
         LinkLibraries()
@@ -213,7 +235,7 @@ Public Class Issue15Tests
         StudLib("ConnState_n") = 1 : StudLib("Tmp_nConn") = DBNull.Value
         Refresh()
         Assert.True(oLabel.Enabled AndAlso oLabel.Label1.Font.Strikeout)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLabel.Label1, {EventArgs.Empty})
+        Click(oLabel.Label1)
         Dim oXmFl As modXxkCMStripCrea.claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(1)
         Assert.True(oXmFl.Visible AndAlso oLabel.Label1.Font.Bold)
         oXmFl.Close()
