@@ -159,10 +159,11 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
       ' Only the three designer columns show. The mapping by index follows their designer order.
       Me.DataGridView1.AutoGenerateColumns = False
 
-      Me.DataGridView1.DataSource = zo_Table
+      ' The columns are mapped before binding: Mono fills the cells only when the grid is bound.
       Me.DataGridView1.Columns(0).DataPropertyName = "Xxkmc"
       Me.DataGridView1.Columns(1).DataPropertyName = "Bxm"
       Me.DataGridView1.Columns(2).DataPropertyName = "QuerRq_mc"
+      Me.DataGridView1.DataSource = zo_Table
 
       ' An empty table leaves Position at -1, which Edit and Delete treat as no data.
       If zo_Table.Rows.Count > 0 Then

@@ -114,9 +114,12 @@ Namespace dllLihe_cj
             Return oTable
         End Function
 
-        ''' <summary>An empty record table: the base columns and the fields of the wj1b view.</summary>
+        ''' <summary>An empty record table: the base columns, the fields of the wj1b view and the working column Tmp_ChiXm
+        ''' (the reminder window shows it in the data manager's grid and preview).</summary>
         Public Function Wj1Table_new(ByVal oWj1bView As DataView) As DataTable
-            Return z_Table("wj1", zaWj1.Concat(z_UserDefs(oWj1bView.Cast(Of DataRowView).Select(Function(v) v.Row))))
+            Dim oTable As DataTable = z_Table("wj1", zaWj1.Concat(z_UserDefs(oWj1bView.Cast(Of DataRowView).Select(Function(v) v.Row))))
+            Wj1TempFd_add(oTable)
+            Return oTable
         End Function
 
         ''' <summary>An empty attachment text index table (wj1c).</summary>

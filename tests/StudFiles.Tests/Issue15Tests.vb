@@ -209,13 +209,17 @@ Public Class Issue15Tests
         oSet.Rows.Add("学生档案库", 1, "学生档案", "002", aRq(0), aRq(1), aRq(2))
         modXmlFile.TableToXml(oSet, modGlobal.shaDataConllPath & "/PriPara/ParaFileManaRemin_1.xml")
 
-        ' 帮助 → 近期信息窗.
-        Assert.True(modFileManaRemind.z_FileManaRemind(2))
+        ' At the start (Timer1) the due records are gathered, then the window shows them; 刷新 queries again.
+        modFileManaRemind.z_RemindWj1View()
+        Assert.True(modFileManaRemind.z_FileManaRemind(1))
         Application.DoEvents()
         Try
-            Assert.Equal({"家访"}, Forms.forFileManaRemind.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C01").ToString.Trim))
+            Dim oRemind As forFileManaRemind = Forms.forFileManaRemind
+            Assert.Equal({"家访"}, oRemind.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C01").ToString.Trim))
+            Click(oRemind.butRefresh)
+            Assert.Equal({"家访"}, oRemind.wj1View.Cast(Of DataRowView).Select(Function(v) v("WJ1_C01").ToString.Trim))
         Finally
-            Forms.forFileManaRemind.Close()
+            forFileManaRemind.zn_Opera = 0      ' as its closing does, here without the closing hint
             Forms.forFileManaRemind = Nothing
         End Try
     End Sub
