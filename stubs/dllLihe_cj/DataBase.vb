@@ -114,9 +114,12 @@ Namespace dllLihe_cj
             Return oTable
         End Function
 
-        ''' <summary>An empty record table: the base columns and the fields of the wj1b view.</summary>
+        ''' <summary>An empty record table: the base columns, the fields of the wj1b view and the working column Tmp_ChiXm
+        ''' (the reminder window shows it in the data manager's grid and preview).</summary>
         Public Function Wj1Table_new(ByVal oWj1bView As DataView) As DataTable
-            Return z_Table("wj1", zaWj1.Concat(z_UserDefs(oWj1bView.Cast(Of DataRowView).Select(Function(v) v.Row))))
+            Dim oTable As DataTable = z_Table("wj1", zaWj1.Concat(z_UserDefs(oWj1bView.Cast(Of DataRowView).Select(Function(v) v.Row))))
+            Wj1TempFd_add(oTable)
+            Return oTable
         End Function
 
         ''' <summary>An empty attachment text index table (wj1c).</summary>
@@ -129,10 +132,15 @@ Namespace dllLihe_cj
             Return Wj1cTable.NewRow
         End Function
 
-        ''' <summary>Adds the working columns a record table needs in the grid: Tmp_ChiXm (the child rows), Tmp_Xxkbh and
-        ''' Tmp_FonStyle; when nXxkbh or nFontStyle is given its rows are stamped with them.</summary>
-        Public Sub Wj1TempFd_add(ByVal oTable As DataTable, Optional ByVal nXxkbh As Integer = 0, Optional ByVal nFontStyle As Integer = 0)
+        ''' <summary>Adds the working column a record table needs in the grid: Tmp_ChiXm (the child rows). Only the reminder
+        ''' window's rows name their library (z_ChecWj8RowV looks for Tmp_Xxkbh only there).</summary>
+        Public Sub Wj1TempFd_add(ByVal oTable As DataTable)
             If Not oTable.Columns.Contains("Tmp_ChiXm") Then oTable.Columns.Add("Tmp_ChiXm", GetType(DataView))
+        End Sub
+
+        ''' <summary>As above, with Tmp_Xxkbh and Tmp_FonStyle; when nXxkbh or nFontStyle is given its rows are stamped with them.</summary>
+        Public Sub Wj1TempFd_add(ByVal oTable As DataTable, ByVal nXxkbh As Integer, ByVal nFontStyle As Integer)
+            Wj1TempFd_add(oTable)
             If Not oTable.Columns.Contains("Tmp_Xxkbh") Then oTable.Columns.Add("Tmp_Xxkbh", GetType(Integer))
             If Not oTable.Columns.Contains("Tmp_FonStyle") Then oTable.Columns.Add("Tmp_FonStyle", GetType(Integer))
             If (nXxkbh <> 0 OrElse nFontStyle <> 0) AndAlso oTable.Rows.Count > 0 Then
@@ -266,9 +274,9 @@ Namespace dllLihe_cj
         End Function
 
         ''' <summary>"f1=v1, f2=v2" of an UPDATE: the fields changed since the row was read (all of a new row), leaving out
-        ''' cExceptFields; "" when nothing changed.</summary>
+        ''' cExceptFields; "" when nothing changed, Nothing without a row (the data manager's first table has no search row yet).</summary>
         Public Function UpdateFdValExpe(ByVal oRow As DataRow, ByVal cExceptFields As String) As String
-            If oRow Is Nothing Then Return Nothing     ' no search row yet (forFileManager.z_UpdateSortZd before the first table)
+            If oRow Is Nothing Then Return Nothing
             Dim lOriginal As Boolean = oRow.HasVersion(DataRowVersion.Original)
             Return String.Join(", ", z_StoredCols(oRow, cExceptFields).Where(Function(c) Not lOriginal OrElse Not Object.Equals(oRow(c, DataRowVersion.Original), oRow(c))) _
                                                                      .Select(Function(c) c.ColumnName & "=" & z_SqlValue(oRow(c))))
