@@ -56,7 +56,9 @@ Public Class Issue13Tests
     ' The main window (the program's default instance), after its libraries are linked in the background.
     Private Shared Function Main() As MainMdiForm
         Dim oMain As MainMdiForm = StudFiles.My.MyProject.Forms.MainMdiForm
-        If oMain.zo_AsyncThread IsNot Nothing Then oMain.zo_AsyncThread.Join()
+        Do While oMain.zo_AsyncThread IsNot Nothing AndAlso oMain.zo_AsyncThread.IsAlive
+            Application.DoEvents()      ' the link thread makes the menus on the window's thread
+        Loop
         oMain.Timer1.Stop()
         Return oMain
     End Function
@@ -155,6 +157,7 @@ Public Class Issue13Tests
         Assert.True(modDataConll.CreateDTConll(cOther, Nothing))
         modDataConll.SaveDataConll("0", 0, New String(,) {{"数据集_1", zc_DataSet}, {"第二集", cOther}}, 2)
         claDatumBusi.ChangeJlTable("Update wj8 Set xxkmc='第一集的库' Where xxkbh=1")
+        Dim hWindow As IntPtr = StudFiles.My.MyProject.Forms.MainMdiForm.Handle     ' the main window exists, as in the program
         Dim oForm As New forSystemSet
         oForm.Show()
         Dim aSeen = Answering(Sub() oForm.combSjj.SelectedIndex = 1, Sub(o) Click(o, DialogResult.OK))
