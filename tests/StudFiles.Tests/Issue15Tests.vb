@@ -146,6 +146,21 @@ Public Class Issue15Tests
     End Sub
 
     <Fact>
+    Public Sub WordAttachmentsTextIsFoundByFullTextSearch()
+        ' Issue 11: a .docx attachment's text is indexed through the Word stand-in (claExtractTex) and 全文 finds it.
+        AddRecord("2024001", "张三", "")
+        Dim cRqsj As String = AddRecord("2024002", "李四", "")("rqsj")
+        Dim oDoc As New NPOI.XWPF.UserModel.XWPFDocument
+        oDoc.CreateParagraph().CreateRun().SetText("三好学生证书")
+        Using oFile As IO.FileStream = IO.File.Create(zc_Root & "/证书.docx")
+            oDoc.Write(oFile)
+        End Using
+        Assert.Equal(1, modLjwjManager.z_AddLjwj(StudLib, "002", cRqsj, New ArrayList, {zc_Root & "/证书.docx"}, 0, ""))
+        LinkLibraries()
+        Assert.Equal("李四", GridNames(OpenManager(Search(0, "三好学生"))))
+    End Sub
+
+    <Fact>
     Public Sub SavedSearchesAreListedNewestFirstAndRerun()
         AddRecord("2024001", "张三", "") : AddRecord("2023005", "王五", "")
         LinkLibraries()
