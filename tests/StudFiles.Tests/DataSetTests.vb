@@ -32,6 +32,13 @@ Public MustInherit Class DataSetBase
         modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
     End Sub
 
+    ''' <summary>The data set's own student library (wj8 row 0).</summary>
+    Protected ReadOnly Property StudLib As DataRowView
+        Get
+            Return modGloba2.shaWJ8_v(0)
+        End Get
+    End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
         zo_Watch.Dispose()
         modGloba2.shaWJ8_v = Nothing

@@ -39,12 +39,6 @@ Public Class Issue14Tests
         MyBase.Dispose()
     End Sub
 
-    Private ReadOnly Property StudLib As DataRowView
-        Get
-            Return modGloba2.shaWJ8_v(0)
-        End Get
-    End Property
-
     Private Function Scalar(ByVal oWj8RowV As DataRowView, ByVal cSql As String) As String
         Dim oDt As DataTable = claDatumBusi.GetXxkTable("t", oWj8RowV, cSql)
         Return If(oDt.Rows.Count = 0, Nothing, oDt.Rows(0)(0).ToString.Trim)

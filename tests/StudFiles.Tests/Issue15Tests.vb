@@ -11,12 +11,6 @@ Public Class Issue15Tests
 
     Private ReadOnly Forms As StudFiles.My.MyProject.MyForms = StudFiles.My.MyProject.Forms
 
-    Private ReadOnly Property StudLib As DataRowView
-        Get
-            Return modGloba2.shaWJ8_v(0)
-        End Get
-    End Property
-
     Private Function AddRecord(ByVal cNo As String, ByVal cName As String, ByVal cNote As String) As DataRow
         Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
         oRow("bmc") = "002" : oRow("WJ1_C81") = cNo : oRow("WJ1_C82") = cName : oRow("wjzy") = cNote

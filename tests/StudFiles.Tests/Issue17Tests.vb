@@ -64,12 +64,6 @@ Public Class Issue17Tests
         Return za_Seen.Any(Function(c) c.Contains(cPart))
     End Function
 
-    Private ReadOnly Property StudLib As DataRowView
-        Get
-            Return modGloba2.shaWJ8_v(0)
-        End Get
-    End Property
-
     ''' <summary>A new library from the student library's tables (信息库设置 → 新建), linked as at start.</summary>
     Private Function NewLibrary(ByVal cName As String) As DataRowView
         Dim oWj8 As DataView = modGloba2.shaWJ8_v

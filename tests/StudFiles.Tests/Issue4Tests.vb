@@ -8,12 +8,6 @@ Imports dllLihe_cj2
 Public Class Issue4Tests
     Inherits DataSetBase
 
-    Private ReadOnly Property StudLib As DataRowView
-        Get
-            Return modGloba2.shaWJ8_v(0)
-        End Get
-    End Property
-
     Private Function AddRecord(ByVal cName As String) As DataRow
         Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
         oRow("bmc") = "002" : oRow("WJ1_C82") = cName

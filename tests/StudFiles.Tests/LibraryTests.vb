@@ -8,12 +8,6 @@ Imports dllLihe_cj2
 Public Class LibraryTests
     Inherits DataSetBase
 
-    Private ReadOnly Property StudLib As DataRowView
-        Get
-            Return modGloba2.shaWJ8_v(0)
-        End Get
-    End Property
-
     ''' <summary>Adds a record to table 002 as the record form does (for_NewFile.z_Wj1NewRow, Wj1AddJl).</summary>
     Private Function AddRecord(ByVal cName As String, ByVal cNote As String) As DataRow
         Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
