@@ -5,6 +5,7 @@
 .read ModXxk.sql
 INSERT INTO wj6 (zm, xmmc, wjfl, purpose, AcceKeepDays, ModiKeepDays, SynchroBack) VALUES ('基本型信息库', '数据表', '分类', 0, 0, 0, 0);  -- purpose 0 = XxkPurpose.其它
 INSERT INTO wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) VALUES ('002', '基本型', 1, '000000000000000002', '', 0, 0, 0, 0, '');
+INSERT INTO wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) VALUES ('998', '书签', 998, '000000000000000998', '', 0, 0, 0, 0, '');  -- bookmarks (加入书签), kept in JL.sdf wj1_<xxkbh>
 INSERT INTO Wj1b (bmc, sx_mc, sx_zd, uniquekey, sx_bz, sx_sx, sx_cd, sx_kd, sx_yh, sx_tp) VALUES
   ('002', '标题', 'WJ1_C01', '000000000000000003', '', 1, 60, 300, 0, 0),
   ('002', '生成日期', 'WJ1_T01', '000000000000000004', '', 2, 8, 140, 0, 0);

@@ -6,6 +6,7 @@
 .read ModXxk.sql
 INSERT INTO wj6 (zm, xmmc, wjfl, purpose, AcceKeepDays, ModiKeepDays, SynchroBack) VALUES ('学生档案库', '数据表', '分类', 1, 0, 0, 0);  -- purpose 1 = XxkPurpose.学生档案库
 INSERT INTO wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) VALUES ('002', '学生档案', 1, '000000000000000002', '', 0, 0, 0, 0, '');
+INSERT INTO wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) VALUES ('998', '书签', 998, '000000000000000998', '', 0, 0, 0, 0, '');  -- bookmarks (加入书签), kept in JL.sdf wj1_<xxkbh>
 INSERT INTO Wj1b (bmc, sx_mc, sx_zd, uniquekey, sx_bz, sx_sx, sx_cd, sx_kd, sx_yh, sx_tp) VALUES
   ('002', '学号', 'WJ1_C81', '000000000000000003', '', 1, 10, 100, 0, 0),
   ('002', '姓名', 'WJ1_C82', '000000000000000004', '', 2, 20, 140, 0, 0);

@@ -75,7 +75,7 @@ Public Class Issue14Tests
             oXd.Show()
             Application.DoEvents()
             Assert.Equal("学生档案库", oXd.CjXxkCombo1.CjComboBox1.Text.Trim)
-            Assert.Equal({"学生档案"}, oXd.XmListBox.Items.Cast(Of String).Select(Function(c) c.Trim))
+            Assert.Equal({"学生档案", "书签"}, oXd.XmListBox.Items.Cast(Of String).Select(Function(c) c.Trim))
             Assert.Equal({"不分类型", "废纸篓"}, oXd.FlTreeView.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
             Assert.Equal("数据表设置", oXd.butXmSet.Text)
             Assert.True(oXd.butXmSet.Enabled AndAlso oXd.butFlSet.Enabled)

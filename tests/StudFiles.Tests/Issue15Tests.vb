@@ -172,8 +172,6 @@ Public Class Issue15Tests
 
     <Fact>
     Public Sub BookmarksCopyTheSelectedRecordsAndFollowTheirSource()
-        ' The library's bookmark table 998, which no shipped template has (see the report).
-        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Insert Into wj5 (bmc, bxm, xmsx, bkey, bpxzd, bylms, bzgd, bzx, ckpl, bmc_c) Values ('998', '书签', 998, '000000000000000998', '', 0, 0, 0, 0, '')"}, Enums.DatumOperDetail.enm2_DdWj))
         Dim cRqsj As String = AddRecord("2024001", "张三", "")("rqsj")
         AddRecord("2024002", "李四", "")
         Dim oMana As forFileManager = OpenManager("--NO")
