@@ -264,8 +264,9 @@ Namespace dllLihe_cj
         End Function
 
         ''' <summary>"f1=v1, f2=v2" of an UPDATE: the fields changed since the row was read (all of a new row), leaving out
-        ''' cExceptFields; "" when nothing changed.</summary>
+        ''' cExceptFields; "" when nothing changed or there is no row.</summary>
         Public Function UpdateFdValExpe(ByVal oRow As DataRow, ByVal cExceptFields As String) As String
+            If oRow Is Nothing Then Return ""     ' the data manager's first table has no search row yet
             Dim lOriginal As Boolean = oRow.HasVersion(DataRowVersion.Original)
             Return String.Join(", ", z_StoredCols(oRow, cExceptFields).Where(Function(c) Not lOriginal OrElse Not Object.Equals(oRow(c, DataRowVersion.Original), oRow(c))) _
                                                                      .Select(Function(c) c.ColumnName & "=" & z_SqlValue(oRow(c))))

@@ -1,0 +1,107 @@
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+' Issue 16, the record jobs: new, edit, attachments, the row menu, remark editor, delete, batch change, drag-drop and
+' the child-table manager, through the program's forms on the data set's student library (table 002 学生档案).
+Public Class Issue16Tests
+    Inherits DataSetBase
+    Implements IDisposable
+
+    Private ReadOnly zo_Answer As New Timer With {.Interval = 200}
+    Private zc_Asked As String = ""
+
+    Public Sub New()
+        ' The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
+        ' MainMdiForm.z_AddXmFlLink).
+        Dim oItem As New ToolStripMenuItem With {.Name = "Xxk1", .Text = "学生档案库"}
+        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(0, 0)
+        modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
+        Dim nFull As Integer
+        oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", StudLib, 9, nFull)
+        StudLib("Tmp_nConn") = 1 : StudLib("Tmp_nXxkFull") = nFull : StudLib.Row.AcceptChanges()
+        ' The user's answer to the program's questions: 确定/是, noting what was asked.
+        AddHandler zo_Answer.Tick, Sub()
+                                       For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+                                           ' Mono's message box paints its text; it keeps it in msgbox_text.
+                                           Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           zc_Asked &= "[" & If(oText Is Nothing, oForm.Text, oText.GetValue(oForm)) & "]"
+                                           oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
+                                       Next
+                                   End Sub
+        zo_Answer.Start()
+    End Sub
+
+    Private Sub Dispose() Implements IDisposable.Dispose
+        zo_Answer.Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private ReadOnly Property StudLib As DataRowView
+        Get
+            Return modGloba2.shaWJ8_v(0)
+        End Get
+    End Property
+
+    Private Function Records() As DataView
+        Return claDatumBusi.GetWj1View(StudLib, "wj1_002", "*", "", "", 1, 0)
+    End Function
+
+    ''' <summary>Saves a record through 新增数据 (forFileNew, 保存关闭) with 姓名 cName.</summary>
+    Private Function NewRecord(ByVal cName As String) As String
+        Using oForm As New forFileNew(StudLib, "002", "")
+            oForm.Show()
+            CType(oForm.CjPanel1.Controls("WJ1_C82"), Object).z_Value(cName)
+            oForm.butConfirm.PerformClick()
+            Return oForm.wj1Row("rqsj").ToString
+        End Using
+    End Function
+
+    ''' <summary>The data manager on table 002 with its records, the first one current (forFileManager after z_ChangeXxk).</summary>
+    Private Function Manager() As forFileMana_
+        Dim oMana As New forFileMana_
+        oMana.Wj8RowV = StudLib
+        oMana.wj5RowV = claDatumBusi.GetWj5RowV(StudLib, "002")
+        oMana.wj1bView = claDatumBusi.GetWj1bView("wj1b", StudLib, "Select * From wj1b Where bmc='002'", "")
+        oMana.wj1View = Records()
+        oMana.zo_FjTextView = New cjFjTextView
+        oMana.zo_WaitMess = modNoWaitMess.ShowMess("", oMana)
+        oMana.zn_RowPosition = 0
+        Return oMana
+    End Function
+
+    <Fact>
+    Public Sub Job16_NewRecordIsSavedFromTheForm()
+        Dim cRqsj As String = NewRecord("张三")
+        Dim oView As DataView = Records()
+        Assert.Equal(1, oView.Count)
+        Assert.Equal("张三", oView(0)("WJ1_C82"))
+        Assert.Equal(cRqsj, oView(0)("rqsj"))
+    End Sub
+
+    <Fact>
+    Public Sub Job17_EditedRecordIsSavedBack()
+        NewRecord("李四")
+        Using oMana As forFileMana_ = Manager(), oForm As New forFileProperty(oMana)
+            oForm.Show()
+            CType(oForm.CjPanel1.Controls("WJ1_C82"), Object).z_Value("李思")
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Equal("李思", Records()(0)("WJ1_C82"))
+    End Sub
+
+    <Fact>
+    Public Sub Job22_DeleteFormMovesChosenRecordsToWasteBasket()
+        ' forDeleteFile: 全部记录, 移入废纸篓, 确定 (and 确定 to its question) → modDeleteFile.z_DeleteFile.
+        NewRecord("王五")
+        Using oMana As forFileMana_ = Manager(), oForm As New forDeleteFile(oMana)
+            oForm.Show()
+            oForm.radiAllF.Checked = True
+            oForm.radiWaste.Checked = True
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Equal("zzzzzz", Records()(0)("wjfl"))
+        Assert.Contains("操作完毕", zc_Asked)
+    End Sub
+End Class
