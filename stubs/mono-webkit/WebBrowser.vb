@@ -100,9 +100,15 @@ Namespace Mono.WebKit
         End Function
         Public Sub Home() Implements INavigation.Home
         End Sub
+        ''' <summary>Mono's control reloads on every Refresh, which it calls whenever the window is disabled (a modal dialog)
+        ''' and which drops its document until a load finishes: the load is reported again, the document kept as it is.</summary>
         Public Sub Reload() Implements INavigation.Reload
+            RaiseEvent LoadStarted(Me, New LoadStartedEventArgs("about:blank", ""))
+            RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs("about:blank"))
+            RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs("about:blank"))
         End Sub
         Public Sub Reload(ByVal [option] As ReloadOption) Implements INavigation.Reload
+            Reload()
         End Sub
         Public Sub [Stop]() Implements INavigation.Stop
         End Sub

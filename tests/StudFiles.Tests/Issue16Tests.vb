@@ -11,6 +11,7 @@ Public Class Issue16Tests
 
     Private ReadOnly zo_Answer As New Timer With {.Interval = 200}
     Private zc_Asked As String = ""
+    Private zc_SaveAs As String = ""     ' the name the user gives a save dialog
 
     Public Sub New()
         ' The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
@@ -25,6 +26,12 @@ Public Class Issue16Tests
         AddHandler zo_Answer.Tick, Sub()
                                        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
                                            ' Mono's message box paints its text; it keeps it in msgbox_text.
+                                           If oForm.GetType.Name = "DialogForm" Then     ' Mono's file dialog: type the name, 保存
+                                               Dim aCtrls As Control() = All(oForm)
+                                               aCtrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = zc_SaveAs
+                                               aCtrls.OfType(Of Button).First(Function(c) c.Text.Contains("Save")).PerformClick()
+                                               Continue For
+                                           End If
                                            Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                            zc_Asked &= "[" & If(oText Is Nothing, oForm.Text, oText.GetValue(oForm)) & "]"
                                            oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
@@ -32,6 +39,10 @@ Public Class Issue16Tests
                                    End Sub
         zo_Answer.Start()
     End Sub
+
+    Private Shared Function All(ByVal oCtrl As Control) As Control()
+        Return oCtrl.Controls.Cast(Of Control).SelectMany(Function(c) All(c).Prepend(c)).ToArray
+    End Function
 
     Private Sub Dispose() Implements IDisposable.Dispose
         zo_Answer.Dispose()
@@ -89,6 +100,23 @@ Public Class Issue16Tests
             oForm.butConfirm.PerformClick()
         End Using
         Assert.Equal("李思", Records()(0)("WJ1_C82"))
+    End Sub
+
+    <Fact>
+    Public Sub Job21_RemarkEditorSavesToRecordAndFile()
+        NewRecord("赵六")
+        Using oMana As forFileMana_ = Manager(), oMdi As New forWebBrowsMdi
+            ' 编辑备注 (forFileMana_.OpenWjzyEdit): the window, then the record's editor in it.
+            oMdi.Show()
+            oMdi.z_ActivWindow("赵六", 1, False, 1, oMana.z_GetRow(1), oMana)
+            Dim oEdit As forWebBrowsEdit = oMdi.ActiveMdiChild
+            oEdit.zo_WebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml = "<p>品学兼优</p>"
+            oMdi.M1Save.PerformClick()      ' 文件 → 保存
+            zc_SaveAs = zc_Root & "/备注.htm"
+            oMdi.M1SaveOther.PerformClick() ' 文件 → 另存为
+        End Using
+        Assert.Contains("<p>品学兼优</p>", Records()(0)("wjzy").ToString)
+        Assert.Contains("<p>品学兼优</p>", IO.File.ReadAllText(zc_SaveAs, Text.Encoding.Unicode))
     End Sub
 
     <Fact>
