@@ -11,7 +11,7 @@ Public Class Issue16Tests
 
     Private ReadOnly zo_Answer As New Timer With {.Interval = 200}
     Private zc_Asked As String = ""
-    Private zc_SaveAs As String = ""     ' the name the user gives a save dialog
+    Private zc_SaveAs As String = ""     ' the name the user gives a file dialog
 
     Public Sub New()
         ' The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
@@ -29,7 +29,7 @@ Public Class Issue16Tests
                                            If oForm.GetType.Name = "DialogForm" Then     ' Mono's file dialog: type the name, 保存
                                                Dim aCtrls As Control() = All(oForm)
                                                aCtrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = zc_SaveAs
-                                               aCtrls.OfType(Of Button).First(Function(c) c.Text.Contains("Save")).PerformClick()
+                                               aCtrls.OfType(Of Button).First(Function(c) c.Text.Contains("Save") OrElse c.Text.Contains("Open")).PerformClick()
                                                Continue For
                                            End If
                                            Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -100,6 +100,27 @@ Public Class Issue16Tests
             oForm.butConfirm.PerformClick()
         End Using
         Assert.Equal("李思", Records()(0)("WJ1_C82"))
+    End Sub
+
+    <Fact>
+    Public Sub Job18_AttachmentManagerMovesFilesInAndRefusesQuotes()
+        Dim cRqsj As String = NewRecord("孙七")
+        Dim cGood As String = zc_Root & "/成绩.txt", cBad As String = zc_Root & "/it's.txt"
+        IO.File.WriteAllText(cGood, "语文 88") : IO.File.WriteAllText(cBad, "x")
+        Using oMana As forFileMana_ = Manager(), oForm As New forLjwjManager(oMana)
+            oForm.Show()
+            ' 添加附件 → 浏览, once with a name holding ' (refused), once with a plain one; 移动文件; 确认.
+            oForm.TabControl1.SelectedTab = oForm.TabPage2
+            zc_SaveAs = cBad : oForm.butBrowse.PerformClick()
+            zc_SaveAs = cGood : oForm.butBrowse.PerformClick()
+            oForm.radiMove.Checked = True
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Contains("禁用文件名包含字符 '", zc_Asked)
+        Assert.False(IO.File.Exists(cGood))
+        Assert.True(IO.File.Exists(claDatumBusi.GetLjwjJ(StudLib, "002", cRqsj) & "/成绩.txt"))
+        Assert.StartsWith("成绩.txt~,~", Records()(0)("filenames").ToString)
+        Assert.DoesNotContain("it's", Records()(0)("filenames").ToString)
     End Sub
 
     <Fact>
