@@ -503,9 +503,10 @@ Partial Public Class claDatumBusi
             cCommandStr = "Update OpenFj Set Rectime='" & DateToStr_s(rect_time) & "' Where Uniquekey='" & cUniqueKey & "'"
             nEffeRowNu = ChangeJlTable(cCommandStr)
         Else
+            ' The name is kept as it is (matched above without case): modCheckOpenFj opens the file by it.
             cUniqueKey = UniqueStr()
             cCommandStr = "Insert into OpenFj (xxkbh, bmc, rqsj, wjmc, xgrq, wjcc, UniqueKey, Rectime) Values (" _
-                & nXxkbh.ToString() & ", '" & Replace(cBmc, "'", "''") & "', '" & Replace(cRqsj, "'", "''") & "', '" & Replace(cTmpTbNa, "'", "''") & "', '" & DateToStr_s(cXgrq) & "', " _
+                & nXxkbh.ToString() & ", '" & Replace(cBmc, "'", "''") & "', '" & Replace(cRqsj, "'", "''") & "', '" & Replace(cFileName, "'", "''") & "', '" & DateToStr_s(cXgrq) & "', " _
                 & nWjcc.ToString() & ", '" & cUniqueKey & "', '" & DateToStr_s(rect_time) & "')"
             nEffeRowNu = ChangeJlTable(cCommandStr)
         End If

@@ -123,6 +123,64 @@ Public Class Issue16Tests
         Assert.DoesNotContain("it's", Records()(0)("filenames").ToString)
     End Sub
 
+    ''' <summary>A record with two attachments, opened from its row menu (claLjwjCMStrip → 打开全部附件) through a desktop
+    ''' opener that notes what it is given.</summary>
+    Private Function OpenAllAttachments(ByVal oMana As forFileMana_) As DataRow
+        NewRecord("周八")
+        oMana.wj1View = Records()
+        Using oForm As New forLjwjManager(oMana)       ' 附件管理 → 添加附件, 确认
+            oForm.Show()
+            For Each cName As String In {"a.txt", "b.txt"}
+                IO.File.WriteAllText(zc_Root & "/" & cName, "旧")
+                oForm.CjEditBox1.AppendText(zc_Root & "/" & cName & vbCrLf)
+            Next
+            oForm.butConfirm.PerformClick()
+        End Using
+        IO.File.WriteAllText(zc_Root & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" >> " & zc_Root & "/opened" & vbLf)
+        Process.Start("chmod", "+x " & zc_Root & "/xdg-open").WaitForExit()
+        Dim cPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", zc_Root & ":" & cPath)
+        Dim oRow As DataRow = oMana.z_GetRow(1)
+        Using oStrip As New claLjwjCMStrip(oMana, oRow, StudLib, 9, Nothing, Enums.OpenItems.LinkByClick, {"http://example.org/x"})
+            Assert.Equal({"编辑备注", "", "http://example.org/x", "", "a.txt", "b.txt", "", "打开全部附件"},
+                         oStrip.Items.Cast(Of ToolStripItem).Select(Function(o) o.Text).ToArray)
+            oStrip.Show()
+            oStrip.Items("FjAll").Select()
+            oStrip.Close(ToolStripDropDownCloseReason.ItemClicked)
+        End Using
+        Environment.SetEnvironmentVariable("PATH", cPath)
+        Return oRow
+    End Function
+
+    <Fact>
+    Public Sub Job19_RowMenuOpensAllAttachmentsAndNotesThem()
+        Using oMana As forFileMana_ = Manager()
+            Dim oRow As DataRow = OpenAllAttachments(oMana)
+            For n As Integer = 1 To 20
+                If IO.File.Exists(zc_Root & "/opened") AndAlso IO.File.ReadAllLines(zc_Root & "/opened").Length = 2 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim cFolder As String = claDatumBusi.GetLjwjJ(StudLib, "002", oRow("rqsj"))
+            Assert.Equal({cFolder & "/a.txt", cFolder & "/b.txt"}, IO.File.ReadAllLines(zc_Root & "/opened"))
+            Assert.Equal(2, claDatumBusi.GetJlView("OpenFj", "").Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job20_ChangedAttachmentIsWrittenBack()
+        Using oMana As forFileMana_ = Manager()
+            Dim oRow As DataRow = OpenAllAttachments(oMana)
+            Dim cFile As String = claDatumBusi.GetLjwjJ(StudLib, "002", oRow("rqsj")) & "/b.txt"
+            IO.File.WriteAllText(cFile, "新内容 新内容")
+            IO.File.SetLastWriteTime(cFile, Now.AddMinutes(5))
+            modCheckOpenFj.CheckOpenFj(StudLib, "002")    ' as on a table change or the data manager's close
+        End Using
+        Dim oIndex As DataTable = claDatumBusi.GetXxkTable("wj1_002c", StudLib, "Select * From wj1_002c")
+        Assert.Equal("新内容 新内容", oIndex.Select("wjmc_1c='b.txt'").Single()("wbnr_1c"))
+        Assert.Contains("b.txt~,~", Records()(0)("filenames").ToString)
+        Assert.True(CDate(Records()(0)("wj1mtime")) > Now.AddMinutes(-1))
+    End Sub
+
     <Fact>
     Public Sub Job21_RemarkEditorSavesToRecordAndFile()
         NewRecord("赵六")
