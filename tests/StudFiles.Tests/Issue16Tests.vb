@@ -211,4 +211,47 @@ Public Class Issue16Tests
         Assert.Equal("zzzzzz", Records()(0)("wjfl"))
         Assert.Contains("操作完毕", zc_Asked)
     End Sub
+
+    <Fact>
+    Public Sub Job23_BatchChangeSetsFieldOfAllRecords()
+        NewRecord("甲") : NewRecord("乙")
+        Using oMana As forFileMana_ = Manager(), oForm As New forSxBatch(oMana)
+            oMana.CjWj1Grid1.DataSource = oMana.wj1View
+            oMana.CjWj1Grid1.Rows(0).Selected = True
+            oForm.Show()
+            ' 变更字段: 学号 (from the field menu), 替换表达式 "2026级"; 全部文件; 确认 (and 是 to close).
+            oForm.CjCombCMStrip1.zo_DelegDeliver("学号", "WJ1_C81")
+            oForm.combThbds1.Text = "2026级"
+            oForm.radiAllF.Checked = True
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Equal({"2026级", "2026级"}, Records().Cast(Of DataRowView).Select(Function(r) r("WJ1_C81").ToString).ToArray)
+    End Sub
+
+    ''' <summary>The data manager with the hand-over a drop on its combos makes (cjXxkFlCombo → DelegDeliver).</summary>
+    Private Class DataManager
+        Inherits forFileManager
+        Public Sub Drop(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cWjfl As String, ByVal nEffect As DragDropEffects)
+            z_XmFlDelegate(nXxkbh, cBmc, cWjfl, nEffect)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Job26_RowsDroppedOnACategoryAreRefiled()
+        NewRecord("丙") : NewRecord("丁")
+        Using oMana As New DataManager
+            oMana.Wj8RowV = StudLib
+            oMana.wj5RowV = claDatumBusi.GetWj5RowV(StudLib, "002")
+            oMana.wj1bView = claDatumBusi.GetWj1bView("wj1b", StudLib, "Select * From wj1b Where bmc='002'", "")
+            oMana.wj1View = Records()
+            oMana.zo_FjTextView = New cjFjTextView
+            oMana.zo_WaitMess = modNoWaitMess.ShowMess("", oMana)
+            oMana.CjWj1Grid1.DataSource = oMana.wj1View
+            oMana.CjWj1Grid1.ClearSelection() : oMana.CjWj1Grid1.Rows(1).Selected = True
+            ' Dragged onto the category combo and dropped on 废纸篓 of the same table.
+            oMana.Drop(1, "002", "zzzzzz", DragDropEffects.Move)
+            Assert.Equal(1, oMana.wj1View.Count)     ' gone from the list it was dragged out of
+        End Using
+        Assert.Equal({"", "zzzzzz"}, Records().Cast(Of DataRowView).Select(Function(r) r("wjfl").ToString).OrderBy(Function(c) c).ToArray)
+    End Sub
 End Class
