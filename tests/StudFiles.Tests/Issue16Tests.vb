@@ -12,32 +12,40 @@ Public Class Issue16Tests
     Private ReadOnly zo_Answer As New Timer With {.Interval = 200}
     Private zc_Asked As String = ""
     Private zc_SaveAs As String = ""     ' the name the user gives a file dialog
+    Private zo_OnDialog As Func(Of Form, Boolean) = Function(o) False    ' the user's work in a dialog; True when done
 
     Public Sub New()
-        ' The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
-        ' MainMdiForm.z_AddXmFlLink).
+        LinkLibrary()
+        AddHandler zo_Answer.Tick, AddressOf Answer
+        zo_Answer.Start()
+    End Sub
+
+    ''' <summary>The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
+    ''' MainMdiForm.z_AddXmFlLink).</summary>
+    Private Sub LinkLibrary()
         Dim oItem As New ToolStripMenuItem With {.Name = "Xxk1", .Text = "学生档案库"}
         modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(0, 0)
         modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
         Dim nFull As Integer
         oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", StudLib, 9, nFull)
         StudLib("Tmp_nConn") = 1 : StudLib("Tmp_nXxkFull") = nFull : StudLib.Row.AcceptChanges()
-        ' The user's answer to the program's questions: 确定/是, noting what was asked.
-        AddHandler zo_Answer.Tick, Sub()
-                                       For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
-                                           ' Mono's message box paints its text; it keeps it in msgbox_text.
-                                           If oForm.GetType.Name = "DialogForm" Then     ' Mono's file dialog: type the name, 保存
-                                               Dim aCtrls As Control() = All(oForm)
-                                               aCtrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = zc_SaveAs
-                                               aCtrls.OfType(Of Button).First(Function(c) c.Text.Contains("Save") OrElse c.Text.Contains("Open")).PerformClick()
-                                               Continue For
-                                           End If
-                                           Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                           zc_Asked &= "[" & If(oText Is Nothing, oForm.Text, oText.GetValue(oForm)) & "]"
-                                           oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
-                                       Next
-                                   End Sub
-        zo_Answer.Start()
+    End Sub
+
+    ''' <summary>The user's answer to the program's dialogs: a file name in a file dialog, else 确定/是, noting what was asked.</summary>
+    Private Sub Answer()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+            If zo_OnDialog(oForm) Then Continue For
+            If oForm.GetType.Name = "DialogForm" Then     ' Mono's file dialog
+                Dim aCtrls As Control() = All(oForm)
+                aCtrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = zc_SaveAs
+                aCtrls.OfType(Of Button).First(Function(c) c.Text.Contains("Save") OrElse c.Text.Contains("Open")).PerformClick()
+                Continue For
+            End If
+            ' Mono's message box paints its text; it keeps it in msgbox_text.
+            Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            zc_Asked &= "[" & If(oText Is Nothing, oForm.Text, oText.GetValue(oForm)) & "]"
+            oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
+        Next
     End Sub
 
     Private Shared Function All(ByVal oCtrl As Control) As Control()
@@ -76,6 +84,7 @@ Public Class Issue16Tests
         oMana.wj5RowV = claDatumBusi.GetWj5RowV(StudLib, "002")
         oMana.wj1bView = claDatumBusi.GetWj1bView("wj1b", StudLib, "Select * From wj1b Where bmc='002'", "")
         oMana.wj1View = Records()
+        DataBase.Wj1TempFd_add(oMana.wj1View.Table)     ' its working columns, as NewGridView adds them
         oMana.zo_FjTextView = New cjFjTextView
         oMana.zo_WaitMess = modNoWaitMess.ShowMess("", oMana)
         oMana.zn_RowPosition = 0
@@ -253,5 +262,40 @@ Public Class Issue16Tests
             Assert.Equal(1, oMana.wj1View.Count)     ' gone from the list it was dragged out of
         End Using
         Assert.Equal({"", "zzzzzz"}, Records().Cast(Of DataRowView).Select(Function(r) r("wjfl").ToString).OrderBy(Function(c) c).ToArray)
+    End Sub
+
+    ''' <summary>A child table 901 (奖惩记录) of table 002, as 项目设置 → 子数据表 → 新建 makes it from the current table
+    ''' (forXmChiEdit → modXmEdit.z_InsertDt) and 子数据表 links it (forXmEdit); then the library menu is built again.</summary>
+    Private Sub AddChildTable()
+        Dim oRow As DataRow = modXmEdit.z_AddNewRow(claDatumBusi.GetWj5View(StudLib, "'998','999'", 1), "901", 1, 1)
+        oRow("bxm") = "奖惩记录"
+        Assert.True(modXmEdit.z_InsertDt(StudLib, oRow, 1, "002") > 0)
+        Assert.True(modUpdate.AddBmc_p(StudLib, "奖惩记录", "901"))
+        claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='901' Where bmc='002'")
+        LinkLibrary()
+    End Sub
+
+    <Fact>
+    Public Sub Job28_ChildManagerAddsRowsUnderItsRecord()
+        NewRecord("钱九")
+        AddChildTable()
+        Using oMana As forFileMana_ = Manager(), oChi As New forFileManaChi
+            Dim oParent As DataRow = oMana.z_GetRow(1)
+            oChi.z_Load("钱九", 1, "901", oParent, oMana)
+            oChi.Show()
+            ' 新增数据 from its toolbar; in the record form: 姓名, 保存关闭.
+            zo_OnDialog = Function(oForm)
+                              If Not TypeOf oForm Is forFileNew Then Return False
+                              CType(CType(oForm, forFileNew).CjPanel1.Controls("WJ1_C82"), Object).z_Value("三好学生")
+                              CType(oForm, forFileNew).butConfirm.PerformClick()
+                              Return True
+                          End Function
+            oChi.TB1XJWJ.PerformClick()
+            Assert.Equal(1, oChi.wj1View.Count)
+            oChi.Close()     ' hands its rows to the parent record's preview
+            Assert.Equal("三好学生", CType(oParent("Tmp_ChiXm"), DataView)(0)("WJ1_C82"))
+        End Using
+        Dim oChild As DataRow = claDatumBusi.GetXxkTable("wj1_901", StudLib, "Select * From wj1_901").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"三好学生", "002", Records()(0)("rqsj").ToString}, {oChild("WJ1_C82"), oChild("bmc_p"), oChild("rqsj_p")})
     End Sub
 End Class
