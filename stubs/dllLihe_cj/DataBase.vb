@@ -129,10 +129,16 @@ Namespace dllLihe_cj
             Return Wj1cTable.NewRow
         End Function
 
-        ''' <summary>Adds the working columns a record table needs in the grid: Tmp_ChiXm (the child rows), Tmp_Xxkbh and
-        ''' Tmp_FonStyle; when nXxkbh or nFontStyle is given its rows are stamped with them.</summary>
-        Public Sub Wj1TempFd_add(ByVal oTable As DataTable, Optional ByVal nXxkbh As Integer = 0, Optional ByVal nFontStyle As Integer = 0)
+        ''' <summary>Adds the working column a record table needs in the grid: Tmp_ChiXm (the child rows).</summary>
+        Public Sub Wj1TempFd_add(ByVal oTable As DataTable)
             If Not oTable.Columns.Contains("Tmp_ChiXm") Then oTable.Columns.Add("Tmp_ChiXm", GetType(DataView))
+        End Sub
+
+        ''' <summary>The same, and for the reminder window's rows from several libraries Tmp_Xxkbh and Tmp_FonStyle (only
+        ''' such rows have them: modFileManaRemind.z_ChecWj8RowV goes by them); when nXxkbh or nFontStyle is given its
+        ''' rows are stamped with them.</summary>
+        Public Sub Wj1TempFd_add(ByVal oTable As DataTable, ByVal nXxkbh As Integer, ByVal nFontStyle As Integer)
+            Wj1TempFd_add(oTable)
             If Not oTable.Columns.Contains("Tmp_Xxkbh") Then oTable.Columns.Add("Tmp_Xxkbh", GetType(Integer))
             If Not oTable.Columns.Contains("Tmp_FonStyle") Then oTable.Columns.Add("Tmp_FonStyle", GetType(Integer))
             If (nXxkbh <> 0 OrElse nFontStyle <> 0) AndAlso oTable.Rows.Count > 0 Then

@@ -54,6 +54,7 @@ Public Class Issue16Tests
 
     Private Sub Dispose() Implements IDisposable.Dispose
         zo_Answer.Dispose()
+        modGloba2.shaXxkFlCMStrip = Nothing : forFileMana_.zo_FileMana_cur = Nothing
         MyBase.Dispose()
     End Sub
 
@@ -264,30 +265,34 @@ Public Class Issue16Tests
         Assert.Equal({"", "zzzzzz"}, Records().Cast(Of DataRowView).Select(Function(r) r("wjfl").ToString).OrderBy(Function(c) c).ToArray)
     End Sub
 
-    ''' <summary>A child table 901 (奖惩记录) of table 002, as 项目设置 → 子数据表 → 新建 makes it from the current table
+    ''' <summary>A child table of table 002, as 项目设置 → 子数据表 → 新建 makes it from the current table
     ''' (forXmChiEdit → modXmEdit.z_InsertDt) and 子数据表 links it (forXmEdit); then the library menu is built again.</summary>
-    Private Sub AddChildTable()
-        Dim oRow As DataRow = modXmEdit.z_AddNewRow(claDatumBusi.GetWj5View(StudLib, "'998','999'", 1), "901", 1, 1)
-        oRow("bxm") = "奖惩记录"
+    Private Sub AddChildTable(ByVal cBmc As String, ByVal cName As String)
+        Dim oRow As DataRow = modXmEdit.z_AddNewRow(claDatumBusi.GetWj5View(StudLib, "'998','999'", 1), cBmc, 1, 1)
+        oRow("bxm") = cName
         Assert.True(modXmEdit.z_InsertDt(StudLib, oRow, 1, "002") > 0)
-        Assert.True(modUpdate.AddBmc_p(StudLib, "奖惩记录", "901"))
-        claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='901' Where bmc='002'")
+        Assert.True(modUpdate.AddBmc_p(StudLib, cName, cBmc))
+        claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='" & cBmc & "' Where bmc='002'")
         LinkLibrary()
     End Sub
 
     <Fact>
     Public Sub Job28_ChildManagerAddsRowsUnderItsRecord()
         NewRecord("钱九")
-        AddChildTable()
+        AddChildTable("901", "奖惩记录")
         Using oMana As forFileMana_ = Manager(), oChi As New forFileManaChi
             Dim oParent As DataRow = oMana.z_GetRow(1)
             oChi.z_Load("钱九", 1, "901", oParent, oMana)
             oChi.Show()
             ' 新增数据 from its toolbar; in the record form: 姓名, 保存关闭.
+            Dim nTicks As Integer = 0
             zo_OnDialog = Function(oForm)
                               If Not TypeOf oForm Is forFileNew Then Return False
-                              CType(CType(oForm, forFileNew).CjPanel1.Controls("WJ1_C82"), Object).z_Value("三好学生")
-                              CType(oForm, forFileNew).butConfirm.PerformClick()
+                              Dim oName As Object = CType(oForm, forFileNew).CjPanel1.Controls("WJ1_C82")
+                              nTicks += If(oName Is Nothing, 0, 1)
+                              ' Typed once its fields are there, saved two ticks later when its Shown is through.
+                              If nTicks = 1 Then oName.z_Value("三好学生")
+                              If nTicks = 3 Then oForm.BeginInvoke(Sub() CType(oForm, forFileNew).butConfirm.PerformClick())
                               Return True
                           End Function
             oChi.TB1XJWJ.PerformClick()
@@ -297,5 +302,36 @@ Public Class Issue16Tests
         End Using
         Dim oChild As DataRow = claDatumBusi.GetXxkTable("wj1_901", StudLib, "Select * From wj1_901").Rows.Cast(Of DataRow).Single()
         Assert.Equal({"三好学生", "002", Records()(0)("rqsj").ToString}, {oChild("WJ1_C82"), oChild("bmc_p"), oChild("rqsj_p")})
+    End Sub
+
+    <Fact>
+    Public Sub Job29_ClearEmptiesTheTestGenerationLog()
+        ' 清除记录 is offered in the child manager of a library for 其它 use, on its 试卷生成记录表 997.
+        claDatumBusi.ChangeTable(StudLib, "Update wj6 Set purpose=0")
+        NewRecord("吴十")
+        AddChildTable("997", "试卷生成记录表")
+        Using oMana As forFileMana_ = Manager(), oChi As New forFileManaChi
+            Dim oParent As DataRow = oMana.z_GetRow(1)
+            Dim oLog As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_997", StudLib, "Select * From wj1_997 Where 1=2"), "")
+            oLog("bmc") = "997" : oLog("bmc_p") = "002" : oLog("rqsj_p") = oParent("rqsj") : oLog("WJ1_C82") = "第一次"
+            Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oLog))
+            oChi.z_Load("吴十", 1, "997", oParent, oMana)
+            oChi.Show()
+            oChi.Width = 1200      ' the toolbar's last button within reach
+            Assert.Equal(1, oChi.wj1View.Count)
+            Dim lClicked As Boolean = False
+            zo_OnDialog = Function(oForm)
+                              If Not TypeOf oForm Is forOperLogClear Then Return False
+                              ' Clicked once, outside this tick, so the questions it asks are answered by the next ones.
+                              If Not lClicked Then oForm.BeginInvoke(Sub() CType(oForm, forOperLogClear).butConfirm.PerformClick())
+                              lClicked = True
+                              Return True
+                          End Function
+            oChi.TB3DataClear.PerformClick()       ' its 确认 (and 确定 to 操作完毕)
+            Assert.Equal(0, oChi.wj1View.Count)
+            oChi.Close()
+        End Using
+        Assert.Contains("操作完毕", zc_Asked)
+        Assert.Equal(0, claDatumBusi.GetXxkTable("wj1_997", StudLib, "Select * From wj1_997").Rows.Count)
     End Sub
 End Class
