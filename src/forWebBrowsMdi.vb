@@ -46,19 +46,12 @@ Public Class forWebBrowsMdi
         zn_Flag = nFlag
     End Sub
     ''' <summary>
-    ''' With zn_Flag = 1 this reads ActiveMdiChild, so a child must already be attached before the
-    ''' form is first shown.
+    ''' With zn_Flag = 1 a child must already be attached before the form is first shown.
     ''' </summary>
     Private Sub forWebBrowsMdi_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         HelpProvider1.SetHelpKeyword(Me, "73")
 
         If zn_Flag = 1 Then
-            Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-            If Not oForm.zl_ReadOnly Then  '可编辑状态
-                TScomMode.SelectedIndex = 0
-            Else                           '只读状态
-                TScomMode.SelectedIndex = 1
-            End If
             M1Save.Enabled = False
             Me.MinimizeBox = False
 
@@ -68,6 +61,19 @@ Public Class forWebBrowsMdi
         ' InitializeControls runs.
         dataUpdate = 0
         InitializeControls()
+    End Sub
+
+    ' The single-note window's mode is set once it shows: Mono loads its child (and the child's document) only after
+    ' this window's Load.
+    Private Sub forWebBrowsMdi_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        If zn_Flag = 1 Then
+            Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
+            If Not oForm.zl_ReadOnly Then  '可编辑状态
+                TScomMode.SelectedIndex = 0
+            Else                           '只读状态
+                TScomMode.SelectedIndex = 1
+            End If
+        End If
     End Sub
     Public Sub z_ActivWindow(ByVal cTittle As String, ByVal nXxkbh As Integer _
         , ByVal lReadOnly As Boolean, ByVal nUpdaPara As Integer, _
