@@ -22,12 +22,6 @@ Public Class forWebBrowsMdi
     Public zn_Flag As Integer = 0
     'nFlag=0,默认功能
     Private WithEvents zo_RowDistanceStrip As ContextMenuStrip = modCMStripCrea.RowDistanceStrip()
-    ' Mono reports no active child until the parent has shown (the single-note window's Load); then it is the one child.
-    Public Shadows ReadOnly Property ActiveMdiChild As Form
-        Get
-            Return If(MyBase.ActiveMdiChild, If(Me.MdiChildren.Length = 1, Me.MdiChildren(0), Nothing))
-        End Get
-    End Property
 
     Public Sub New()
 
