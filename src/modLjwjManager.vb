@@ -189,7 +189,8 @@ Module modLjwjManager
             Return -2
         End If
         '使一型窗口接受在这个窗口所作的数据库修改
-        oWj1Row1.AcceptChanges()
+        ' A new record's own row (no data manager showing it) belongs to no table, and has nothing to accept.
+        If oWj1Row1.RowState <> DataRowState.Detached Then oWj1Row1.AcceptChanges()
         ' For a 998 view on a modification, the updated row is copied into the form's row through
         ' table wj1_ plus xxkbh.
         If nFlag = 1 AndAlso Not (oFileManaForm Is Nothing) AndAlso _

@@ -334,4 +334,20 @@ Public Class Issue16Tests
         Assert.Contains("操作完毕", zc_Asked)
         Assert.Equal(0, claDatumBusi.GetXxkTable("wj1_997", StudLib, "Select * From wj1_997").Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub NewRecordTakesAttachmentsWithNoDataManagerShowingIt()
+        ' 新增数据 with files listed in its 附件管理, saved while no data manager shows the table: after the record is
+        ' stored the form hands its own row, which is in no table, to the attachments (for_NewFile.FjModiSave).
+        Dim oRow As DataRow = DataBase.Wj1NewRow(DataBase.Wj1BaseTable, "")
+        oRow("bmc") = "002"
+        Dim oNew As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
+        oNew("bmc") = "002" : oNew("rqsj") = oRow("rqsj") : oNew("WJ1_C82") = "郑一"
+        Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oNew))
+        Dim cFile As String = zc_Root & "/照片说明.txt"
+        IO.File.WriteAllText(cFile, "入学照片")
+        modLjwjManager.z_FjManga(Nothing, StudLib, oRow, New DataTable, cFile & vbCrLf, Nothing, False, 0, False)
+        Assert.StartsWith("照片说明.txt~,~", Records()(0)("filenames").ToString)
+        Assert.StartsWith("照片说明.txt~,~", oRow("filenames").ToString)
+    End Sub
 End Class
