@@ -604,9 +604,9 @@ Public Class MainMdiForm
         ' The recent-items window stays disabled until z_ShowXxkAddLink finishes.
         M4News.Enabled = False
 
-        zo_AsyncThread = New Threading.Thread(New ThreadStart(AddressOf z_ShowXxkAddLink))
-        zo_AsyncThread.IsBackground = True
-        zo_AsyncThread.Start()
+        ' On the window's own thread once it has shown: under Mono the table/category menus built on another thread
+        ' open empty (at 0,0), so no library offered its tables.
+        Me.BeginInvoke(New MethodInvoker(AddressOf z_ShowXxkAddLink))
     End Sub
 
     Public Sub z_ShowXxkNames()
@@ -690,7 +690,7 @@ Public Class MainMdiForm
     End Sub
 
     ''' <summary>
-    ''' Runs on a worker thread. Turning off the cross-thread check applies to the whole process and
+    ''' Runs once the window has shown (z_ShowXxkNew). Turning off the cross-thread check applies to the whole process and
     ''' lets this code change Panel1 labels and menus directly.
     ''' </summary>
     Public Sub z_ShowXxkAddLink()
