@@ -50,6 +50,8 @@ Public Class forWebBrowsEdit: Inherits System.Windows.Forms.Form
     End Sub
     Private Sub forforHtmlEdit_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim cName as string = Me.Name
+        ' A modal container (the single-note editor) closes without closing its children on Windows; Mono closes them first.
+        If e.CloseReason = Windows.Forms.CloseReason.MdiFormClosing AndAlso Me.MdiParent.Modal Then Exit Sub
         Dim lnDr As DialogResult 
         ' z_CloseItemDel decides the close; Cancel keeps this window open. MdiParent must be a
         ' forWebBrowsMdi or the cast throws.

@@ -165,6 +165,7 @@ Public Class forWebBrowsMdi
 
         If nCount = 0 Then
             Me.M1Close.DropDown = New claXxkCMStrip(0, claPubunit.cjFontSize)
+            AddHandler Me.M1Close.DropDown.ItemClicked, AddressOf M1Close_DropDownItemClicked  ' Mono relays no DropDownItemClicked from a dropdown set here
             Me.M1Close.DropDownItems.Add(oMenuItem)
         ElseIf nCount = 1 Then
             Me.M1Close.DropDownItems.Add(oMenuItem)
@@ -514,7 +515,7 @@ Public Class forWebBrowsMdi
         End If
     End Sub
 
-    Private Sub M1Close_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles M1Close.DropDownItemClicked
+    Private Sub M1Close_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
 
         ' "_0" is the "全部" item. In single-note mode every item closes the parent.
         If e.ClickedItem.Name = "_0" OrElse zn_Flag = 1 Then

@@ -203,6 +203,22 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job21_EditorOfARecordFormClosesFromItsMenu()
+        ' The single-note editor a record form opens (for_NewFile.z_OpenWjzyEdit): 文件 → 关闭 → its note ends the dialog.
+        NewRecord("赵六")
+        Using oMdi As New forWebBrowsMdi(1)
+            oMdi.z_ActivWindow("赵六", 1, False, 0, Records()(0).Row, Nothing)
+            zo_OnDialog = Function(o)
+                              If o IsNot oMdi Then Return False
+                              Dim oItem As ToolStripItem = oMdi.M1Close.DropDownItems(0)
+                              GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMdi.M1Close.DropDown, {New ToolStripItemClickedEventArgs(oItem)})
+                              Return True
+                          End Function
+            Assert.Equal(DialogResult.Cancel, oMdi.ShowDialog())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Job22_DeleteFormMovesChosenRecordsToWasteBasket()
         ' forDeleteFile: 全部记录, 移入废纸篓, 确定 (and 确定 to its question) → modDeleteFile.z_DeleteFile.
         NewRecord("王五")
