@@ -733,11 +733,11 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     ''' <summary>
-    ''' DelegDeliver is invoked without a Nothing check. The host must assign it before any
-    ''' choice can complete, and z_Disposed clears it.
+    ''' DelegDeliver is invoked when the host assigned it (输出文件 reads the choice from the combo
+    ''' and assigns none); z_Disposed clears it.
     ''' </summary>
     Protected Sub z_DelegSub(ByVal oDelegDeliver As cjXmFlCombo_Deleg, ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cWjfl As String, ByVal nFlag As Integer)
-        oDelegDeliver.Invoke(nXxkbh, cBmc, cWjfl, nFlag)
+        oDelegDeliver?.Invoke(nXxkbh, cBmc, cWjfl, nFlag)
     End Sub
 
     Protected Sub NewXmFlCMStrip()
@@ -910,8 +910,12 @@ Partial Public Class cjXxkFlCombo
             ' show it.
             drp.DropDown = oFlCMStrip
             Me.WjFl_CMStrip = oFlCMStrip
-            WjFl_CMStrip.Show(New Point(nX, nY))
-            WjFl_CMStrip.Focus()
+            ' Shown once the menu the table was chosen from has closed: Mono closes the table
+            ' item's new submenu along with that menu.
+            BeginInvoke(New MethodInvoker(Sub()
+                                              oFlCMStrip.Show(New Point(nX, nY))
+                                              oFlCMStrip.Focus()
+                                          End Sub))
             zl_SeleFl_tmp = True
         End If
     End Sub

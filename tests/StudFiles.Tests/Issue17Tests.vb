@@ -14,6 +14,7 @@ Public Class Issue17Tests
     Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
     Private ReadOnly za_Seen As New List(Of String)        ' title and text of every dialog answered
     Private zc_Press As String() = {"OK", "Yes", "确定", "关闭"}
+    Private zc_Radio As String = ""                        ' the choice ticked on a dialog of radio buttons
 
     Public Sub New()
         AddHandler zo_Answer.Tick, AddressOf z_Answer
@@ -42,6 +43,9 @@ Public Class Issue17Tests
                 String.Join(" ", oForm.Controls.OfType(Of TextBoxBase).Select(Function(o) o.Text)))
             If TypeOf oForm Is forThreadMdi Then cText = CType(oForm, forThreadMdi).ediNote.Text
             If TypeOf oForm Is forFilesOu3 Then CType(oForm, forFilesOu3).CjRadioButton1.Checked = True     ' 忽略
+            For Each oRadio As RadioButton In oForm.Controls.OfType(Of RadioButton).Where(Function(o) o.Text = zc_Radio)
+                oRadio.Checked = True
+            Next
             za_Seen.Add("[" & oForm.Text & "] " & cText)
             Dim oButtons As List(Of Button) = z_Buttons(oForm)
             For Each cPress As String In zc_Press
@@ -319,5 +323,28 @@ Public Class Issue17Tests
         End Using
         Dim oScores As DataTable = claDatumBusi.GetXxkTable("wj1_903", StudLib, "Select * From wj1_903 Order By WJ1_C01")
         Assert.Equal({"数学 90 " & cRqsj, "语文 80 " & cRqsj}, oScores.Rows.Cast(Of DataRow).Select(Function(o) o("WJ1_C01").ToString & " " & CInt(o("WJ1_I02")) & " " & o("rqsj_p").ToString).OrderBy(Function(c) c).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub OutputTargetCategoryChosenFromTheTablesMenu()
+        ImportFiles(StudLib, "张三")
+        ' 输出文件 → 信息库: a click on a table opens its categories (after the library menu has closed), 废纸篓 is
+        ' chosen; the form gives the combo no delegate to call. The record is copied (全新添加) into that category.
+        Using oMana As forFileMana_ = Manager(StudLib), oOut As New forFilesOut(oMana)
+            oOut.Show()
+            oOut.TabControl1.SelectedIndex = 2
+            Dim oCombo As cjXxkFlCombo = oOut.CjXxk_FlCombo1
+            Call_(oCombo, "z_FlBrowseShow", Nothing, Nothing, 10, 10, "")
+            Application.DoEvents()
+            Dim oStrip As ToolStripDropDown = oCombo.WjFl_CMStrip
+            Assert.True(oStrip.Visible)
+            oStrip.Items.OfType(Of ToolStripMenuItem).Last.Select()
+            oStrip.Close(ToolStripDropDownCloseReason.ItemClicked)
+            Assert.Equal("zzzzzz", oCombo.Wjfl)
+            oOut.radiAllF.Checked = True
+            zc_Radio = "全新添加"
+            oOut.butConfirm.PerformClick()
+        End Using
+        Assert.Equal({"", "zzzzzz"}, claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select wjfl From wj1_002 Order By wjfl").Rows.Cast(Of DataRow).Select(Function(o) o(0).ToString).ToArray)
     End Sub
 End Class
