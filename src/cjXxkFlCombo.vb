@@ -733,11 +733,11 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     ''' <summary>
-    ''' DelegDeliver is invoked when the host assigned it (输出文件 reads the choice from the combo
-    ''' and assigns none); z_Disposed clears it.
+    ''' DelegDeliver is invoked without a Nothing check. The host must assign it before any
+    ''' choice can complete, and z_Disposed clears it.
     ''' </summary>
     Protected Sub z_DelegSub(ByVal oDelegDeliver As cjXmFlCombo_Deleg, ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cWjfl As String, ByVal nFlag As Integer)
-        oDelegDeliver?.Invoke(nXxkbh, cBmc, cWjfl, nFlag)
+        oDelegDeliver.Invoke(nXxkbh, cBmc, cWjfl, nFlag)
     End Sub
 
     Protected Sub NewXmFlCMStrip()

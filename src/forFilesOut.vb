@@ -57,7 +57,10 @@ Public Class forFilesOut
 
     Private Sub forFilesOut_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         If zc_Bmc Is Nothing Then Return
-        ' The target of a copy starts at the current library, table and category.
+        ' The target of a copy starts at the current library, table and category; 输出 reads the choice from the combo,
+        ' which calls its host on every pick.
+        CjXxk_FlCombo1.DelegDeliver = Sub(nXxkbh As Integer, cBmc As String, cWjfl As String, nFlag As Integer)
+                                      End Sub
         CjXxk_FlCombo1.z_Load2(CInt(zo_forFileMana.Wj8RowV("xxkbh")), zc_Bmc, zo_forFileMana.zc_Wjfl, 4)
     End Sub
 
