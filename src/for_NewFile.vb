@@ -1134,9 +1134,11 @@ Public Class for_NewFile
         Dim Ret As DialogResult
         Dim oForm As New forWebBrowsMdi(1)
         oForm.z_ActivWindow(cTitle, CInt(wj8RowV.Item("xxkbh")), l_ReadOnly, 0, wj1Row, zo_forFileMana)
+        ' The text is taken as the window closes: Mono closes and disposes the MDI children of a closing modal window.
+        Dim cWjzy As String = Nothing
+        AddHandler oForm.FormClosing, Sub() cWjzy = CType(oForm.MdiChildren(0), forWebBrowsEdit).zo_WebBrowsEdit1.z_GetValue()
         Ret = oForm.ShowDialog()
         If Ret = Windows.Forms.DialogResult.Yes Then
-            Dim cWjzy As String = CType(oForm.MdiChildren(0), forWebBrowsEdit).zo_WebBrowsEdit1.z_GetValue()
             z_FrashBz(cWjzy, 1)
         End If
     End Sub

@@ -219,6 +219,27 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job21_NoteEditedFromARecordFormComesBackIntoIt()
+        ' 备注 of 新增数据 (for_NewFile.z_OpenWjzyEdit): change the note, 文件 → 关闭 → its item, 是 to saving it.
+        Using oForm As New forFileNew(StudLib, "002", "")
+            oForm.Show()
+            Dim nSeen As Integer = 0      ' the editor is worked on once it has shown (its third sighting)
+            zo_OnDialog = Function(o)
+                              If o.GetType IsNot GetType(forWebBrowsMdi) Then Return False
+                              nSeen += 1
+                              If nSeen <> 3 Then Return True
+                              Dim oMdi As forWebBrowsMdi = o
+                              CType(oMdi.ActiveMdiChild, forWebBrowsEdit).zo_WebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml = "<p>品学兼优</p>"
+                              oMdi.BeginInvoke(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMdi.M1Close.DropDown, {New ToolStripItemClickedEventArgs(oMdi.M1Close.DropDownItems(0))}))
+                              Return True
+                          End Function
+            oForm.z_OpenWjzyEdit()
+            Assert.Contains("[是否保存当前编辑内容？]", zc_Asked)
+            Assert.Contains("<p>品学兼优</p>", CType(GetType(for_NewFile).GetField("zo_DhtmlEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), cjDhtmlBrowse).CjWebBrowsEdit1.z_GetValue())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Job22_DeleteFormMovesChosenRecordsToWasteBasket()
         ' forDeleteFile: 全部记录, 移入废纸篓, 确定 (and 确定 to its question) → modDeleteFile.z_DeleteFile.
         NewRecord("王五")
