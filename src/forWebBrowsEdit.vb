@@ -63,7 +63,8 @@ Public Class forWebBrowsEdit: Inherits System.Windows.Forms.Form
             ' disposed. The preview is refreshed only when the file manager, the row and its
             ' Wj8RowV are all present.
             If DirectCast(Me.mdiParent,forWebBrowsMdi).M1Close.DropDownItems.Count = 0 then
-                Me.mdiParent.Dispose()
+                Dim oMdi As Form = Me.MdiParent
+                AddHandler Me.FormClosed, Sub() oMdi.Dispose()    ' once this window has closed: Mono ends its close through the container
                 If zo_forFileMana IsNot Nothing AndAlso zo_Wj1Row IsNot Nothing AndAlso zo_forFileMana.Wj8RowV IsNot Nothing Then
                     zo_forFileMana.z_FrashPreVie_1 ( zo_Wj1Row , 1)
                 End If

@@ -219,6 +219,25 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job21_EditorOfTheManagerClosesItsLastNoteWithoutError()
+        ' 编辑备注 of the data manager, then 文件 → 关闭 → the note: its window goes, and no error reaches the program
+        ' (one would end it: the main window's exit question).
+        NewRecord("赵六")
+        Dim oErr As Exception = Nothing
+        Dim oHandler As New Threading.ThreadExceptionEventHandler(Sub(s, e) oErr = e.Exception)
+        AddHandler Application.ThreadException, oHandler
+        Using oMdi As New forWebBrowsMdi
+            oMdi.Show()
+            oMdi.z_ActivWindow("赵六", 1, False, 1, Records()(0).Row, Nothing)
+            GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMdi.M1Close.DropDown, {New ToolStripItemClickedEventArgs(oMdi.M1Close.DropDownItems(0))})
+            Application.DoEvents()
+            RemoveHandler Application.ThreadException, oHandler
+            Assert.True(oErr Is Nothing, oErr?.ToString)
+            Assert.True(oMdi.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Job21_NoteEditedFromARecordFormComesBackIntoIt()
         ' 备注 of 新增数据 (for_NewFile.z_OpenWjzyEdit): change the note, 文件 → 关闭 → its item, 是 to saving it.
         Using oForm As New forFileNew(StudLib, "002", "")
