@@ -81,10 +81,10 @@ Partial Public Class claDatumBusi
 
     Public Shared Function OpenLjwj(ByVal oWj1Row As DataRow, ByVal oWj8RowV As DataRowView, ByVal cFileName As String) As Integer
         Dim nRet As Integer = 0
-        ' Web addresses and mailto: links go straight to the shell and always return 0. They skip
+        ' Web addresses and mailto: links go straight to the opener and always return 0. They skip
         ' the permission check and OpenFjAdd.
         If modLiheJudge.IsWebPath(cFileName) OrElse cFileName.StartsWith("mailto:") Then
-            System.Diagnostics.Process.Start(cFileName)
+            modOpenFile.OpenFileID(cFileName)      ' the desktop's opener, as for the attachments below
             Return nRet
         End If
         If forFileMana_.zo_FileMana_cur IsNot Nothing AndAlso forFileMana_.zo_FileMana_cur.wj5RowV IsNot Nothing Then

@@ -171,6 +171,20 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job19_MailAddressWithNoDesktopOpenerOpensNothing()
+        ' The row menu's mail item (claDatumBusi.OpenLjwj) where the desktop has no opener: no error, which under Mono
+        ' would end the program (the main window's exit question).
+        NewRecord("赵六")
+        Dim cPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", zc_Root)
+        Try
+            Assert.Equal(0, claDatumBusi.OpenLjwj(Records()(0).Row, StudLib, "mailto:zhao@example.org"))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", cPath)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Job20_ChangedAttachmentIsWrittenBack()
         Using oMana As forFileMana_ = Manager()
             Dim oRow As DataRow = OpenAllAttachments(oMana)
