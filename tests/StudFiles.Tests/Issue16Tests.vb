@@ -171,6 +171,20 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job19_MailAddressWithNoDesktopOpenerOpensNothing()
+        ' The row menu's mail item (claDatumBusi.OpenLjwj) where the desktop has no opener: no error, which under Mono
+        ' would end the program (the main window's exit question).
+        NewRecord("赵六")
+        Dim cPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", zc_Root)
+        Try
+            Assert.Equal(0, claDatumBusi.OpenLjwj(Records()(0).Row, StudLib, "mailto:zhao@example.org"))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", cPath)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Job20_ChangedAttachmentIsWrittenBack()
         Using oMana As forFileMana_ = Manager()
             Dim oRow As DataRow = OpenAllAttachments(oMana)
@@ -215,6 +229,46 @@ Public Class Issue16Tests
                               Return True
                           End Function
             Assert.Equal(DialogResult.Cancel, oMdi.ShowDialog())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job21_EditorOfTheManagerClosesItsLastNoteWithoutError()
+        ' 编辑备注 of the data manager, then 文件 → 关闭 → the note: its window goes, and no error reaches the program
+        ' (one would end it: the main window's exit question).
+        NewRecord("赵六")
+        Dim oErr As Exception = Nothing
+        Dim oHandler As New Threading.ThreadExceptionEventHandler(Sub(s, e) oErr = e.Exception)
+        AddHandler Application.ThreadException, oHandler
+        Using oMdi As New forWebBrowsMdi
+            oMdi.Show()
+            oMdi.z_ActivWindow("赵六", 1, False, 1, Records()(0).Row, Nothing)
+            GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMdi.M1Close.DropDown, {New ToolStripItemClickedEventArgs(oMdi.M1Close.DropDownItems(0))})
+            Application.DoEvents()
+            RemoveHandler Application.ThreadException, oHandler
+            Assert.True(oErr Is Nothing, oErr?.ToString)
+            Assert.True(oMdi.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job21_NoteEditedFromARecordFormComesBackIntoIt()
+        ' 备注 of 新增数据 (for_NewFile.z_OpenWjzyEdit): change the note, 文件 → 关闭 → its item, 是 to saving it.
+        Using oForm As New forFileNew(StudLib, "002", "")
+            oForm.Show()
+            Dim nSeen As Integer = 0      ' the editor is worked on once it has shown (its third sighting)
+            zo_OnDialog = Function(o)
+                              If o.GetType IsNot GetType(forWebBrowsMdi) Then Return False
+                              nSeen += 1
+                              If nSeen <> 3 Then Return True
+                              Dim oMdi As forWebBrowsMdi = o
+                              CType(oMdi.ActiveMdiChild, forWebBrowsEdit).zo_WebBrowsEdit1.WebBrowser1.Document.Body.InnerHtml = "<p>品学兼优</p>"
+                              oMdi.BeginInvoke(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oMdi.M1Close.DropDown, {New ToolStripItemClickedEventArgs(oMdi.M1Close.DropDownItems(0))}))
+                              Return True
+                          End Function
+            oForm.z_OpenWjzyEdit()
+            Assert.Contains("[是否保存当前编辑内容？]", zc_Asked)
+            Assert.Contains("<p>品学兼优</p>", CType(GetType(for_NewFile).GetField("zo_DhtmlEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), cjDhtmlBrowse).CjWebBrowsEdit1.z_GetValue())
         End Using
     End Sub
 
