@@ -77,7 +77,9 @@ Namespace dllLihe_cj
         ''' <summary>CREATE TABLE of record table wj1_&lt;cBmc&gt;: the base columns and the user fields of the wj1b rows; rqsj is the key.</summary>
         Public Function Wj1CreateStr(ByVal oWj1bTable As DataTable, ByVal cBmc As String) As String
             Dim aRows As IEnumerable(Of DataRow) = If(oWj1bTable Is Nothing, New DataRow() {}, oWj1bTable.Rows.Cast(Of DataRow))
-            Return z_CreateStr("wj1_" & Trim(cBmc), zaWj1.Concat(z_UserDefs(aRows)), "rqsj")
+            ' A child table (901–999) also names its parent's table: bmc_p, as modUpdate.AddBmc_p adds it at the next start.
+            Dim aBase As IEnumerable(Of String) = If(Trim(cBmc).Length = 3 AndAlso Trim(cBmc) >= "901", zaWj1.Append("bmc_p nvarchar(3)"), zaWj1)
+            Return z_CreateStr("wj1_" & Trim(cBmc), aBase.Concat(z_UserDefs(aRows)), "rqsj")
         End Function
 
         ''' <summary>CREATE TABLE of the attachment text index wj1_&lt;cBmc&gt;c.</summary>

@@ -152,6 +152,7 @@ Public Class Issue14Tests
             oChi.butSave.PerformClick()
             Assert.Equal("奖惩", Scalar(StudLib, "Select bxm From wj5 Where bmc='901' AND bzx=1"))
             Assert.True(claDatumBusi.GetXxkTable("t", StudLib, "Select * From wj1_901").Columns.Contains("rqsj_p"))
+            Assert.True(claDatumBusi.GetXxkTable("t", StudLib, "Select * From wj1_901").Columns.Contains("bmc_p"))
             ' Linked to 学生档案 (its 子数据表 combo), then 删除 (confirmed).
             claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='901' Where bmc='002'")
             oChi.butDelete.PerformClick()

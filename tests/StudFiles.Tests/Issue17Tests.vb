@@ -305,7 +305,7 @@ Public Class Issue17Tests
     Public Sub Job25_ExcelSheetOfScoresBecomesChildRecords()
         Dim cRqsj As String = ImportFiles(StudLib, "张三")(0)
         ' The score table 903 below table 002, with the fields the Excel表 import fills (subject WJ1_C01, score WJ1_I02).
-        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {DataBase.Wj1CreateStr(Nothing, "903"), "ALTER TABLE wj1_903 ADD bmc_p nvarchar(3)",
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {DataBase.Wj1CreateStr(Nothing, "903"),
             "ALTER TABLE wj1_903 ADD " & DataBase.Wj1FNameType("WJ1_C01", 20), "ALTER TABLE wj1_903 ADD " & DataBase.Wj1FNameType("WJ1_I02", 0)},
             Enums.DatumOperDetail.enm2_DdWj))
         ' The sheet: the subjects across row 1, the record's key (记录标识) last; one row per record.
