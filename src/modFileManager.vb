@@ -217,8 +217,9 @@ Public Class modFileManager
                 cCmp_In = ""
             End If
             '里面 NOT 改为了单独一个 wj1 可控制多条 wj1_d 的情况!
+            ' bmc_p is a column of the child table (the parent table has none): it belongs inside the subquery.
             cWhere_sql = "(rqsj " & cCmp_In & "IN (Select Distinct rqsj_p AS rqsj FROM " & _
-                         cWj1Tab & " WHERE " & cInSql & ")) AND bmc_p='" & z_SqlQuote(cBmc_par) & "'"
+                         cWj1Tab & " WHERE (" & cInSql & ") AND bmc_p='" & z_SqlQuote(cBmc_par) & "'))"
             '原来是：(bmc_p, rqsj_p) IN              改为：rqsj IN
         Else
             cWhere_sql = ""

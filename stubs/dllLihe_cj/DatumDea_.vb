@@ -122,15 +122,21 @@ Namespace dllLihe_cj
                 Dim Literal As Func(Of Object, String) = Function(o) If(TypeOf o Is Date, z_Quote(namDates.DateToStr_s(CDate(o))),
                                                                         CType(o, IFormattable).ToString(Nothing, Globalization.CultureInfo.InvariantCulture))
                 Dim aOper As String() = {">=", "<=", "=", "<>", ">", "<"}
+                ' A date given without a time (数据检索 stores yyyy-MM-dd) stands for that whole day, up to the next one.
+                Dim lDay As Boolean = Not lWjdj AndAlso Not lNum AndAlso Not cJsnr0.Contains(":")
                 Try
-                    If nJsgx >= 0 AndAlso nJsgx <= 5 Then
+                    If lDay AndAlso nJsgx >= 1 AndAlso nJsgx <= 4 Then
+                        Dim cDay As String = Literal(Key(cJsnr0)), cNext As String = Literal(CDate(Key(cJsnr0)).AddDays(1))
+                        cCond = {"", cField & " < " & cNext, "(" & cField & " >= " & cDay & " AND " & cField & " < " & cNext & ")",
+                                 "(" & cField & " < " & cDay & " OR " & cField & " >= " & cNext & ")", cField & " >= " & cNext}(nJsgx)
+                    ElseIf nJsgx >= 0 AndAlso nJsgx <= 5 Then
                         cCond = cField & " " & aOper(nJsgx) & " " & Literal(Key(cJsnr0))
                     ElseIf nJsgx = 6 Then
                         Dim oMin As Object = Key(cJsnr0), oMax As Object = Key(cJsnr1)
                         If oMin > oMax Then
                             Dim oSwap As Object = oMin : oMin = oMax : oMax = oSwap
                         End If
-                        cCond = "(" & cField & " >= " & Literal(oMin) & " AND " & cField & " <= " & Literal(oMax) & ")"
+                        cCond = "(" & cField & " >= " & Literal(oMin) & " AND " & cField & If(lDay, " < " & Literal(CDate(oMax).AddDays(1)), " <= " & Literal(oMax)) & ")"
                     Else
                         Return False
                     End If

@@ -255,4 +255,40 @@ Public Class Issue15Tests
         Refresh()
         Assert.False(oLabel.Enabled)
     End Sub
+
+    ''' <summary>The names of the student records that the data manager's WHERE text selects.</summary>
+    Private Function Names(ByVal cWhere As String) As String
+        Return String.Join(",", claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where " & cWhere & " Order By WJ1_C81").Rows.Cast(Of DataRow).Select(Function(r) r("WJ1_C82").ToString.Trim))
+    End Function
+
+    <Fact>
+    Public Sub ChildTableConditionFindsTheRecordsWithAndWithoutAMatchingRow()
+        ' A child table (子项目设置: its rows carry bmc_p, rqsj_p) with an award for 张三; 存在 / 不存在 (jstj 9) 'Gold'.
+        Dim cRqsj As String = AddRecord("2024001", "张三", "")("rqsj") : AddRecord("2024002", "李四", "")
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"CREATE TABLE wj1_901 (rqsj nvarchar(18), bmc_p nvarchar(3), rqsj_p nvarchar(18), WJ1_C01 nvarchar(60))",
+            "Insert Into wj1_901 (rqsj, bmc_p, rqsj_p, WJ1_C01) Values ('1', '002', '" & cRqsj & "', 'Gold')"}, Enums.DatumOperDetail.enm2_DdWj))
+        For Each oCase In {(1, "张三"), (9, "李四")}
+            Dim oCond As DataView = modSearCondi.CreaSCondiView()
+            modSearCondi.AddSCondiTable(oCond.Table, oCase.Item1, "WJ1_C01", 0, "Gold", "", "", "")
+            Assert.Equal(oCase.Item2, Names(modFileManager.GetWhere_sql_c(StudLib, "901", oCond, "002")))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DateConditionTakesItsDaysWhole()
+        ' A date field (表字段 → 日期型) with records at 08:00 on three days; 数据检索 gives its dates as days.
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"ALTER TABLE wj1_002 ADD " & DataBase.Wj1FNameType("WJ1_T03", 0)}, Enums.DatumOperDetail.enm2_DdWj))
+        For Each oRec In {("1", "张三"), ("2", "李四"), ("3", "王五")}
+            Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
+            oRow("bmc") = "002" : oRow("WJ1_C81") = oRec.Item1 : oRow("WJ1_C82") = oRec.Item2 : oRow("WJ1_T03") = New Date(2007, 12, CInt(oRec.Item1), 8, 0, 0)
+            Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        Next
+        ' jsgx: 6 介于, 1 小于等于, 2 等于, 3 不等于, 4 大于.
+        For Each oCase In {(6, "2007-12-01", "2007-12-02", "张三,李四"), (1, "2007-12-02", "", "张三,李四"), (2, "2007-12-02", "", "李四"),
+                           (3, "2007-12-02", "", "张三,王五"), (4, "2007-12-02", "", "王五")}
+            Dim oCond As DataView = modSearCondi.CreaSCondiView()
+            modSearCondi.AddSCondiTable(oCond.Table, 1, "WJ1_T03", oCase.Item1, oCase.Item2, oCase.Item3, "", "")
+            Assert.Equal(oCase.Item4, Names(modFileManager.GetWhere_sql(Nothing, "002", "", "", oCond)))
+        Next
+    End Sub
 End Class
