@@ -86,7 +86,7 @@ Namespace dllLihe_cj
 
         ''' <summary>
         ''' Adds one search condition to cExpr (nJstj 1 = OR with what is there, &gt; 1 = AND). Text conditions (cJszd "", WJ1_C…,
-        ''' RQSJ) look for cJsnr0 (cJsnr1 "True" = NOT); a blank field searches by nJsgx: 10 the text fields of oWj1bView,
+        ''' RQSJ, RQSJ_P the parent key of a child manager) look for cJsnr0 (cJsnr1 "True" = NOT); a blank field searches by nJsgx: 10 the text fields of oWj1bView,
         ''' 11 the notes (wjzy), 12 the attachment texts (wj1_&lt;bmc&gt;c), 1 fields + notes, 2 fields + attachments, 0 all three.
         ''' Other fields compare by nJsgx (0 &gt;=, 1 &lt;=, 2 =, 3 &lt;&gt;, 4 &gt;, 5 &lt;, 6 range cJsnr0..cJsnr1): WJ1_I… as numbers, WJDJ as a
         ''' Wjdj name, the rest as dates. False (cExpr unchanged) when the condition cannot be built.
@@ -95,7 +95,7 @@ Namespace dllLihe_cj
                                                 ByVal cJszd As String, ByVal nJsgx As Integer, ByVal cJsnr0 As String, ByVal cJsnr1 As String) As Boolean
             If nJstj <= 0 Then Return False
             Dim cField As String = Trim(cJszd), cCond As String
-            If cField = "" OrElse cField.StartsWith("WJ1_C", StringComparison.OrdinalIgnoreCase) OrElse cField.ToUpper = "RQSJ" Then
+            If cField = "" OrElse cField.StartsWith("WJ1_C", StringComparison.OrdinalIgnoreCase) OrElse cField.ToUpper = "RQSJ" OrElse cField.ToUpper = "RQSJ_P" Then
                 Dim aParts As New List(Of String)
                 If cField <> "" Then
                     aParts.Add(z_Like(cField, cJsnr0, "%", "%"))

@@ -291,4 +291,16 @@ Public Class Issue15Tests
             Assert.Equal(oCase.Item4, Names(modFileManager.GetWhere_sql(Nothing, "002", "", "", oCond)))
         Next
     End Sub
+
+    <Fact>
+    Public Sub ChildManagerKeepsToTheRowsOfItsParent()
+        ' The child manager (子项目 of a record) searches its table by the parent key rqsj_p, as forFileManaChi sets it.
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"CREATE TABLE wj1_901 (rqsj nvarchar(18), bmc_p nvarchar(3), rqsj_p nvarchar(18), wjfl nvarchar(60) Default '', WJ1_C01 nvarchar(60))",
+            "Insert Into wj1_901 (rqsj, bmc_p, rqsj_p, WJ1_C01) Values ('1', '002', '111', 'Gold')",
+            "Insert Into wj1_901 (rqsj, bmc_p, rqsj_p, WJ1_C01) Values ('2', '002', '222', 'Silver')"}, Enums.DatumOperDetail.enm2_DdWj))
+        Dim oCond As DataView = modSearCondi.CreaSCondiView()
+        modSearCondi.AddSCondiTable(oCond.Table, 1, "rqsj_p", 0, "222", "", "", "")
+        Dim cWhere As String = modFileManager.GetWhere_sql(Nothing, "901", "", "", oCond)
+        Assert.Equal({"Silver"}, claDatumBusi.GetXxkTable("wj1_901", StudLib, "Select * From wj1_901 Where " & cWhere).Rows.Cast(Of DataRow).Select(Function(r) r("WJ1_C01").ToString))
+    End Sub
 End Class
