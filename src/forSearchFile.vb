@@ -64,7 +64,9 @@ Public Class forSearchFile
                 claPubuni2.CurXxkbh = zn_Xxkbh
                 claPubuni2.CurBmc = zc_Bmc
                 claPubuni2.Curwjfl = zc_Wjfl
-                modSearCondi.OpenWjglq()
+                ' Once this dialog's modal loop has ended: under Mono the data manager opened from inside it left the
+                ' next 数据检索 dialog never shown, the program waiting on it.
+                MainMdiForm.BeginInvoke(New MethodInvoker(AddressOf modSearCondi.OpenWjglq))
             End If
         End If
     End Sub
