@@ -186,10 +186,12 @@ Namespace dllLihe_cj
             Return oRow
         End Function
 
-        ''' <summary>A new row (not yet added) of oRow's table with oRow's values.</summary>
+        ''' <summary>A new row of oRow's table with oRow's values, added to it as Wj1NewRow adds its row (the record form's
+        ''' next record, whose changes are accepted later).</summary>
         Public Function NewRow(ByVal oRow As DataRow) As DataRow
             Dim oNew As DataRow = oRow.Table.NewRow
             oNew.ItemArray = oRow.ItemArray
+            oRow.Table.Rows.Add(oNew)
             Return oNew
         End Function
 

@@ -369,6 +369,25 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
+    Public Sub Job28_ChildManagerOfTheNextRecordClosesBackIntoTheForm()
+        ' 新增数据 → 下一个 (是): the form's next record opens its child manager, which hands its rows back on close.
+        AddChildTable("901", "奖惩记录")
+        Using oForm As New forFileNew(StudLib, "002", "")
+            oForm.Show()
+            CType(oForm.CjPanel1.Controls("WJ1_C82"), Object).z_Value("孙一")
+            CType(oForm.Controls.Find("butNext", True)(0), Button).PerformClick()
+            zo_OnDialog = Function(o)
+                              If Not TypeOf o Is forFileManaChi Then Return False
+                              o.Close()
+                              Return True
+                          End Function
+            oForm.z_OpenChiFileMana()
+            Assert.IsType(Of DataView)(oForm.wj1Row("Tmp_ChiXm"))
+        End Using
+        Assert.Equal("孙一", Records()(0)("WJ1_C82"))
+    End Sub
+
+    <Fact>
     Public Sub Job29_ClearEmptiesTheTestGenerationLog()
         ' 清除记录 is offered in the child manager of a library for 其它 use, on its 试卷生成记录表 997.
         claDatumBusi.ChangeTable(StudLib, "Update wj6 Set purpose=0")
