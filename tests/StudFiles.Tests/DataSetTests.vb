@@ -39,6 +39,19 @@ Public MustInherit Class DataSetBase
         End Get
     End Property
 
+    ''' <summary>The start's link pass (MainMdiForm.z_Shown → z_ShowXxkNew): labels drawn, libraries connected on the
+    ''' background thread, whose calls back into the window are served here.</summary>
+    Protected Sub LinkLibraries()
+        Dim oMain As MainMdiForm = StudFiles.My.MyProject.Forms.MainMdiForm
+        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
+        oMain.zo_WaitMess = modNoWaitMess.ShowMess("", oMain)
+        Dim hWindow As IntPtr = oMain.Handle     ' the main window exists, as after the start
+        oMain.z_ShowXxkNew()
+        Do While oMain.zo_AsyncThread.IsAlive
+            Application.DoEvents()
+        Loop
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         zo_Watch.Dispose()
         modGloba2.shaWJ8_v = Nothing

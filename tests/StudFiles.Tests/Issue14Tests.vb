@@ -57,17 +57,6 @@ Public Class Issue14Tests
         Next
     End Sub
 
-    ''' <summary>The start's link pass (MainMdiForm.z_Shown → z_ShowXxkNew), which the wizard's menus come from.</summary>
-    Private Sub LinkLibraries()
-        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
-        Forms.MainMdiForm.zo_WaitMess = modNoWaitMess.ShowMess("", Forms.MainMdiForm)
-        Dim hWindow As IntPtr = Forms.MainMdiForm.Handle
-        Forms.MainMdiForm.z_ShowXxkNew()
-        Do While Forms.MainMdiForm.zo_AsyncThread.IsAlive
-            Application.DoEvents()
-        Loop
-    End Sub
-
     <Fact>
     Public Sub WizardShowsTheLibrarysTablesAndCategories()
         LinkLibraries()

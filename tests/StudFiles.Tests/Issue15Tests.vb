@@ -18,18 +18,6 @@ Public Class Issue15Tests
         Return oRow
     End Function
 
-    ''' <summary>The start's link pass (MainMdiForm.z_Shown → z_ShowXxkNew): labels drawn, libraries connected on the
-    ''' background thread, whose calls back into the window are served here.</summary>
-    Private Sub LinkLibraries()
-        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(180, claPubunit.cjFontSize)
-        Forms.MainMdiForm.zo_WaitMess = modNoWaitMess.ShowMess("", Forms.MainMdiForm)
-        Dim hWindow As IntPtr = Forms.MainMdiForm.Handle     ' the main window exists, as after the start
-        Forms.MainMdiForm.z_ShowXxkNew()
-        Do While Forms.MainMdiForm.zo_AsyncThread.IsAlive
-            Application.DoEvents()
-        Loop
-    End Sub
-
     ''' <summary>The data manager on the student table as modSearCondi.OpenWjglq shows it, here outside the (hidden) main
     ''' window, where Mono would hold an MDI child back.</summary>
     Private Function OpenManager(ByVal cSearUnique As String) As forFileManager
