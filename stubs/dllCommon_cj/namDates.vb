@@ -24,12 +24,11 @@ Namespace dllCommon_cj
             Return New Date(dDate.Ticks - dDate.Ticks Mod TimeSpan.TicksPerSecond, dDate.Kind)
         End Function
 
-        ''' <summary>dTime1 - dTime2 in whole calendar units: nUnit 2 = days (natural days), 5 = seconds (whole seconds of the clock;
-        ''' Long: forThreadMdi may count from a start it has not set yet).</summary>
-        Public Function TimesMinus(ByVal dTime1 As Date, ByVal dTime2 As Date, ByVal nUnit As Integer) As Long
+        ''' <summary>dTime1 - dTime2 in whole calendar units: nUnit 2 = days (natural days), 5 = seconds (whole seconds of the clock).</summary>
+        Public Function TimesMinus(ByVal dTime1 As Date, ByVal dTime2 As Date, ByVal nUnit As Integer) As Integer
             Select Case nUnit
                 Case 2 : Return (dTime1.Date - dTime2.Date).Days
-                Case 5 : Return CLng((ConvToD_s(dTime1) - ConvToD_s(dTime2)).TotalSeconds)
+                Case 5 : Return CInt((ConvToD_s(dTime1) - ConvToD_s(dTime2)).TotalSeconds)
             End Select
             Throw New ArgumentOutOfRangeException("nUnit")
         End Function
