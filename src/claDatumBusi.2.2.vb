@@ -468,6 +468,10 @@ Partial Public Class claDatumBusi
         Dim cLjwjFilePath As String = cLjwjJPath & "/" & cFileName
         If nDetail = dllLihe_cj.Enums.DatumOperDetail.Copy_FileToLJ OrElse nDetail = dllLihe_cj.Enums.DatumOperDetail.Move_LjToFile Then
             cResult = FjToLocal(oWj8RowV, cLjwjFilePath, cTarget, nDetail)
+        ElseIf (nDetail = dllLihe_cj.Enums.DatumOperDetail.CopyOut OrElse nDetail = dllLihe_cj.Enums.DatumOperDetail.MoveOut) AndAlso SplitXxkLj(oWj8RowV).cUrlDatumFile.Length > 0 Then
+            ' Out of a web library to a local target: downloaded, then for a move deleted there.
+            cResult = FjToLocal(oWj8RowV, cLjwjFilePath, cTarget, dllLihe_cj.Enums.DatumOperDetail.AddFjFile)
+            If cResult = "" AndAlso nDetail = dllLihe_cj.Enums.DatumOperDetail.MoveOut Then cResult = FjOperate1(oWj8RowV, cLjwjFilePath, "", dllLihe_cj.Enums.DatumOperDetail.DeleteOut)
         Else
             cResult = FjOperate1(oWj8RowV, cLjwjFilePath, cTarget, nDetail)
         End If

@@ -64,7 +64,8 @@ Module LiheService
         Dim cMethod As String = ""
         Dim aArgs As Object() = DatumBusin.DatumBusin.z_ReadCall(cWire, cMethod)
         Dim nDetail As Integer = CInt(Val(aArgs.Last))
-        Dim fPaths As Func(Of String, String) = Function(c) String.Join("~,~", c.Split({"~,~"}, StringSplitOptions.None).Select(Function(p) z_Path(cDir, p)))
+        ' A bare name (the new name of a rename) stays a name.
+        Dim fPaths As Func(Of String, String) = Function(c) String.Join("~,~", c.Split({"~,~"}, StringSplitOptions.None).Select(Function(p) If(IO.Path.GetFileName(p) = p, p, z_Path(cDir, p))))
         Select Case cMethod
             Case "ServerPara"
                 Dim cAnswer As String = z_ServerPara(cDir, CType(CInt(aArgs(0)), ServerPara), aArgs(1), oUrl)

@@ -3,8 +3,8 @@
 Namespace dllLihe_cj.Enums
 
     ''' <summary>Operation selector (FileSysOperation, the data service, the operation log Detail_i).
-    ''' 21..27 are also passed as plain numbers; Copy_FileToLJ..Move_LJtoLJ (23..26), DelFjFile..DelFjFolder (with the deletes that go through it)
-    ''' and CopyFjToFj..MoveFjToFj are ranges.</summary>
+    ''' 21..27 are also passed as plain numbers; Copy_FileToLJ..Move_LJtoLJ (23..26), DelFjFile..DelFjFolder (with the deletes that go through it,
+    ''' the attachment manager's DeleteOut) and CopyFjToFj..MoveFjToFj (with its CopyOut, MoveOut, Rename) are ranges.</summary>
     Public Enum DatumOperDetail
         删除文件 = 21
         删除文件夹 = 22
@@ -24,14 +24,12 @@ Namespace dllLihe_cj.Enums
         清理
         Lj_Clearall
         Ljwj_Del
-        DeleteOut
         CopyFile
         复制文件
         复制单个文件
         复制文件夹_all
         附件操作_复制文件
         CopyAs
-        CopyOut
         CopyFileTo
         NewXxk_CopyPath
         AutoBackup_file
@@ -39,14 +37,13 @@ Namespace dllLihe_cj.Enums
         BackupExtF
         覆盖文件
         覆盖
-        MoveOut
-        Rename
         Renamee
         新增文本文件
         AddFjFile
         ChecOccuFile
         ' attachment folders on a data service
         DelFjFile
+        DeleteOut
         DelFile
         TEM_FOLDEL
         OnlyDelFj_Sub
@@ -54,6 +51,9 @@ Namespace dllLihe_cj.Enums
         ytDelete
         DelFjFolder
         CopyFjToFj
+        CopyOut
+        MoveOut
+        Rename
         MoveFjToFj
         MoveFjFile
         DownPackFj
@@ -93,11 +93,8 @@ Namespace dllLihe_cj.Enums
         Ljwj_Modify
         TClientWork_XmDel
         TClientWork_XmXgmc
-        创建文件参考资料夹及其下文件
         创建文件参考资料夹及以下文件
-        创建学习参考资料下的文件
         创建学习参考资料下的文件夹
-        重命名学习参考资料下的文件
         重命名学习参考资料下的文件夹
         文件夹所有文件夹和文件
         附件信息_文件内容
@@ -117,6 +114,11 @@ Namespace dllLihe_cj.Enums
         CopyLjwjJ = Copy_LJtoLJ
         路径文件_文件夹 = Copy_LJtoLJ
         删除上层单位以上各级单位 = ChangeDatum
+        ' The names under which the text index (Wj1cOper) drops a file's row or renames it: the attachment manager's
+        ' 删除 and 移出 (which the index takes as one, 创建文件参考资料夹及其下文件 → 创建学习参考资料下的文件), and 改名.
+        创建学习参考资料下的文件 = DeleteOut
+        创建文件参考资料夹及其下文件 = MoveOut
+        重命名学习参考资料下的文件 = Rename
     End Enum
 
     ''' <summary>Purpose of a library (wj6); -1 = unset. Names are shown to users.</summary>
