@@ -3,8 +3,48 @@ Imports System.ComponentModel
 
 Namespace dllLihe_cj
 
-    Public Class cjButton : Inherits Button : End Class
-    Public Class cjLabel : Inherits Label : End Class
+    Public Class cjButton
+        Inherits Button
+
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            ' Mono's room for a button's text: 4 pixels inside the padding, at least Font.Height high (which misses the
+            ' fallback font's taller line).
+            Dim oRoom As Rectangle = Rectangle.Inflate(Rectangle.FromLTRB(Me.Padding.Left, Me.Padding.Top, Me.ClientSize.Width - Me.Padding.Right,
+                                                                          Me.ClientSize.Height - Me.Padding.Bottom), -4, -4)
+            cjLabel.z_DrawCutText(Me, e, New Rectangle(oRoom.X, oRoom.Y, oRoom.Width, Math.Max(oRoom.Height, Me.Font.Height)), Me.TextAlign)
+        End Sub
+    End Class
+
+    Public Class cjLabel
+        Inherits Label
+
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            z_DrawCutText(Me, e, Rectangle.FromLTRB(Me.Padding.Left, Me.Padding.Top, Me.ClientSize.Width - Me.Padding.Right, Me.ClientSize.Height - Me.Padding.Bottom), Me.TextAlign)
+        End Sub
+
+        ''' <summary>
+        ''' Mono lays a label's or button's text out in its room with StringFormatFlags.LineLimit, and so draws none of it when
+        ''' one line is taller than the room: as here, where the designers sized the boxes for 宋体 9pt (12 pixels) and the line
+        ''' is taller (the Chinese is drawn with a fallback font). Text that Mono left out is drawn here, on one line, centred
+        ''' on the box's height and cut at its edges.
+        ''' </summary>
+        Friend Shared Sub z_DrawCutText(ByVal oCtrl As Control, ByVal e As PaintEventArgs, ByVal oRoom As Rectangle, ByVal nAlign As ContentAlignment)
+            If oCtrl.Text = "" Then Return
+            Dim nLines As Integer
+            Using oLimit As New StringFormat(StringFormatFlags.LineLimit)
+                e.Graphics.MeasureString(oCtrl.Text, oCtrl.Font, New SizeF(oRoom.Width, oRoom.Height), oLimit, 0, nLines)
+            End Using
+            If nLines > 0 Then Return
+            Dim nFlags As TextFormatFlags = TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter
+            If (nAlign And (ContentAlignment.TopCenter Or ContentAlignment.MiddleCenter Or ContentAlignment.BottomCenter)) <> 0 Then nFlags = nFlags Or TextFormatFlags.HorizontalCenter
+            If (nAlign And (ContentAlignment.TopRight Or ContentAlignment.MiddleRight Or ContentAlignment.BottomRight)) <> 0 Then nFlags = nFlags Or TextFormatFlags.Right
+            TextRenderer.DrawText(e.Graphics, oCtrl.Text, oCtrl.Font, New Rectangle(oRoom.X, 0, oRoom.Width, oCtrl.ClientSize.Height),
+                                  If(oCtrl.Enabled, oCtrl.ForeColor, SystemColors.GrayText), nFlags)
+        End Sub
+    End Class
+
     Public Class cjTextBox : Inherits TextBox : End Class
     Public Class cjEditBox : Inherits RichTextBox : End Class
     Public Class cjPanel : Inherits Panel : End Class
