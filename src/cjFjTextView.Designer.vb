@@ -48,6 +48,7 @@ Partial Class cjFjTextView
         '
         Me.combFj.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.combFj.Location = New System.Drawing.Point(36, 4)
+        Me.combFj.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.combFj.Name = "combFj"
         Me.combFj.Size = New System.Drawing.Size(176, 20)
         Me.combFj.TabIndex = 0
@@ -55,21 +56,25 @@ Partial Class cjFjTextView
         'butOpen, butText, butAdd, butEnlarge
         '
         Me.butOpen.Location = New System.Drawing.Point(216, 3)
+        Me.butOpen.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.butOpen.Name = "butOpen"
         Me.butOpen.Size = New System.Drawing.Size(48, 23)
         Me.butOpen.TabIndex = 1
         Me.butOpen.Text = "打开"
         Me.butText.Location = New System.Drawing.Point(266, 3)
+        Me.butText.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.butText.Name = "butText"
         Me.butText.Size = New System.Drawing.Size(48, 23)
         Me.butText.TabIndex = 2
         Me.butText.Text = "文本"
         Me.butAdd.Location = New System.Drawing.Point(316, 3)
+        Me.butAdd.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.butAdd.Name = "butAdd"
         Me.butAdd.Size = New System.Drawing.Size(48, 23)
         Me.butAdd.TabIndex = 3
         Me.butAdd.Text = "添加"
         Me.butEnlarge.Location = New System.Drawing.Point(366, 3)
+        Me.butEnlarge.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.butEnlarge.Name = "butEnlarge"
         Me.butEnlarge.Size = New System.Drawing.Size(48, 23)
         Me.butEnlarge.TabIndex = 4
