@@ -84,6 +84,8 @@ Public Class forFileManager
     End Sub
     '右键——信息库相关
     Protected Sub z_XxkCombo_CMStripOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        ' Mono drops a combo's own list on a right click too: closed here and in the two handlers below, or it stays on top of their dialogs.
+        CjXxk_FlCombo1.CjComboBox0.DroppedDown = False
         If Me.wj5RowV Is Nothing Then
             Exit Sub
         End If
@@ -92,6 +94,7 @@ Public Class forFileManager
     End Sub
     '右键——数据表相关
     Protected Sub z_XmCombo_CMStripOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        CjXxk_FlCombo1.CjComboBox1.DroppedDown = False
         If CjXxk_FlCombo1.XmFl_CMStrip Is Nothing Then
             Exit Sub
         End If
@@ -107,6 +110,7 @@ Public Class forFileManager
     End Sub
     '右键——分类相关
     Protected Sub z_FLCombo_CMStripOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        CjXxk_FlCombo1.CjComboBox2.DroppedDown = False
         If CjXxk_FlCombo1.XmFl_CMStrip Is Nothing Then
             Exit Sub
         End If

@@ -1,0 +1,54 @@
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+' Issue 24: in the data manager the attachment pane's buttons stay inside the pane, and a right click on the 分类 combo
+' leaves no list of the combo open over the dialog it opens.
+Public Class Issue24Tests
+    Inherits DataSetBase
+    Implements IDisposable
+
+    Private Sub DisposeForms() Implements IDisposable.Dispose
+        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
+        modGloba2.shaXxkFlCMStrip = Nothing
+        MyBase.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub PreviewButtonsFitAndRightClickLeavesNoListOverTheCategoryDialog()
+        ' A record with a remark and an attachment, so both preview panes show.
+        Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002 Where 1=2"), "")
+        oRow("bmc") = "002" : oRow("WJ1_C81") = "2024001" : oRow("WJ1_C82") = "张三" : oRow("wjzy") = "<P>优秀</P>"
+        Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        IO.File.WriteAllText(zc_Root & "/成绩单.txt", "数学 90")
+        Dim aNames As New ArrayList
+        Assert.Equal(1, modLjwjManager.z_AddLjwj(StudLib, "002", oRow("rqsj"), aNames, {zc_Root & "/成绩单.txt"}, 0, ""))
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Update wj1_002 Set filenames='" & dllCommon_cj.namArrays.ArrToStr(aNames.ToArray(GetType(String)), False) & "' Where rqsj='" & oRow("rqsj") & "'"}, Enums.DatumOperDetail.enm2_DdWj))
+        LinkLibraries()
+        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        modGloba2.shaSearUnique = "--NO"
+        Using oMana As New forFileManager
+            oMana.Show()
+            Application.DoEvents()
+            ' 放大, the last button, ends inside the pane.
+            Assert.InRange(oMana.zo_FjTextView.butEnlarge.Right, 1, oMana.zo_FjTextView.panTop.ClientSize.Width)
+
+            ' Right click on 分类: the mouse down (Mono drops the combo's list on it), then the empty menu's Opening shows
+            ' 分类设置, which is looked at and closed while it is open.
+            Dim oCombo As cjComboBox = oMana.CjXxk_FlCombo1.CjComboBox2
+            Dim cSeen As String = ""
+            Using oTimer As New Timer With {.Interval = 100}
+                AddHandler oTimer.Tick, Sub()
+                                            For Each oDialog As forFlEdit In Application.OpenForms.OfType(Of forFlEdit).Where(Function(o) o.Visible).ToList
+                                                cSeen &= "list open: " & oCombo.DroppedDown : oDialog.Close()
+                                            Next
+                                        End Sub
+                oTimer.Start()
+                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oCombo, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                oCombo.ContextMenuStrip.Show(oCombo, New Point(5, 5))
+            End Using
+            Assert.Equal("list open: False", cSeen)
+        End Using
+    End Sub
+End Class
