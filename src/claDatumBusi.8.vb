@@ -507,10 +507,6 @@ Partial Public Class claDatumBusi
 
     Public Shared Function DeleteXxk(ByVal oWj8RowV As DataRowView) As String
         Dim cErrMessage As String = ""
-        Dim nXxkbh As Integer = CInt(oWj8RowV("xxkbh"))
-        Dim oXmFlCMStrip As claXmFlCMStrip = GetXmFlCMStrip(nXxkbh)
-        ' A repository with no project strip is left untouched and "" is returned.
-        If oXmFlCMStrip Is Nothing Then Return cErrMessage
 
         Dim sStrXxkLj = SplitXxkLj(oWj8RowV)
         If sStrXxkLj.cUrlDatumFile <> "" Then

@@ -127,7 +127,7 @@ Public Class forWj1bEdi_2
         Me.Pan1NumSxkd.DataBindings.Add("text", zo_wj1bView, "sx_kd")
         ' The combo is a drop-down list, so its items must already hold every order value 1..n
         ' before it is bound.
-        Me.Pan1combSxsx.DataBindings.Add("text", zo_wj1bView, "sx_sx")
+        Me.Pan1combSxsx.DataBindings.Add("text", zo_wj1bView, "sx_sx", False, DataSourceUpdateMode.Never)
         Call z_EditMode(False)
     End Sub
     Public Sub z_EditMode(ByVal OnOff As Boolean)
@@ -219,10 +219,13 @@ Public Class forWj1bEdi_2
                     ByVal e As System.EventArgs) Handles butSave.Click
         Dim i As Integer
         ' Pushes the bound controls' values into the row before Current is compared with Original.
+        ' The order combo is written only once the row is held: the view is sorted by sx_sx, and
+        ' under Mono a row moved in it is no longer Current.
         Me.BindingContext(zo_wj1bView).EndCurrentEdit()
         Dim oWj1bRowV As DataRowView = _
                 Me.BindingContext(zo_wj1bView).Current
         Dim orgRow As DataRow = oWj1bRowV.Row
+        Me.Pan1combSxsx.DataBindings(0).WriteValue()
         '-----------
         Dim IsSxChagd As Boolean = False
         If orgRow.Item("sx_sx") <> orgRow.Item("sx_sx", DataRowVersion.Original) Then
@@ -256,6 +259,8 @@ Public Class forWj1bEdi_2
         '-------------
         If i > 0 Then
             zo_wj1bView.Table.AcceptChanges()
+            ' The saved row stays selected: under Mono the position does not follow a row moved in the view.
+            Me.BindingContext(zo_wj1bView).Position = zo_wj1bView.Find(orgRow("sx_sx"))
             ' Public flag the caller can read to know the stored settings changed.
             zl_Wj1bEdited = True
             Call z_EditMode(False)

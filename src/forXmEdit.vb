@@ -250,7 +250,7 @@ Public Class forXmEdit
         Pan1texXmId.DataBindings.Add("text", zo_wj5View, "bmc")
         Pan1texXmmc.DataBindings.Add("text", zo_wj5View, "bxm")
         pan1combWjdj.DataBindings.Add("SelectedIndex", zo_wj5View, "bylms")
-        Pan1combXmsx.DataBindings.Add("text", zo_wj5View, "xmsx")
+        Pan1combXmsx.DataBindings.Add("text", zo_wj5View, "xmsx", False, DataSourceUpdateMode.Never)
 
         ' Position is set after binding so the controls show that row. An index outside the view
         ' keeps the default position.
@@ -624,11 +624,14 @@ Public Class forXmEdit
     Private Sub butSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSave.Click
 
         ' This pushes the bound control values into the row before they are compared with the
-        ' original version. Without it the comparison sees the old values.
+        ' original version. Without it the comparison sees the old values. The order combo is
+        ' written only once the row is held: the view is sorted by xmsx, and under Mono a row
+        ' moved in it is no longer Current.
         Me.BindingContext(Me.zo_wj5View).EndCurrentEdit() '必写
 
         '比较原值和更新值，目的是发现有否修改了序号，填补序号空缺
         Dim Wj5Row As DataRow = DirectCast(DirectCast(Me.BindingContext(Me.zo_wj5View).Current, DataRowView).Row, DataRow)
+        Pan1combXmsx.DataBindings(0).WriteValue()
 
         Dim bSort As Boolean = False 'Boolean类型变量，标识顺序号是否发生改变
         If Wj5Row.RowState = DataRowState.Added Then
@@ -637,7 +640,7 @@ Public Class forXmEdit
             ' below.
             If Pan1combXmsx.SelectedIndex <> Pan1combXmsx.Items.Count - 1 Then
                 bSort = True
-                Dim Wj5RowV As DataRowView = Me.BindingContext(Me.zo_wj5View).Current
+                Dim Wj5RowV As DataRow = Wj5Row
                 Wj5RowV.BeginEdit()
                 Wj5RowV("xmsx") = Wj5RowV("xmsx") - 0.5  '必须保证此处的顺序值不相同，且与原顺序值相远不是1
                 Wj5RowV.EndEdit()
@@ -653,12 +656,12 @@ Public Class forXmEdit
                 ' and gets 4.5; the view order becomes 1,3,4,4.5,5, which renumbers to 1..5 with
                 ' the moved row fourth. This relies on xmsx keeping the fractional part.
                 If Wj5Row("xmsx") > Wj5Row("xmsx", DataRowVersion.Original) Then
-                    Dim Wj5RowV As DataRowView = Me.BindingContext(Me.zo_wj5View).Current
+                    Dim Wj5RowV As DataRow = Wj5Row
                     Wj5RowV.BeginEdit()
                     Wj5RowV("xmsx") = Wj5RowV("xmsx") + 0.5
                     Wj5RowV.EndEdit()
                 Else
-                    Dim Wj5RowV As DataRowView = Me.BindingContext(Me.zo_wj5View).Current
+                    Dim Wj5RowV As DataRow = Wj5Row
                     Wj5RowV.BeginEdit()
                     Wj5RowV("xmsx") = Wj5RowV("xmsx") - 0.5
                     Wj5RowV.EndEdit()
@@ -702,6 +705,8 @@ Public Class forXmEdit
                 End If
             End If
             zo_wj5View.Table.AcceptChanges()
+            ' The saved row stays selected: under Mono the position does not follow a row moved in the view.
+            Me.BindingContext(Me.zo_wj5View).Position = zo_wj5View.Find(Wj5Row("xmsx"))
             zl_Wj5Edited = True
             z_EditMode(False)
         Else

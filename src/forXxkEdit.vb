@@ -151,7 +151,7 @@ Public Class forXxkEdit
         Pan1texXxkmc.DataBindings.Add("text", shaWJ8_v, "xxkmc")
         Pan1texYhmc.DataBindings.Add("text", shaWJ8_v, "yhname")
         Pan1texXxkmm.DataBindings.Add("text", shaWJ8_v, "AccessMm")
-        Pan1CombXxksx.DataBindings.Add("text", shaWJ8_v, "xxksx")
+        Pan1CombXxksx.DataBindings.Add("text", shaWJ8_v, "xxksx", False, DataSourceUpdateMode.Never)
         Pan1Chec1.DataBindings.Add("Checked", shaWJ8_v, "ConnState_n")
         '---
 
@@ -377,6 +377,9 @@ Public Class forXxkEdit
         End If
         oWj8RowV_New("xxkmc") = oForm.texXxkmc.Text.Trim
         oWj8RowV_New("xxklj") = oForm.texXxklj.Text.Trim
+        ' The boxes show the row again: under Mono they are not refreshed by writes to it, and
+        ' closing the dialog writes every bound box back into its row.
+        CType(Me.BindingContext.Item(shaWJ8_v), CurrencyManager).Refresh()
         If cModXxkPath.Length > 0 Then
             cErrMess = z_CreateXxk_1(oWj8RowV_New, cModXxkPath)
         Else
@@ -854,6 +857,9 @@ Public Class forXxkEdit
             End If
         End If
 
+        ' The order combo is written only now, with the row held and no early exit left: the view
+        ' is sorted by xxksx, and under Mono a row moved in it is no longer Current.
+        Pan1CombXxksx.DataBindings(0).WriteValue()
         '-- 设置排序
         If oRowV.Row.RowState = DataRowState.Added Then
             If Pan1CombXxksx.SelectedIndex <> Pan1CombXxksx.Items.Count - 1 Then
@@ -914,6 +920,8 @@ Public Class forXxkEdit
         End If
         If nGet > 0 Then
             shaWJ8_v.Table.AcceptChanges()
+            ' The saved row stays selected: under Mono the position does not follow a row moved in the view.
+            Me.BindingContext.Item(shaWJ8_v).Position = shaWJ8_v.Find(oRow("xxksx"))
             zl_Wj8Edited = True
             z_EditMode(False)
         Else
