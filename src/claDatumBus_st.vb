@@ -17,11 +17,16 @@ Public Class claDatumBus_st
 
     ''' <summary>The field definitions of a record form with one number field "WJ1_ITmp_nn" for
     ''' every score item, placed before the total (WJ1_I81) or at the end; each is captioned with
-    ''' the item name and preset with its value. The decimals follow table 903's WJ1_I02.</summary>
+    ''' the item name and preset with its value. The decimals follow table 903's WJ1_I02. The
+    ''' student and project fields (WJ1_C81..WJ1_C84) are left out: the form holds them in its key
+    ''' boxes (for_NewFile), which a second, empty box of the same field would overwrite.</summary>
     ''' <param name="nFlag">1: the items as number fields (the only use)</param>
     Public Shared Function z_ChangeWj1bV_ks(ByVal oWj8RowV As DataRowView, ByVal oTable_903 As DataTable, _
                                             ByVal oWj1bView As DataView, ByVal nFlag As Integer) As DataView
         Dim oWj1bTb As DataTable = oWj1bView.ToTable()
+        For Each oKey As DataRow In oWj1bTb.Select("sx_zd IN ('WJ1_C81','WJ1_C82','WJ1_C83','WJ1_C84')")
+            oWj1bTb.Rows.Remove(oKey)
+        Next
         If oTable_903 Is Nothing OrElse oTable_903.Rows.Count = 0 OrElse oWj1bTb.Rows.Count = 0 Then Return New DataView(oWj1bTb)
 
         ' The template of the new rows: table 903's own definition of its value field, else the

@@ -231,7 +231,8 @@ Namespace dllLihe_cj
                 oRow("sx_mc") = aFields(k, 0)
                 oRow("sx_zd") = aFields(k, 1)
                 oRow("sx_cd") = CInt(Val(aFields(k, 2)))
-                If aFields.GetLength(1) > 3 Then oRow("sx_kd") = CInt(Val(aFields(k, 3)))
+                ' Without a width (forKeyFdGrid gives three values) the grid's own width, not 0 = a hidden column.
+                oRow("sx_kd") = If(aFields.GetLength(1) > 3, CObj(CInt(Val(aFields(k, 3)))), DBNull.Value)
                 oRow("sx_sx") = k + 1
                 oTable.Rows.Add(oRow)
             Next

@@ -128,12 +128,15 @@ Namespace dllLihe_cj.Enums
         T_题库
         PurpTk
         ky_nianhao_p
-        ky_daAn
-        ks_Xmb
+        ks_Xmb = 8
         ks_Jihua
         日期不同考试合并
-        学位进度管理
-        缴费记录
+        ' The program's three names of the library of 交费项目 (table 403) and their items (903): for_NewFile (ky_daAn) makes the
+        ' key box that reads 903 only for purpose 12 (cj2TexBut), forFileProperty (学位进度管理) shows the saved items,
+        ' forKeyFdGrid (缴费记录) heads the column; 缴费记录 last so that [Enum].GetName(…, 12) gives it.
+        ky_daAn = 12
+        学位进度管理 = 12
+        缴费记录 = 12
         搜索结果管理
         PublicBaseData
         H_存储医学

@@ -1,0 +1,135 @@
+Imports Xunit
+Imports StudFiles
+Imports dllLihe_cj
+Imports dllLihe_cj2
+
+' Issue 25: the library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
+' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录).
+Public Class Issue25Tests
+    Inherits DataSetBase
+    Implements IDisposable
+
+    Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
+    Private ReadOnly zo_Answers As New Dictionary(Of Type, Action(Of Form))
+    Private zc_Messages As String = ""
+
+    Public Sub New()
+        AddHandler zo_Answer.Tick,
+            Sub()
+                For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible).ToList
+                    If zo_Answers.ContainsKey(oForm.GetType) Then
+                        zo_Answers(oForm.GetType)(oForm)
+                    ElseIf oForm.GetType.Name = "MessageBoxForm" Then
+                        zc_Messages &= oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm).ToString & "|"
+                        oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
+                    End If
+                Next
+            End Sub
+        zo_Answer.Start()
+    End Sub
+
+    Private Shadows Sub Dispose() Implements IDisposable.Dispose
+        zo_Answer.Dispose()
+        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
+        modGloba2.shaXxkFlCMStrip = Nothing
+        MyBase.Dispose()
+    End Sub
+
+    ''' <summary>信息库设置 → 新建 → 学费管理库 (its name confirmed), the links made again; its wj8 row.</summary>
+    Private Function NewFeeLibrary() As DataRowView
+        zo_Answers(GetType(forWj6Edit)) = Sub(o) DirectCast(o, forWj6Edit).butConfirm.PerformClick()
+        Using oEdit As New forXxkEdit(1)
+            oEdit.Show()
+            Application.DoEvents()
+            Dim oStrip As ContextMenuStrip = oEdit.GetType.GetField("_zo_ModXxkStrip", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oEdit)
+            Dim cPath As String = modCMStripCrea.ModXxkPath(oStrip.Items.OfType(Of ToolStripMenuItem).Single(Function(o) o.Text = "学费管理库"))
+            oEdit.GetType.GetMethod("z_NewXxk", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oEdit, {cPath})
+        End Using
+        modGloba2.shaWJ8_v = claDatumBusi.GetJlView("wj8", "")
+        LinkLibraries()
+        Return modGloba2.shaWJ8_v.Cast(Of DataRowView).Single(Function(r) CInt(r("xxkbh")) = 2)
+    End Function
+
+    ''' <summary>A record of table cBmc stored as the program stores one (Wj1AddJl); its key.</summary>
+    Private Function AddRow(ByVal oLib As DataRowView, ByVal cBmc As String, ByVal ParamArray aFields() As Object) As String
+        Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_" & cBmc, oLib, "Select * From wj1_" & cBmc & " Where 1=2"), "")
+        oRow("bmc") = cBmc
+        For i As Integer = 0 To aFields.Length - 1 Step 2
+            oRow(aFields(i)) = aFields(i + 1)
+        Next
+        Assert.Equal(1, claDatumBusi.Wj1AddJl(oLib, oRow))
+        Return oRow("rqsj").ToString
+    End Function
+
+    <Fact>
+    Public Sub ExcelSheetOfItemsGoesUnderItsFeeProject()
+        Dim oFee As DataRowView = NewFeeLibrary()
+        Dim cRqsj As String = AddRow(oFee, "403", "WJ1_C83", "2026秋", "WJ1_C84", "缴费记录")
+        ' 输入文件 → Excel表 on table 403: the items across row 1, the project's key (记录标识) last.
+        Dim cFile As String = zc_Root & "/交费.xls"
+        Dim oExcel As Object = CreateObject("Excel.Application")
+        Dim oSheet As Object = oExcel.Workbooks.Add().Sheets(1)
+        oSheet.Cells(1, 1).Value = "学费" : oSheet.Cells(1, 2).Value = "书费" : oSheet.Cells(1, 3).Value = "记录标识"
+        oSheet.Cells(2, 1).Value = 5000 : oSheet.Cells(2, 2).Value = 300 : oSheet.Cells(2, 3).Value = cRqsj
+        oExcel.ActiveWorkbook.SaveAs(cFile)
+        oExcel.Quit()
+        claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "403" : claPubuni2.Curwjfl = ""
+        Using oForm As New forFilesIn
+            oForm.Show()
+            Application.DoEvents()
+            oForm.TabControl1.SelectedIndex = 1
+            oForm.numRowStart.Value = 1
+            Assert.Equal(1, oForm.GetType.GetMethod("z_InputExce_903", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, {cFile}))
+        End Using
+        Dim oItems As DataTable = claDatumBus_st.z_GetWj1_903(oFee, "403", cRqsj)
+        Assert.Equal({"学费 5000", "书费 300"}, oItems.Rows.Cast(Of DataRow).Select(Function(o) o("WJ1_C01").ToString & " " & CInt(o("WJ1_I02"))).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub PaymentPicksItsFeeProjectAndShowsTheItems()
+        Dim oFee As DataRowView = NewFeeLibrary()
+        Dim cRqsj As String = AddRow(oFee, "403", "WJ1_C83", "2026秋", "WJ1_C84", "缴费记录", "WJ1_T03", Now)
+        AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "学费", "WJ1_I02", 5000)
+        AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "书费", "WJ1_I02", 300)
+        ' 新增数据 on 缴费记录: the 交费项目 box's button, the project picked in its list (确定).
+        zo_Answers(GetType(forKeyFdGrid)) = Sub(o)
+                                                Dim oGrid As forKeyFdGrid = DirectCast(o, forKeyFdGrid)
+                                                If oGrid.CjWj1Grid1.Rows.Count = 0 Then Return
+                                                oGrid.CjWj1Grid1.CurrentCell = oGrid.CjWj1Grid1.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                                                oGrid.butConfirm.PerformClick()
+                                            End Sub
+        Using oForm As New forFileNew(oFee, "002", "")
+            oForm.Show()
+            Dim oBox As cj2TexBut = oForm.CjPanel1.Controls("_CtrlNewFile83-84")
+            Assert.Equal("交费项目", oBox.CjLabel0.Text)
+            oBox.CjButton1.PerformClick()
+            Assert.Equal("2026秋", oBox.CjTextBox1.Text)
+            Dim aItems = oForm.CjPanel1.Controls.OfType(Of cjCombNumeric).Where(Function(c) c.Name.StartsWith("WJ1_ITmp_")).OrderBy(Function(c) c.Name)
+            Assert.Equal({"学费 5000", "书费 300"}, aItems.Select(Function(c) c.CjLabel1.Text.Trim & " " & CInt(c.CjNumeric1.Value)).ToArray)
+            ' The student as its pick sets it, 保存关闭: the payment keeps the project, its items go under it.
+            CType(oForm.CjPanel1.Controls("_CtrlNewFile81-82"), cj2TexBut).z_Value("S001", "张三")
+            oForm.butConfirm.PerformClick()
+            Assert.Equal("2026秋", claDatumBusi.GetXmTbScalar(oFee, "Select WJ1_C83 From wj1_002 Where WJ1_C82='张三'"))
+            Assert.Equal(2, claDatumBus_st.z_GetWj1_903(oFee, "002", oForm.wj1Row("rqsj").ToString).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LibraryFromTheBaseTemplateCountsAndClearsItsTestLog()
+        ' 信息库设置 → 添加 of a copy of the shipped 基本型信息库, with one 试卷生成记录 (as modChiXmOper2 writes one).
+        Dim cPath As String = zc_DataSet & "/基本库"
+        FileIO.FileSystem.CopyDirectory(modGlobal.shaDefaultPath & "/model_sdf/基本型信息库", cPath)
+        modGloba2.shaWJ8_v.Table.Rows.Add(modXxkEdit.NewWj8Row(2, "基本库", cPath))
+        LinkLibraries()
+        Dim oBase As DataRowView = modGloba2.shaWJ8_v.Cast(Of DataRowView).Single(Function(r) CInt(r("xxkbh")) = 2)
+        AddRow(oBase, "997", "bmc_p", "002", "rqsj_p", "1", "WJ1_C01", "组卷", "WJ1_C02", "", "WJ1_T01", Now)
+        Using oMana As New forFileMana_ With {.Wj8RowV = oBase}, oClear As New forOperLogClear(oMana)
+            oClear.Show()
+            Application.DoEvents()
+            Assert.Contains("共有 1 条记录", oClear.CjEditBox1.Text)
+            oClear.butConfirm.PerformClick()
+        End Using
+        Assert.Contains("操作完毕", zc_Messages)
+        Assert.Equal(0, claDatumBusi.GetXxkTable("wj1_997", oBase, "Select * From wj1_997").Rows.Count)
+    End Sub
+End Class
