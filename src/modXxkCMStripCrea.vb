@@ -77,6 +77,14 @@ Public Class modXxkCMStripCrea
             Loop
             oFirst.Close(ToolStripDropDownCloseReason.ItemClicked)
         End Sub
+        ' → on an item without submenu does nothing in a popup menu (no menu bar above) on Windows; Mono's ToolStripDropDown
+        ' throws there (ending the program) when the strip hangs under one that is not shown, as the library strip's table
+        ' and category menus do.
+        Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+            If keyData = Keys.Right AndAlso (OwnerItem Is Nothing OrElse TypeOf OwnerItem.Owner Is ContextMenuStrip) AndAlso
+                Not Items.OfType(Of ToolStripMenuItem)().Any(Function(o) o.Selected AndAlso o.HasDropDownItems) Then Return True
+            Return MyBase.ProcessDialogKey(keyData)
+        End Function
     End Class
     Public Shared Function CreaFl_CMStrip(ByVal nFontSize As Single, ByVal cBmc As String, _
     ByVal oWj2View As DataView) _
