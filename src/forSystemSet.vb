@@ -170,9 +170,12 @@ Public Class forSystemSet
             z_Load()
             z_CombSjjInt(mn_NewCurr)
         Else
+            ' No switch, or a declined one: the dialog stored its selected row as current, so the
+            ' loaded set is stored again, and its name (perhaps edited) goes to the caption.
+            modDataConll.SaveDataConll(zn_DataConllChoice.ToString, mn_OldCurr, za_DataConll, 2)
             '数据集的名称改变了
-            If mo_DataConllSet.za_DataConll(mn_NewCurr, 0) <> shaDataConllName Then
-                shaDataConllName = mo_DataConllSet.za_DataConll(mn_NewCurr, 0)
+            If za_DataConll(mn_OldCurr, 0) <> shaDataConllName Then
+                shaDataConllName = za_DataConll(mn_OldCurr, 0)
                 MainMdiForm.Text = claPubuni2.MainCaption & " - [" & shaDataConllName & "]"
             End If
             ' No switch, but the list is rebuilt because names may have been edited in the dialog.
