@@ -531,8 +531,12 @@ Public Class MainMdiForm
     End Sub
 
     Private Sub M3SystemSet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M3SystemSet.Click, TB3SystemSet.Click
-        Dim loForm As New forSystemSet()
-        loForm.ShowDialog()
+        ' Disposed at once: under Mono the message boxes it shows become its owned forms, and when the
+        ' finalizer at exit let go of them, it laid out its text boxes after their fonts were freed
+        ' (GDI+ InvalidParameter, exit status 255).
+        Using loForm As New forSystemSet()
+            loForm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub M3ToolBSet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M3ToolBSet.Click, TB3ToolBSet.Click

@@ -181,6 +181,8 @@ Public Class forSystemSet
             ' No switch, but the list is rebuilt because names may have been edited in the dialog.
             z_CombSjjInt(mn_OldCurr)
         End If
+        ' Disposed for the same reason as this window (MainMdiForm.M3SystemSet_Click).
+        mo_DataConllSet.Dispose()
     End Sub
 #End Region
 
