@@ -15,6 +15,11 @@ Public MustInherit Class DataSetBase
     ' A dialog that a failing path shows is closed (and the test fails) instead of waiting for a click.
     Private ReadOnly zo_Watch As New Timer With {.Interval = 5000}
     Private zc_Dialogs As String = ""
+    ' The dialogs a step opens, answered as a user would once AnswerDialogs is called: a form of a type in zo_Answers by
+    ' its action, a message box by MessageAnswer, its text kept in zc_Messages.
+    Protected ReadOnly zo_Answers As New Dictionary(Of Type, Action(Of Form))
+    Protected zc_Messages As String = ""
+    Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
 
     Protected Sub New()
         AddHandler zo_Watch.Tick, Sub()
@@ -52,8 +57,30 @@ Public MustInherit Class DataSetBase
         Loop
     End Sub
 
+    Protected Sub AnswerDialogs()
+        AddHandler zo_Answer.Tick,
+            Sub()
+                For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible).ToList
+                    If zo_Answers.ContainsKey(oForm.GetType) Then
+                        zo_Answers(oForm.GetType)(oForm)
+                    ElseIf oForm.GetType.Name = "MessageBoxForm" Then
+                        zc_Messages &= oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm).ToString & "|"
+                        oForm.DialogResult = MessageAnswer(oForm)
+                    End If
+                Next
+            End Sub
+        zo_Answer.Start()
+    End Sub
+
+    Protected Overridable Function MessageAnswer(ByVal oBox As Form) As DialogResult
+        Return DialogResult.OK
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         zo_Watch.Dispose()
+        zo_Answer.Dispose()
+        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing     ' the start's window and library strip, made anew by the next test
+        modGloba2.shaXxkFlCMStrip = Nothing
         modGloba2.shaWJ8_v = Nothing
         modDataConll.CurrDataConllSet(0, New String(,) {{"", ""}})     ' closes the data set's connection
         IO.Directory.Delete(zc_Root, True)

@@ -173,6 +173,7 @@ Public Class Issue13Tests
         modDataConll.SaveDataConll("0", 0, New String(,) {{"数据集_1", zc_DataSet}}, 2)
         claDatumBusi.ChangeJlTable("Insert Into WJTSXX (TSBH, TSCHK2) Values (21, 1)")
         modMsgBox.zo_TsbhTable = modMsgBox_1.z_NewTsbhTable()
+        LinkLibraries()     ' the main window as started: a new font size draws its links again
         Dim oForm As New forSystemSet
         oForm.Show()
         oForm.tex2MainName.Text = "我的档案"

@@ -11,31 +11,14 @@ Public Class Issue14Tests
     Implements IDisposable
 
     Private ReadOnly Forms As StudFiles.My.MyProject.MyForms = StudFiles.My.MyProject.Forms
-    Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
-    Private ReadOnly zo_Answers As New Dictionary(Of Type, Action(Of Form))
-    Private zc_Messages As String = ""
 
     Public Sub New()
-        AddHandler zo_Answer.Tick,
-            Sub()
-                For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible).ToList
-                    If zo_Answers.ContainsKey(oForm.GetType) Then
-                        zo_Answers(oForm.GetType)(oForm)
-                    ElseIf oForm.GetType.Name = "MessageBoxForm" Then
-                        zc_Messages &= oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm).ToString & "|"
-                        oForm.DialogResult = DialogResult.OK
-                    End If
-                Next
-            End Sub
-        zo_Answer.Start()
+        AnswerDialogs()
     End Sub
 
     Private Sub DisposeForms() Implements IDisposable.Dispose
-        zo_Answer.Dispose()
         Forms.forFileManager = Nothing
         Forms.forThreadMdi = Nothing
-        Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
         MyBase.Dispose()
     End Sub
 

@@ -58,8 +58,6 @@ Public Class Issue15Tests
     Private Sub DisposeForms() Implements IDisposable.Dispose
         If zo_Mana IsNot Nothing Then zo_Mana.Dispose()
         Forms.forFileManager = Nothing
-        Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
         MyBase.Dispose()
     End Sub
 

@@ -7,13 +7,6 @@ Imports dllLihe_cj2
 ' run keeps its name and 删除 takes its folder.
 Public Class Issue23Tests
     Inherits DataSetBase
-    Implements IDisposable
-
-    Private Sub DisposeForms() Implements IDisposable.Dispose
-        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
-        MyBase.Dispose()
-    End Sub
 
     <Fact>
     Public Sub OrderMovedByMoreThanOnePlaceIsStored()

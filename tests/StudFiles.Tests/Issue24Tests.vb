@@ -7,13 +7,6 @@ Imports dllLihe_cj2
 ' leaves no list of the combo open over the dialog it opens.
 Public Class Issue24Tests
     Inherits DataSetBase
-    Implements IDisposable
-
-    Private Sub DisposeForms() Implements IDisposable.Dispose
-        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
-        MyBase.Dispose()
-    End Sub
 
     <Fact>
     Public Sub PreviewButtonsFitAndRightClickLeavesNoListOverTheCategoryDialog()

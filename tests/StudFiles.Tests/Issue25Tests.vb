@@ -7,33 +7,15 @@ Imports dllLihe_cj2
 ' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录).
 Public Class Issue25Tests
     Inherits DataSetBase
-    Implements IDisposable
-
-    Private ReadOnly zo_Answer As New Timer With {.Interval = 100}
-    Private ReadOnly zo_Answers As New Dictionary(Of Type, Action(Of Form))
-    Private zc_Messages As String = ""
 
     Public Sub New()
-        AddHandler zo_Answer.Tick,
-            Sub()
-                For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible).ToList
-                    If zo_Answers.ContainsKey(oForm.GetType) Then
-                        zo_Answers(oForm.GetType)(oForm)
-                    ElseIf oForm.GetType.Name = "MessageBoxForm" Then
-                        zc_Messages &= oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm).ToString & "|"
-                        oForm.DialogResult = If(oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
-                    End If
-                Next
-            End Sub
-        zo_Answer.Start()
+        AnswerDialogs()
     End Sub
 
-    Private Shadows Sub Dispose() Implements IDisposable.Dispose
-        zo_Answer.Dispose()
-        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
-        MyBase.Dispose()
-    End Sub
+    ' A message box is answered Yes where it asks.
+    Protected Overrides Function MessageAnswer(ByVal oBox As Form) As DialogResult
+        Return If(oBox.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.Yes, DialogResult.OK)
+    End Function
 
     ''' <summary>信息库设置 → 新建 → 学费管理库 (its name confirmed), the links made again; its wj8 row.</summary>
     Private Function NewFeeLibrary() As DataRowView

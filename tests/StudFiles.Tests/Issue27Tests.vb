@@ -6,13 +6,6 @@ Imports dllLihe_cj2
 ' Issue 27: the arrow keys in the library's table menu and its category menu, opened from the main panel's label.
 Public Class Issue27Tests
     Inherits DataSetBase
-    Implements IDisposable
-
-    Private Sub DisposeForms() Implements IDisposable.Dispose
-        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
-        MyBase.Dispose()
-    End Sub
 
     ''' <summary>A key pressed while the menu is open, as Mono's message loop hands it to the menu.</summary>
     Private Shared Sub Press(ByVal oMenu As ToolStripDropDown, ByVal eKey As Keys)
