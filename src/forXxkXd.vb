@@ -97,8 +97,9 @@ Partial Public Class forXxkXd
             aryString(2) = CStr(SpliXmFl.SplitterDistance)
             claPriPara.z_PutXxkXd(aryString)
         End If
-        ' The form disposes itself once closed, so it cannot be shown again.
-        Me.Dispose()
+        ' The form disposes itself once closed, so it cannot be shown again: once its modal loop has ended, as Mono raises
+        ' FormClosed inside that loop, which went on with the disposed form as owner of new menus (data manager after 数据检索).
+        BeginInvoke(New MethodInvoker(AddressOf Dispose))
     End Sub
 #End Region
 
