@@ -5,14 +5,12 @@ Imports dllLihe_cj2
 
 ' 信息库向导 → 数据检索 → 确定: the data manager that the search opens once it is closed does not open inside the modal
 ' loop of the wizard disposed by then (ObjectDisposedException for forXxkXd on its menus, the data manager half loaded).
-Public Class IssueWizardTests
+Public Class WizardTests
     Inherits DataSetBase
     Implements IDisposable
 
     Private Sub DisposeForms() Implements IDisposable.Dispose
         StudFiles.My.MyProject.Forms.forFileManager = Nothing
-        StudFiles.My.MyProject.Forms.MainMdiForm = Nothing
-        modGloba2.shaXxkFlCMStrip = Nothing
         MyBase.Dispose()
     End Sub
 
