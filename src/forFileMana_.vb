@@ -844,9 +844,12 @@ ChecSizeEnd:
         End If
 
         ' 0 or 1 shows only the notes pane, 2 only the attachment pane.
+        ' The other pane is shown first: Mono, unlike Windows, lets a SplitContainer collapse both.
         If zn_PreWinNum <= 1 Then
+            SplCont122.Panel1Collapsed = False
             SplCont122.Panel2Collapsed = True
         ElseIf zn_PreWinNum = 2 Then
+            SplCont122.Panel2Collapsed = False
             SplCont122.Panel1Collapsed = True
         Else         '大于2的情况
             Dim nMinSize As Integer = 0
