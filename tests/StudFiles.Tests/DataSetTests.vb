@@ -57,6 +57,38 @@ Public MustInherit Class DataSetBase
         Loop
     End Sub
 
+    ''' <summary>One library alone in the main window's library menu, which the record forms read tables and rights from
+    ''' (modMainMdi.z_ShowXxkNames, MainMdiForm.z_AddXmFlLink), without the start's pass.</summary>
+    Protected Shared Sub LinkLibrary(ByVal oLib As DataRowView)
+        Dim oItem As New ToolStripMenuItem With {.Name = "Xxk" & oLib("xxkbh"), .Text = oLib("xxkmc")}
+        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(0, 0)
+        modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
+        Dim nFull As Integer
+        oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", oLib, 9, nFull)
+        oLib("Tmp_nConn") = 1 : oLib("Tmp_nXxkFull") = nFull : oLib.Row.AcceptChanges()
+    End Sub
+
+    ''' <summary>The start's links, then the student table as the current one, with no saved search: where the data
+    ''' manager opens.</summary>
+    Protected Sub LinkToStudents()
+        LinkLibraries()
+        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        modGloba2.shaSearUnique = "--NO"
+    End Sub
+
+    ''' <summary>An .xls of one sheet with these rows, written through the program's Excel stand-in.</summary>
+    Protected Shared Sub WriteSheet(ByVal cFile As String, ByVal ParamArray aRows As Object()())
+        Dim oExcel As Object = CreateObject("Excel.Application")
+        Dim oSheet As Object = oExcel.Workbooks.Add().Sheets(1)
+        For nRow As Integer = 0 To aRows.Length - 1
+            For nCol As Integer = 0 To aRows(nRow).Length - 1
+                oSheet.Cells(nRow + 1, nCol + 1).Value = aRows(nRow)(nCol)
+            Next
+        Next
+        oExcel.ActiveWorkbook.SaveAs(cFile)
+        oExcel.Quit()
+    End Sub
+
     Protected Sub AnswerDialogs()
         AddHandler zo_Answer.Tick,
             Sub()

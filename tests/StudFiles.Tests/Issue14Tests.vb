@@ -181,9 +181,7 @@ Public Class Issue14Tests
 
     <Fact>
     Public Sub LayoutReachesTheDataManager()
-        LinkLibraries()
-        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
-        modGloba2.shaSearUnique = "--NO"
+        LinkToStudents()
         Using oMana As New forFileManager
             ' The row of an earlier search, which the manager updates first (the first open without one is issue 15's).
             oMana.zo_SearRow = modSearCondi.CreaSearRow()

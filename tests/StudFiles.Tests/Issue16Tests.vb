@@ -15,20 +15,9 @@ Public Class Issue16Tests
     Private zo_OnDialog As Func(Of Form, Boolean) = Function(o) False    ' the user's work in a dialog; True when done
 
     Public Sub New()
-        LinkLibrary()
+        LinkLibrary(StudLib)
         AddHandler zo_Answer.Tick, AddressOf Answer
         zo_Answer.Start()
-    End Sub
-
-    ''' <summary>The main window's library menu, which the record forms read tables and rights from (modMainMdi.z_ShowXxkNames,
-    ''' MainMdiForm.z_AddXmFlLink).</summary>
-    Private Sub LinkLibrary()
-        Dim oItem As New ToolStripMenuItem With {.Name = "Xxk1", .Text = "学生档案库"}
-        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(0, 0)
-        modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
-        Dim nFull As Integer
-        oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", StudLib, 9, nFull)
-        StudLib("Tmp_nConn") = 1 : StudLib("Tmp_nXxkFull") = nFull : StudLib.Row.AcceptChanges()
     End Sub
 
     ''' <summary>The user's answer to the program's dialogs: a file name in a file dialog, else 确定/是, noting what was asked.</summary>
@@ -337,7 +326,7 @@ Public Class Issue16Tests
         Assert.True(modXmEdit.z_InsertDt(StudLib, oRow, 1, "002") > 0)
         Assert.True(modUpdate.AddBmc_p(StudLib, cName, cBmc))
         claDatumBusi.ChangeTable(StudLib, "Update wj5 Set bmc_c='" & cBmc & "' Where bmc='002'")
-        LinkLibrary()
+        LinkLibrary(StudLib)
     End Sub
 
     <Fact>

@@ -310,12 +310,7 @@ Public Class Issue17Tests
             Enums.DatumOperDetail.enm2_DdWj))
         ' The sheet: the subjects across row 1, the record's key (记录标识) last; one row per record.
         Dim cFile As String = zc_Root & "/成绩.xls"
-        Dim oExcel As Object = CreateObject("Excel.Application")
-        Dim oSheet As Object = oExcel.Workbooks.Add().Sheets(1)
-        oSheet.Cells(1, 1).Value = "数学" : oSheet.Cells(1, 2).Value = "语文" : oSheet.Cells(1, 3).Value = "记录标识"
-        oSheet.Cells(2, 1).Value = 90 : oSheet.Cells(2, 2).Value = 80 : oSheet.Cells(2, 3).Value = cRqsj
-        oExcel.ActiveWorkbook.SaveAs(cFile)
-        oExcel.Quit()
+        WriteSheet(cFile, {"数学", "语文", "记录标识"}, {90, 80, cRqsj})
         Using oForm As forFilesIn = FilesIn(StudLib)
             oForm.TabControl1.SelectedIndex = 1
             oForm.numRowStart.Value = 1

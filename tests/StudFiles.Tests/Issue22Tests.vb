@@ -61,12 +61,7 @@ Public Class Issue22Tests
             modGloba2.shaWJ8_v.Table.Rows.Add(oRow)
         End If
         Dim oLib As DataRowView = modGloba2.shaWJ8_v(modGloba2.shaWJ8_v.Count - 1)
-        Dim oItem As New ToolStripMenuItem With {.Name = "Xxk" & oLib("xxkbh"), .Text = oLib("xxkmc")}
-        modGloba2.shaXxkFlCMStrip = New modXxkCMStripCrea.claXxkCMStrip(0, 0)
-        modGloba2.shaXxkFlCMStrip.Items.Add(oItem)
-        Dim nFull As Integer
-        oItem.DropDown = modXxkCMStripCrea.CreaXmFl_CMStrip("", oLib, 9, nFull)
-        oLib("Tmp_nConn") = 1 : oLib("Tmp_nXxkFull") = nFull : oLib.Row.AcceptChanges()
+        LinkLibrary(oLib)
         Return oLib
     End Function
 

@@ -64,9 +64,7 @@ Public Class Issue24Tests
 
     ''' <summary>The data manager on the student table, opened after the start's links.</summary>
     Private Function ManagerOfStudents() As forFileManager
-        LinkLibraries()
-        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
-        modGloba2.shaSearUnique = "--NO"
+        LinkToStudents()
         Dim oMana As New forFileManager
         oMana.Show()
         Application.DoEvents()

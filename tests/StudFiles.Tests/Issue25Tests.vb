@@ -49,12 +49,7 @@ Public Class Issue25Tests
         Dim cRqsj As String = AddRow(oFee, "403", "WJ1_C83", "2026秋", "WJ1_C84", "缴费记录")
         ' 输入文件 → Excel表 on table 403: the items across row 1, the project's key (记录标识) last.
         Dim cFile As String = zc_Root & "/交费.xls"
-        Dim oExcel As Object = CreateObject("Excel.Application")
-        Dim oSheet As Object = oExcel.Workbooks.Add().Sheets(1)
-        oSheet.Cells(1, 1).Value = "学费" : oSheet.Cells(1, 2).Value = "书费" : oSheet.Cells(1, 3).Value = "记录标识"
-        oSheet.Cells(2, 1).Value = 5000 : oSheet.Cells(2, 2).Value = 300 : oSheet.Cells(2, 3).Value = cRqsj
-        oExcel.ActiveWorkbook.SaveAs(cFile)
-        oExcel.Quit()
+        WriteSheet(cFile, {"学费", "书费", "记录标识"}, {5000, 300, cRqsj})
         claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "403" : claPubuni2.Curwjfl = ""
         Using oForm As New forFilesIn
             oForm.Show()

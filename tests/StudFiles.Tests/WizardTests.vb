@@ -16,9 +16,7 @@ Public Class WizardTests
 
     <Fact>
     Public Sub SearchFromTheWizardOpensTheDataManagerAfterTheWizard()
-        LinkLibraries()
-        claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
-        modGloba2.shaSearUnique = "--NO"
+        LinkToStudents()
         ' The search's close posts the opening; the wizard's loop may still run then, but not with the wizard disposed.
         Dim oWizard As New forXxkXd(1, "002", "")
         Dim lReturned As Boolean = False, cSeen As String = ""
