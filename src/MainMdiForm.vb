@@ -568,11 +568,13 @@ Public Class MainMdiForm
     Private Sub M4RJZC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M4RJZC.Click
         Dim loForm As New forRegister
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Private Sub M4ChecUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M4ChecUpdate.Click
         Dim loForm As New forCheckUpdate
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Private Sub M4News_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M4News.Click

@@ -145,6 +145,7 @@ Public Class forDataConll
             End If
 
         End If
+        forModiDataConll.Dispose()
 
     End Sub
 
@@ -173,6 +174,7 @@ Public Class forDataConll
             Call Me.combSjj.Items.Clear()
             Comboadd(M)
         End If
+        forModiDataConll.Dispose()
     End Sub
 
     Private Sub butDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butDelete.Click
@@ -267,6 +269,7 @@ Public Class forDataConll
                 If shaDataConllPath = shaSjjPath Then PassWord = shaNewPassWord
             End If
         End If
+        fPassWord.Dispose()
     End Sub
 
     Private Sub butConfirm_Click(sender As Object, e As EventArgs) Handles butConfirm.Click
@@ -294,6 +297,7 @@ Public Class forDataConll
             Dim FforStartPW As New forStartPW(0, arrSjj, 2)
             zResu = FforStartPW.ShowDialog
             zPW = FforStartPW.texMm.Text.Trim
+            FforStartPW.Dispose()
         End If
 
         If zResu = System.Windows.Forms.DialogResult.OK Then

@@ -165,6 +165,7 @@ Public Class forStartPW
         If forDC.za_DataConll(n, 1) <> shaDataConllPath Then    '不要求重新初始化，如果数据集路径未改变
             CurrDataConllSet(n, forDC.za_DataConll)
         End If
+        forDC.Dispose()
         '-----
         z_CombSjjInt(n)
         z_Init()

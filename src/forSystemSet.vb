@@ -398,6 +398,7 @@ Public Class forSystemSet
         Else
             Dim mo_forStartPw0 As New forStartPW(0, za_ChooseDataCxtent, 2)
             mo_DialogResult0 = mo_forStartPw0.ShowDialog()
+            mo_forStartPw0.Dispose()
         End If
 
         If mo_DialogResult0 = Windows.Forms.DialogResult.OK Then

@@ -198,6 +198,7 @@ Module modDataConll
                 DataConllName = ofrmDataConll_1.CjTextBox1.Text.Trim
                 DataConllPath = ofrmDataConll_1.CjFolderBrowser1.texDirectory.Text.Trim
             End If
+            ofrmDataConll_1.Dispose()
             ReDim arrDataConll(0, 1)
             arrDataConll(0, 0) = DataConllName
             arrDataConll(0, 1) = DataConllPath
