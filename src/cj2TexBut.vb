@@ -85,7 +85,8 @@ Public Class cj2TexBut
         ' disposed when it closes.
         o_forKeyFdGrid.Dispose()
     End Sub 'CjButton1_Click
-    Private Sub cj2TexBut_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+    ' On Layout, not SizeChanged: autoscaling sizes this control before it scales CjPanel1 and its children, so what SizeChanged set was scaled twice.
+    Private Sub cj2TexBut_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Layout
         CjPanel1.Width = Me.Width - CjPanel1.Left
         CjButton1.Left = CjPanel1.Width - (CjButton1.Width + 3)
         ' At width 500 the panel is 400 wide, the button sits at 347 and CjTextBox2 is
@@ -97,8 +98,9 @@ Public Class cj2TexBut
         Me.CjTextBox2.Text = cText2
     End Sub
     Public Sub z_ForeColor(ByVal nColor As Integer)
-        Me.CjTextBox1.ForeColor = Color.FromArgb(nColor)
-        Me.CjTextBox2.ForeColor = Color.FromArgb(nColor)
+        ' rowfcolor has no alpha (black is stored as 0): the text is opaque, as a Windows text box draws it.
+        Me.CjTextBox1.ForeColor = Color.FromArgb(255, Color.FromArgb(nColor))
+        Me.CjTextBox2.ForeColor = Color.FromArgb(255, Color.FromArgb(nColor))
     End Sub
     Public Sub z_IsEnable(ByVal lEnable As Boolean)
         CjButton1.Enabled = lEnable

@@ -124,15 +124,16 @@ Namespace dllLihe_cj.Enums
     ''' <summary>Purpose of a library (wj6); -1 = unset. Names are shown to users.</summary>
     Public Enum XxkPurpose
         其它 = 0
-        学生档案库
+        ' The student library: its students are the key box 学生标识 of for_NewFile (ks_Jihua); 学生档案库 last so that GetName(…, 1) gives it.
+        ks_Jihua = 1
+        学生档案库 = 1
         试题库
         库_试题库
         T_题库
         PurpTk
         ky_nianhao_p
         ks_Xmb = 8
-        ks_Jihua
-        日期不同考试合并
+        日期不同考试合并 = 10
         ' The program's three names of the library of 交费项目 (table 403) and their items (903): for_NewFile (ky_daAn) makes the
         ' key box that reads 903 only for purpose 12 (cj2TexBut), forFileProperty (学位进度管理) shows the saved items,
         ' forKeyFdGrid (缴费记录) heads the column; 缴费记录 last so that [Enum].GetName(…, 12) gives it.

@@ -51,10 +51,11 @@ Public Class Issue16Tests
         Return claDatumBusi.GetWj1View(StudLib, "wj1_002", "*", "", "", 1, 0)
     End Function
 
-    ''' <summary>Saves a record through 新增数据 (forFileNew, 保存关闭) with 姓名 cName.</summary>
+    ''' <summary>Saves a record through 新增数据 (forFileNew, 保存关闭) with 姓名 cName and the next 学号 (which must be unique).</summary>
     Private Function NewRecord(ByVal cName As String) As String
         Using oForm As New forFileNew(StudLib, "002", "")
             oForm.Show()
+            CType(oForm.CjPanel1.Controls("WJ1_C81"), Object).z_Value("S" & Records().Count)
             CType(oForm.CjPanel1.Controls("WJ1_C82"), Object).z_Value(cName)
             oForm.butConfirm.PerformClick()
             Return oForm.wj1Row("rqsj").ToString
@@ -282,13 +283,13 @@ Public Class Issue16Tests
             oMana.CjWj1Grid1.DataSource = oMana.wj1View
             oMana.CjWj1Grid1.Rows(0).Selected = True
             oForm.Show()
-            ' 变更字段: 学号 (from the field menu), 替换表达式 "2026级"; 全部文件; 确认 (and 是 to close).
-            oForm.CjCombCMStrip1.zo_DelegDeliver("学号", "WJ1_C81")
+            ' 变更字段: 姓名 (from the field menu), 替换表达式 "2026级"; 全部文件; 确认 (and 是 to close).
+            oForm.CjCombCMStrip1.zo_DelegDeliver("姓名", "WJ1_C82")
             oForm.combThbds1.Text = "2026级"
             oForm.radiAllF.Checked = True
             oForm.butConfirm.PerformClick()
         End Using
-        Assert.Equal({"2026级", "2026级"}, Records().Cast(Of DataRowView).Select(Function(r) r("WJ1_C81").ToString).ToArray)
+        Assert.Equal({"2026级", "2026级"}, Records().Cast(Of DataRowView).Select(Function(r) r("WJ1_C82").ToString).ToArray)
     End Sub
 
     ''' <summary>The data manager with the hand-over a drop on its combos makes (cjXxkFlCombo → DelegDeliver).</summary>

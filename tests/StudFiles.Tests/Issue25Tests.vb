@@ -4,7 +4,8 @@ Imports dllLihe_cj
 Imports dllLihe_cj2
 
 ' Issue 25: the library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
-' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录).
+' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). Issue 30: a payment's
+' student is picked from 学生档案库.
 Public Class Issue25Tests
     Inherits DataSetBase
 
@@ -63,30 +64,43 @@ Public Class Issue25Tests
     End Sub
 
     <Fact>
-    Public Sub PaymentPicksItsFeeProjectAndShowsTheItems()
+    Public Sub PaymentPicksItsStudentAndFeeProjectAndStoresTheTotal()
         Dim oFee As DataRowView = NewFeeLibrary()
+        AddRow(StudLib, "002", "WJ1_C81", "S001", "WJ1_C82", "Ann")
+        AddRow(StudLib, "002", "WJ1_C81", "S002", "WJ1_C82", "Ben")
         Dim cRqsj As String = AddRow(oFee, "403", "WJ1_C83", "2026秋", "WJ1_C84", "缴费记录", "WJ1_T03", Now)
         AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "学费", "WJ1_I02", 5000)
         AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "书费", "WJ1_I02", 300)
-        ' 新增数据 on 缴费记录: the 交费项目 box's button, the project picked in its list (确定).
+        ' 新增数据 on 缴费记录: a key box's 选择, the row of cPick picked in its list (确定).
+        Dim cPick As String = ""
         zo_Answers(GetType(forKeyFdGrid)) = Sub(o)
                                                 Dim oGrid As forKeyFdGrid = DirectCast(o, forKeyFdGrid)
-                                                If oGrid.CjWj1Grid1.Rows.Count = 0 Then Return
-                                                oGrid.CjWj1Grid1.CurrentCell = oGrid.CjWj1Grid1.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                                                Dim oRow = oGrid.CjWj1Grid1.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) cPick.Equals(c.Value)))
+                                                If oRow Is Nothing Then Return
+                                                oGrid.CjWj1Grid1.CurrentCell = oRow.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
                                                 oGrid.butConfirm.PerformClick()
                                             End Sub
         Using oForm As New forFileNew(oFee, "002", "")
             oForm.Show()
+            ' 学生标识 lists the students of 学生档案库.
+            Dim oStudent As cj2TexBut = oForm.CjPanel1.Controls("_CtrlNewFile81-82")
+            cPick = "S002" : oStudent.CjButton1.PerformClick()
+            Assert.Equal({"S002", "Ben"}, {oStudent.CjTextBox1.Text, oStudent.CjTextBox2.Text})
             Dim oBox As cj2TexBut = oForm.CjPanel1.Controls("_CtrlNewFile83-84")
             Assert.Equal("交费项目", oBox.CjLabel0.Text)
-            oBox.CjButton1.PerformClick()
+            cPick = "2026秋" : oBox.CjButton1.PerformClick()
             Assert.Equal("2026秋", oBox.CjTextBox1.Text)
             Dim aItems = oForm.CjPanel1.Controls.OfType(Of cjCombNumeric).Where(Function(c) c.Name.StartsWith("WJ1_ITmp_")).OrderBy(Function(c) c.Name)
             Assert.Equal({"学费 5000", "书费 300"}, aItems.Select(Function(c) c.CjLabel1.Text.Trim & " " & CInt(c.CjNumeric1.Value)).ToArray)
-            ' The student as its pick sets it, 保存关闭: the payment keeps the project, its items go under it.
-            CType(oForm.CjPanel1.Controls("_CtrlNewFile81-82"), cj2TexBut).z_Value("S001", "张三")
+            For Each oKey As cj2TexBut In {oStudent, oBox}
+                Assert.InRange(oKey.CjPanel1.Left + oKey.CjButton1.Right, 0, oKey.Width)     ' its 选择 in sight
+                Assert.Equal(255, CInt(oKey.CjTextBox1.ForeColor.A))     ' its text drawn (Mono draws a transparent colour as nothing)
+            Next
+            ' 合计, 保存关闭: the payment keeps student, project and total, its items go under it.
+            oForm.CjPanel1.Controls("WJ1_I81").Controls.OfType(Of Button).Single(Function(b) b.Text = "合计").PerformClick()
             oForm.butConfirm.PerformClick()
-            Assert.Equal("2026秋", claDatumBusi.GetXmTbScalar(oFee, "Select WJ1_C83 From wj1_002 Where WJ1_C82='张三'"))
+            Dim oPaid As DataRow = claDatumBusi.GetXxkTable("wj1_002", oFee, "Select * From wj1_002").Rows.Cast(Of DataRow).Single()
+            Assert.Equal({"S002", "Ben", "2026秋", "5300"}, {oPaid("WJ1_C81"), oPaid("WJ1_C82"), oPaid("WJ1_C83"), CInt(oPaid("WJ1_I81")).ToString})
             Assert.Equal(2, claDatumBus_st.z_GetWj1_903(oFee, "002", oForm.wj1Row("rqsj").ToString).Rows.Count)
         End Using
     End Sub
