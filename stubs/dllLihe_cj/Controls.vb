@@ -77,7 +77,7 @@ Namespace dllLihe_cj
         ''' <summary>
         ''' Rebuilds the columns from a field dictionary (wj1b rows, in the view's order): column sx_zd with
         ''' caption sx_mc and width sx_kd (0 = hidden), widened with the display scaling. nFlag 9 is the
-        ''' child-record grid, whose rows are not resized by the user either.
+        ''' child-record grid, a display: no new row, and its rows are not resized by the user either.
         ''' </summary>
         Public Sub FrashGridView(ByVal oWj1bView As DataView, Optional ByVal nFlag As Integer = 0)
             Me.DataSource = Nothing
@@ -93,7 +93,7 @@ Namespace dllLihe_cj
                 If cZdmc.StartsWith("WJ1_T", StringComparison.OrdinalIgnoreCase) Then oCol.DefaultCellStyle.Format = "yyyy-MM-dd HH:mm"
                 Me.Columns.Add(oCol)
             Next
-            If nFlag = 9 Then Me.AllowUserToResizeRows = False
+            If nFlag = 9 Then Me.AllowUserToResizeRows = False : Me.AllowUserToAddRows = False
         End Sub
 
         ''' <summary>Binds the grid to oView sorted by the sort spec ("field_ASC"/"field_DES") when that field is in it.</summary>

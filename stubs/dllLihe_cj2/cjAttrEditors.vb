@@ -126,6 +126,8 @@ Namespace dllLihe_cj2
 
         Public Overrides Sub z_Value(ByVal oValue As Object)
             CjTextBox1.Text = If(z_IsEmpty(oValue), "", oValue.ToString.Trim)
+            ' The list shows the value when it is one of its presets (the form may hide the box).
+            CjComboBox1.SelectedIndex = CjComboBox1.Items.IndexOf(CjTextBox1.Text)
         End Sub
     End Class
 

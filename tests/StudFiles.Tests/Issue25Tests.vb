@@ -5,7 +5,7 @@ Imports dllLihe_cj2
 
 ' Issue 25: the library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
 ' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). Issue 30: a payment's
-' student is picked from 学生档案库.
+' student is picked from 学生档案库. Issue 34: 修改数据 of a 交费项目 shows its 数据表, and its items grids are a display.
 Public Class Issue25Tests
     Inherits DataSetBase
 
@@ -104,6 +104,33 @@ Public Class Issue25Tests
             Assert.Equal(2, claDatumBus_st.z_GetWj1_903(oFee, "002", oForm.wj1Row("rqsj").ToString).Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FeeProjectShowsItsTableAndListsItsItemsWithoutANewRow()
+        Dim oFee As DataRowView = NewFeeLibrary()
+        Dim cRqsj As String = AddRow(oFee, "403", "WJ1_C83", "2026秋", "WJ1_C84", "缴费记录", "WJ1_T03", Now)
+        AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "学费", "WJ1_I02", 5000)
+        AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "书费", "WJ1_I02", 300)
+        ' The data manager on 交费项目 with the project current, and its 修改数据.
+        claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "403" : claPubuni2.Curwjfl = ""
+        Using oMana As New forFileManager, oForm As New forFileProperty(oMana)
+            oMana.Show()
+            Application.DoEvents()
+            oForm.Show()
+            Application.DoEvents()
+            ' 数据表's list shows the stored table (the form hides its text box).
+            Assert.Equal("缴费记录", CType(oForm.CjPanel1.Controls("WJ1_C84"), cjCombTex_zf).CjComboBox1.Text)
+            ' The items grids, of the preview and of the form, list the two items and offer no new row.
+            For Each oOwner As Control In {oMana, oForm}
+                Dim oGrid As cjGridView = Descendants(oOwner).OfType(Of cjGridView).Single(Function(o) o.Columns.Contains("WJ1_I02"))
+                Assert.Equal({"学费", "书费"}, oGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("WJ1_C01").Value.ToString).ToArray)
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Descendants(ByVal oCtrl As Control) As IEnumerable(Of Control)
+        Return oCtrl.Controls.Cast(Of Control).SelectMany(Function(o) {o}.Concat(Descendants(o)))
+    End Function
 
     <Fact>
     Public Sub LibraryFromTheBaseTemplateCountsAndClearsItsTestLog()
