@@ -70,9 +70,9 @@ Public Class MainMdiForm
             Exit Sub
         End If
 
-        ' Takes the first character of OSVersion, for example "6.1.7601" gives 6. The
+        ' Takes the part of OSVersion before the first dot, for example "6.1.7601" gives 6. The
         ' administrator warning applies only below 6.
-        Dim lWindoVers As Integer = Val(My.Computer.Info.OSVersion.Substring(0, 1))
+        Dim lWindoVers As Integer = Val(My.Computer.Info.OSVersion.Split("."c)(0))
         Dim lRoleBuiltIn As ApplicationServices.BuiltInRole
         If lWindoVers < 6 AndAlso My.User.IsInRole(lRoleBuiltIn.Administrator) = False Then
             Dim ldRes As System.Windows.Forms.DialogResult = MessageBox.Show("当前操作系统的用户，不是具有完全操作权限的‘管理员组’用户，操作本软件时可能由于‘权限’不够而出现故障，建议更换到‘管理员’用户后，再启动本软件！" & vbCrLf & vbCrLf & "是否退出（关闭）本软件？", "提示：", MessageBoxButtons.YesNo)
