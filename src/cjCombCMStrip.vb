@@ -12,6 +12,7 @@ Public Class cjCombCMStrip
                 ' control is gone.
                 zo_CMStrip.Close()
             End If
+            If zn_Flag <> 2 Then zo_CMStrip.Dispose()
         End If
     End Sub
     '
@@ -220,8 +221,9 @@ Public Class cjCombCMStrip
 
     Protected Sub zo_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_CMStrip.Closing
         Dim oObject As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Return
         For Each oObject In sender.Items
-            ' Closing fires for every close reason, not only clicks, and the first item still
+            ' Only a close caused by an item click is handled, and the first item still
             ' marked Selected is the one reported.
             If oObject.Selected Then
                 If zn_Flag = 1 OrElse zn_Flag = 2 Then
