@@ -114,7 +114,7 @@ Public Class cjTexSxmcBut
     Private Sub z_CjComboBox1Set(ByVal aArri As Array)
         CjComboBox1.Items.Clear()
         ' A single blank entry counts as no categories, so the dropdown is hidden.
-        If aArri Is Nothing OrElse (aArri.Length = 1 And aArri(0).ToString.Trim.Length = 0) Then '要加此条件
+        If aArri Is Nothing OrElse aArri.Length = 0 OrElse (aArri.Length = 1 AndAlso aArri(0).ToString.Trim.Length = 0) Then '要加此条件
             CjComboBox1.Visible = False
             Exit Sub
         End If
