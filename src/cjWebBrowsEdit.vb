@@ -336,6 +336,8 @@ Public Class cjWebBrowsEdit
         ' attached to it.
         WebBrowser1.DocumentText = String.Empty
         Application.DoEvents()
+        RemoveHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+        RemoveHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
         AddHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
         AddHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
         Mono.WebKit.WebDom.ExecCommand(WebBrowser1, "LiveResize", False, Nothing)  '编辑时调整图片
@@ -359,6 +361,12 @@ Public Class cjWebBrowsEdit
     End Sub
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, _
         ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        If WebBrowser1.Document IsNot Nothing Then
+            RemoveHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+            RemoveHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
+            AddHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+            AddHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
+        End If
     End Sub
     Private Sub WebBrowser1_PreviewKeyDown(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs) Handles WebBrowser1.PreviewKeyDown
         If e.IsInputKey = True Then Exit Sub
