@@ -18,6 +18,7 @@ Partial Public Class cjXxkCombo
             If Xxk_CMStrip.Visible Then
                 Xxk_CMStrip.Close()
             End If
+            Xxk_CMStrip.Dispose()
         End If
     End Sub
 
@@ -30,7 +31,7 @@ Partial Public Class cjXxkCombo
             CjComboBox1.Left = 0
             CjComboBox1.Width = Me.Width - CjComboBox1.Left
         End If
-        z_Load(nXxkbh)
+        Return z_Load(nXxkbh)
     End Function
 
     Public Function z_Load(ByVal nXxkbh As Integer) As Boolean
@@ -56,6 +57,9 @@ Partial Public Class cjXxkCombo
 
     Public Function NewCMStrip() As Boolean
         Dim lIsOk As Boolean = False
+        If Not Xxk_CMStrip Is Nothing Then
+            Xxk_CMStrip.Dispose()
+        End If
         Xxk_CMStrip = CopyXxkCMStrip(shaXxkFlCMStrip, CStr(CjComboBox1.Width), CjComboBox1.Font.Size)
         For Each oMenuItem As Object In Xxk_CMStrip.Items
             ' Only the first item whose number matches is examined; a disabled or struck-out match
@@ -92,7 +96,7 @@ Partial Public Class cjXxkCombo
         Dim nDefaultXxbh As Integer = -1
         Dim sDefaultText As String = ""
 
-        Dim aWebXxk() As Integer = z_WebXxk(shaWJ8_v)
+        Dim aWebXxk() As Integer = z_WebXxk(oWj8View)
         For Each oMenuItem As Object In Xxk_CMStrip.Items
             If oMenuItem.Name.ToString.Length > 3 Then
                 If oMenuItem.Name.Substring(0, 3).ToUpper = "XXK" Then
