@@ -1108,7 +1108,9 @@ Partial Public Class cjXxkFlCombo
             If wjfl_cmstrip_item_dd.Selected Then
                 ' A drop on the category combo keeps the current base and takes the table from
                 ' the strip.
-                zn_Xxkbh_dd = Xxkbh
+                If Not zl_Select_dd Then
+                    zn_Xxkbh_dd = Xxkbh
+                End If
                 zc_Bmc_dd = WjFlCMStrip_dd.zc_bmc
                 zc_Wjfl_dd = wjfl_cmstrip_item_dd.name.ToString.Substring(2)
                 zl_Select_dd = True
