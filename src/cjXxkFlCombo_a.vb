@@ -9,7 +9,7 @@ Public Class cjXxkFlCombo_a
     End Sub
     Private Sub butMultSel_Click(sender As Object, e As EventArgs) Handles butMultSel.Click '多选文件分类
         Dim dv As DataView = GetWj2View(XmFl_CMStrip, Bmc)
-        Dim frm1 As New forFlMult(dv, Wjfl)
+        Using frm1 As New forFlMult(dv, Wjfl)
         Dim dr1 As DialogResult = frm1.ShowDialog
         If dr1 = DialogResult.OK Then
             Dim retStr1() As String = frm1.FlTreeMult.z_GetCheckedWjfl
@@ -23,6 +23,7 @@ Public Class cjXxkFlCombo_a
                 z_DelegSub(DelegDeliver, Xxkbh, Bmc, Wjfl, 0)
             End If
         End If
+        End Using
     End Sub
 
     ''' <summary>
