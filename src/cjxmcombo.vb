@@ -21,6 +21,7 @@ Public Class cjXmCombo
             If Me.Xm_CMStrip.Visible Then
                 Me.Xm_CMStrip.Close()
             End If
+            Me.Xm_CMStrip.Dispose()
         End If
     End Sub
 
@@ -45,6 +46,9 @@ Public Class cjXmCombo
         ' Requires z_New to have run first: Items(0) throws on an empty list.
         Me.CjComboBox1.Items(0) = ""
 
+        If Not Xm_CMStrip Is Nothing Then
+            Xm_CMStrip.Dispose()
+        End If
         Xm_CMStrip = CopyXmFlCMStrip(nXxkbh, Me.CjComboBox1.Width, _
             Me.CjComboBox1.Font.Size)
         If Not Xm_CMStrip Is Nothing AndAlso Xm_CMStrip.Items.Count > 0 Then
@@ -113,6 +117,9 @@ Public Class cjXmCombo
             Handles Xm_CMStrip.Closing
         Dim obj As Object = Nothing
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then
+            Exit Sub
+        End If
         ' The highlighted entry is read here, before closing clears the highlight.
         For Each obj In sender.Items
             If obj.Selected Then
