@@ -67,7 +67,7 @@ Step_400:
             End Try
             ' Settings tables are copied only on a fresh run. A resume keeps those already in
             ' the .sdf.
-            If arrBackLog(1) = "" Then cMsg = CopyXxkSetTb_s(oWj8RowV, ConnObj2, 1)
+            If cMsg = "" AndAlso arrBackLog(1) = "" Then cMsg = CopyXxkSetTb_s(oWj8RowV, ConnObj2, 1)
             If cMsg = "" Then
                 cMsg = BackXxkData_s(oWj8RowV, ConnObj2, arrBackLog)
             End If
@@ -188,7 +188,7 @@ Pro_200:
 
             Dim oDs1 As DataSet = oDtBusiness1.GetWj1DataSet(cXxkMM1, cConnPara_jh1, cTbName1, _
                         "*", "1=1", cOrderby, nEndLoc1, nGetLen)
-            If oDs1 IsNot Nothing Then oDt1 = oDs1.Tables(0)
+            If oDs1 Is Nothing Then oDt1 = Nothing Else oDt1 = oDs1.Tables(0)
             If oDt1 Is Nothing Then
                 cMsg = "调用源信息库的" & cTbName1 & "表有误！"
                 Exit Do
@@ -326,7 +326,7 @@ Pro_200:
 
             oDs1 = oDtBusiness1.GetWj1DataSet(cXxkMM1, cConnPara_jh, cTbName_w1, _
                         cColumnStr, "1=1", cOrderby, nEndLoc1, nGetLen)
-            If oDs1 IsNot Nothing Then oDt1 = oDs1.Tables(0)
+            If oDs1 Is Nothing Then oDt1 = Nothing Else oDt1 = oDs1.Tables(0)
             If oDt1 Is Nothing Then
                 cMsg = "调用源信息库的" & cTbName_w1 & "表有误！"
                 Exit Do
@@ -534,7 +534,7 @@ Pro_200:
             If cMsg11 <> "" Then cMsg += (vbCrLf & cMsg11 & vbCrLf) + oRow("CommStr_m") : cMsg11 = "" : Exit For
         Next
 
-        If cMsg11 = "" Then cMsg = z_FjDiffBackup(oWj8RowV, cBfklj, dBfrq_yb, arrFj1, arrFjdate1, arrFjBmc1)
+        If cMsg = "" Then cMsg = z_FjDiffBackup(oWj8RowV, cBfklj, dBfrq_yb, arrFj1, arrFjdate1, arrFjBmc1)
         Return cMsg
     End Function
 
