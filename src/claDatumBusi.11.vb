@@ -165,6 +165,7 @@ Partial Public Class claDatumBusi
         ' space means the main table, and anything else is ignored. The command must reach at
         ' least that character. Example: "Delete From Wj1_023c Where ..." has a prefix of length
         ' 16, so index 19 is "c".
+        If cSqlCommand1.Length <= iLen1 + 3 Then Exit Sub
         Dim c1 As String = cSqlCommand1.Substring(iLen1 + 3, 1)
         Dim cWhereStr As String, ip As Integer
         If c1.ToUpper = "C" Then
@@ -243,8 +244,8 @@ Partial Public Class claDatumBusi
         Return GetFgfLeft(cStr1, cFgf)
     End Function
     ''' <summary>
-    ''' Collects successive pieces until the first piece that is Nothing or blank, trims each one
-    ''' and joins them with vbCrLf. The caller splits this list again.
+    ''' Collects successive comma-separated quoted pieces until the list ends or a piece is Nothing
+    ''' or blank, trims each one and joins them with vbCrLf. The caller splits this list again.
     ''' </summary>
     Private Shared Function z_PickStr_in(ByVal cStri As String, ByVal cFgf As String) As String
         Dim cRtnStr As String = ""
@@ -258,6 +259,8 @@ Partial Public Class claDatumBusi
             Else
                 cRtnStr = cRtnStr & vbCrLf & cS2.Trim
             End If
+            cS1 = GetFgfRight(cS1, cFgf)
+            If cS1 Is Nothing OrElse Not cS1.TrimStart.StartsWith(",") Then Exit Do
             cS1 = GetFgfRight(cS1, cFgf)
         Loop
         Return cRtnStr
