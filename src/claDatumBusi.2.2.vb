@@ -209,7 +209,7 @@ Partial Public Class claDatumBusi
                     cResult = UpLoadDir(cLjwjJPath_1, oWj8RowV_2, cLjwjJPath_2)
                 ElseIf struLj_1.cUrl.Length > 0 AndAlso struLj_2.cUrl.Length = 0 Then
                     ' lUpd makes the follow-up block run after a download whatever DownLoadDir
-                    ' returned, including the delete for a move.
+                    ' returned. The delete for a move still needs an empty result.
                     lUpd = True
                     cResult = DownLoadDir(oWj8RowV_1, cLjwjJPath_1, cLjwjJPath_2)
                 ElseIf struLj_1.cUrl.Length > 0 AndAlso struLj_2.cUrl.Length > 0 Then
@@ -229,7 +229,7 @@ Partial Public Class claDatumBusi
                     If hasWj1c Then
                         Dim nRet As Integer = Wj1cAdd(oWj8RowV_1, struLjwjJ_1.cBmc, struLjwjJ_1.cRqsj, oWj8RowV_2, struLjwjJ_2.cBmc, struLjwjJ_2.cRqsj)
                     End If
-                    If nDetail = dllLihe_cj.Enums.DatumOperDetail.Move_LJtoLJ Then    ' 本过程不考虑真正的移动
+                    If nDetail = dllLihe_cj.Enums.DatumOperDetail.Move_LJtoLJ AndAlso cResult.Length = 0 Then    ' 本过程不考虑真正的移动
                         FjOperate1(oWj8RowV_1, cLjwjJPath_1, "", dllLihe_cj.Enums.DatumOperDetail.OnlyDelFj_Sub, hasWj1c)
                     End If
                 End If
