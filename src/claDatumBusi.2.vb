@@ -64,10 +64,10 @@ Partial Public Class claDatumBusi
         Dim nXxkbh As Integer = oWj8RowV.Item("xxkbh")
         '主要用于删除 Wj1_sq开头的数据库表
         '和wj1b,wj2等中的数据
+        If cBmc_yb Is Nothing OrElse cBmc_yb = "" Then Return "claDatumBusi.CreaTb_sq --项目标识有误！"
         DeleTb_sq(nXxkbh) '主要删除wj1b表数据
 
         Dim cSqlcomm1 As String
-        If cBmc_yb Is Nothing OrElse cBmc_yb = "" Then Return "claDatumBusi.CreaTb_sq --项目标识有误！"
 
         '在wj2中添加属性数据
         cError = AddXmSet_sq(oWj8RowV, cBmc_yb, "Wj1b")
