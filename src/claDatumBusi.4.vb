@@ -25,7 +25,7 @@ Partial Public Class claDatumBusi
 
         Dim cAllErrMess As String = ""
         If oWj1Table Is Nothing OrElse oWj1Table.Rows.Count <= 0 Then
-            Return 0
+            Return ""
         End If
 
         Dim cTableNameWj1 As String = ""	'文件1表名
