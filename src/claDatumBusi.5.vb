@@ -533,7 +533,7 @@ Partial Public Class claDatumBusi
             oWj1cRow.Item("uniquekey") = dllLihe_cj.modUniqueId.UniqueStr2(nTime + nConutys)
         Next
 
-        Dim cResult As String = Wj1cAddFromTb(oWj8RowV1, cBmc1, oTablec)
+        Dim cResult As String = Wj1cAddFromTb(oWj8RowV2, cBmc2, oTablec)
         If cResult = "" Then
             Wj1cAdd = oTablec.Rows.Count
         End If
