@@ -33,7 +33,7 @@ Partial Public Class claDatumBusi
             AddFileToLjwj = FileSysOperation(cSourceFile, cTargetFile, Enums.DatumOperDetail.AddFjFile, True)
 
             '文件备份
-            modAutoBackup_s.FjOperate(oWj8RowV, cTargetFile, Enums.DatumOperDetail.AddFjFile)
+            If AddFileToLjwj = "" Then modAutoBackup_s.FjOperate(oWj8RowV, cTargetFile, Enums.DatumOperDetail.AddFjFile)
         Else
             Dim cLjwjJ As String = GetLjwjJ(oWj8RowV, cBmc, cRqsj)
             AddFileToLjwj = z_UpLoadFil2(oWj8RowV, cLjwjJ, cSourceFile, cFileName, True)
@@ -229,7 +229,7 @@ Partial Public Class claDatumBusi
                 End If
             End If
 
-            If nDetail = Enums.DatumOperDetail.MoveFjFile Then
+            If nDetail = Enums.DatumOperDetail.MoveFjFile AndAlso struXxkLj.cUrlDatumFile.Length = 0 AndAlso FjToLocal.Length = 0 Then
                 modAutoBackup_s.FjOperate(oWj8RowV, cSourceF, Enums.DatumOperDetail.DelFjFile)
             End If
         End If
@@ -597,7 +597,7 @@ Partial Public Class claDatumBusi
                     Dim cResult As String = z_DownloadLjwjJ_arr(oWj8RowV, arrRelaFjPath, arrRqsj, cTargPath)
                     If cResult <> "" Then Return cResult
 
-                    nWjcc = 0
+                    nWjcc = FilenamesToWjcc(cFileNames)
                     arrRqsj = Nothing
                     arrRelaFjPath = Nothing
                     nCount = 0
