@@ -351,6 +351,8 @@ Partial Public Class claDatumBusi
             UpLoadF = ""
         End If
 
+        forDown.Dispose()
+
     End Function
 
 #End Region
@@ -395,7 +397,7 @@ Partial Public Class claDatumBusi
             Dim cTem As String = UniqueLong().ToString
             Dim cShi As String = cTem.Substring(cTem.Length - 10)
             Dim nCircular As Integer = -1
-            Dim oFileStream = New FileStream(cLocalFile, FileMode.Open, FileAccess.Read)
+            Using oFileStream = New FileStream(cLocalFile, FileMode.Open, FileAccess.Read)
             Dim oBinary As BinaryReader = New BinaryReader(oFileStream)
 
             Dim FileLen As Integer = oFileStream.Length
@@ -428,13 +430,13 @@ Partial Public Class claDatumBusi
             Loop
             oBinary.Close()
             oFileStream.Close()
+            End Using
 
         Catch ex As Exception
-
+            cFile = Nothing
         End Try
 
-        ' Exceptions are swallowed, so the array holds only the names written before a failure, or
-        ' Nothing if none were.
+        ' Exceptions are swallowed, and Nothing is returned after any failure.
         UpLoadFSplid = cFile
     End Function
 
