@@ -275,7 +275,7 @@ Partial Public Class claDatumBusi
 
         ' An existing search is matched on xxkbh, bmc, bmc_c, wjfl and jstjms. Only the first 553
         ' characters of the stored jstjms are compared with the whole new value.
-        Dim cCommandStr As String = "Select sortzd, uniquekey From SearRecno Where Xxkbh =" & nXxkbh.ToString() _
+        Dim cCommandStr As String = "Select sortzd, uniquekey, unique_c From SearRecno Where Xxkbh =" & nXxkbh.ToString() _
                 & " AND bmc='" & Replace(cBmc, "'", "''") & "' AND bmc_c='" & Replace(cBmc_c, "'", "''") & "' AND wjfl='" & Replace(cWjfl, "'", "''") _
                 & "' AND SUBSTRING(jstjms, 1, 553)='" & Replace(cJstjms, "'", "''") & "'"
         Dim oSeRecnoTable As DataTable = GetJlTable("SearRecno", cCommandStr)
@@ -345,7 +345,12 @@ Partial Public Class claDatumBusi
             End If
 
             If oSCondiVie_c IsNot Nothing Then
-                Dim cThirSearch As String = oSearRow("Unique_c").Trim()
+                Dim cThirSearch As String = oSeRecnoTable.Rows(0)("unique_c").ToString().Trim()
+                If cThirSearch = "" Then
+                    cThirSearch = UniqueStr2(namEnvironment.UniqueLong)
+                    ChangeJlTable("Update SearRecno Set unique_c=? Where uniquekey='" & cSearKey & "'", cThirSearch)
+                End If
+                If oSearRow("Unique_c").ToString().Trim() <> cThirSearch Then oSearRow("Unique_c") = cThirSearch
                 cCommandStr = "Select Count(*) From SCondi Where PareKey='" & cThirSearch & "'"
                 nEffeRowNu = CType(GetJlScalar(cCommandStr), Integer)
                 If nEffeRowNu <= 0 Then nEffeRowNu = AddSCondi(cThirSearch, oSCondiVie_c)
