@@ -148,6 +148,7 @@ Public Class claLjwjCMStrip
     '3.这样，Click事件是不需要的
     Dim zc_SelItemName As String = ""
     Private Sub claLjwjCMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles Me.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem As Object In Me.Items
             If oItem.Selected Then
                 zc_SelItemName = oItem.Name : Exit For
