@@ -42,6 +42,7 @@ Public Class claWebBrowsCMStrip
     End Sub
     Private Sub claWebBrowsCMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles Me.Closing
         Dim oSender As Object
+        If e.CloseReason <> System.Windows.Forms.ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         ' Without an Exit For, the last selected item wins.
         For Each oSender In Me.Items
             If oSender.Selected Then
