@@ -869,7 +869,7 @@ Public Class forBakAndRes
         cBfklj_mdf = cBfklj1 & "/Slwl_wj.sdf"
 
         '只保存修改部分，绝对路径，变为 相对于文件管理文件夹
-        If oWj8RowV("bfklj").Trim() = cBfklj1 Then
+        If oWj8RowV("bfklj").Trim().ToUpper() = cBfklj1.ToUpper() Then
             Dim cXxklj As String
             cXxklj = oWj8RowV("xxklj").ToString().Trim()
             dNewXxkbfrq = CDate(claDatumBusi.GetServPara(cXxklj, dllLihe_cj.Enums.ServerPara.JdBackDate_d))
@@ -915,8 +915,7 @@ Public Class forBakAndRes
                                             MessageBoxIcon.Information)
 
                 If rdResu = DialogResult.Yes Then
-                    My.Computer.FileSystem.DeleteDirectory(cBfklj, _
-                    FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                    Call z_DeleDir(cBfklj)
                 End If
             End If
 
