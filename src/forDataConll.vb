@@ -121,6 +121,7 @@ Public Class forDataConll
 
         Dim shaOldSjjName, shaSjjPath, shaSjjName As String
         Dim nIndex As Integer = Me.combSjj.SelectedIndex
+        If nIndex = -1 Then Exit Sub
         shaOldSjjName = za_DataConll(nIndex, 0)
         shaSjjPath = za_DataConll(nIndex, 1)
 
@@ -201,6 +202,7 @@ Public Class forDataConll
             If nRadioChoose < 0 Then Exit Sub
 
             N = Me.combSjj.SelectedIndex
+            If N = -1 Then Exit Sub
 
             Dim shaSjjPath As String = za_DataConll(N, 1)
 
@@ -246,6 +248,7 @@ Public Class forDataConll
             Next
 
             Call Me.combSjj.Items.Clear()
+            zn_CurIndex = -1
             Comboadd(0)
         End If
     End Sub
@@ -253,6 +256,7 @@ Public Class forDataConll
     Private Sub butModiMm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butModiMm.Click
 
         Dim nIndex As Integer = Me.combSjj.SelectedIndex
+        If nIndex = -1 Then Exit Sub
         Dim shaSjjPath As String = za_DataConll(nIndex, 1)
 
         Dim shaPassWord As String = GetPassWord(shaSjjPath)
