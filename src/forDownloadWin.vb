@@ -349,6 +349,7 @@ Public Class forDownloadWin
     '------Event: 文件下载完毕时事件。遇到报错也调用这里。
     Private Sub WebClient1_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles WebClient1.DownloadFileCompleted
         Dim cErrMess As String
+        If e.Cancelled Then Exit Sub
         If Not e.Error Is Nothing Then
             cErrMess = e.Error.Message.Trim
         Else
