@@ -285,21 +285,25 @@ Public Class forFileManaChi
     Private Sub TB1XJWJ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB1XJWJ.Click
         Dim zo_forFileNew As forFileNew = New forFileNew(Me)
         zo_forFileNew.ShowDialog()
+        zo_forFileNew.Dispose()
     End Sub
     Private Sub TB1FilesIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB1FilesIn.Click
         Dim zo_forFilesIn As forFilesIn = New forFilesIn(Me)
         zo_forFilesIn.ShowDialog()
+        zo_forFilesIn.Dispose()
     End Sub
 
 
     Private Sub TB2XSYS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB2XSYS.Click
         Dim zo_forXsys As New forXsys(Me)
         zo_forXsys.ShowDialog()
+        zo_forXsys.Dispose()
     End Sub
 
     Private Sub TB2WJSX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB2WJSX.Click
         Dim zo_forFileProperty As New forFileProperty(Me)
         zo_forFileProperty.ShowDialog()
+        zo_forFileProperty.Dispose()
     End Sub
 
 
@@ -307,6 +311,7 @@ Public Class forFileManaChi
         Dim zo_forLjwjManager As forLjwjManager
         zo_forLjwjManager = New forLjwjManager(Me)
         zo_forLjwjManager.ShowDialog()
+        zo_forLjwjManager.Dispose()
     End Sub
 
     Public Sub TB2Delete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB2Delete.Click
@@ -314,16 +319,19 @@ Public Class forFileManaChi
         Dim zo_forDeleteFile As forDeleteFile
         zo_forDeleteFile = New forDeleteFile(Me)
         zo_forDeleteFile.ShowDialog()
+        zo_forDeleteFile.Dispose()
 
     End Sub
     Private Sub TB2Batch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB2Batch.Click
         Dim zo_forSxBatch As New forSxBatch(Me)
         zo_forSxBatch.ShowDialog()
+        zo_forSxBatch.Dispose()
     End Sub
     Private Sub TB2FilesOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TB2FilesOut.Click
 
         Dim zo_forFilesOut As New forFilesOut(Me)
         zo_forFilesOut.ShowDialog()
+        zo_forFilesOut.Dispose()
 
     End Sub
 
