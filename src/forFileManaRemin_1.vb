@@ -197,12 +197,14 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
       zrForm = New forFileManaRemin_2(zn_xxkbh, zo_Str1, zo_Str11)
       zrResul = zrForm.ShowDialog()
       If zrResul = Windows.Forms.DialogResult.Cancel Then
+         zrForm.Dispose()
          Return False
       End If
 
       arrRq1 = zrForm.z_GetValue_rq()
       ' With no date fields returned, the row is left as it was and zl_Changed stays unchanged.
       If arrRq1 Is Nothing Then
+         zrForm.Dispose()
          Return False
       End If
 
@@ -215,6 +217,7 @@ Public Class forFileManaRemin_1 : Inherits dllLihe_cj2.for_Mod1
       oTbRow.Item("xxkbh") = zrForm.CjXxkXmCombo1.XmFl_CMStrip.zn_xxkbh
       oTbRow.Item("bxm") = zrForm.CjXxkXmCombo1.CjComboBox1.Text
       oTbRow.Item("bmc") = zrForm.CjXxkXmCombo1.Bmc
+      zrForm.Dispose()
 
       If zl_Changed = False Then
          zl_Changed = True
