@@ -53,6 +53,7 @@ Partial Public Class forFileMana_
     Public zn_XxkPurpose As dllLihe_cj.Enums.XxkPurpose = -1       '"数据管理器"程序的目的
 
     Protected zre_dragBoxFromMouseDown As Rectangle
+    Private zo_BoldFont As Font = Nothing
 
     Public zc_ChiFieldList As String
     Public zc_ChiSortFD_jh As String
@@ -71,6 +72,10 @@ Partial Public Class forFileMana_
     End Sub
 
     Protected Sub forFileMana__Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If zo_BoldFont IsNot Nothing Then
+            zo_BoldFont.Dispose()
+            zo_BoldFont = Nothing
+        End If
 
     End Sub
 
@@ -582,6 +587,7 @@ Partial Public Class forFileMana_
             Dim xForm As New forLjwjManager(Me)
 
             xForm.ShowDialog()
+            xForm.Dispose()
         ElseIf nFlag = 8 Then
             OpenLjwj()
         End If
@@ -619,8 +625,11 @@ Partial Public Class forFileMana_
             End If
 
             If oWj1RowV.Row.Table.Columns.Contains("Tmp_FonStyle") AndAlso oWj1RowV.Item("Tmp_FonStyle") = 1 Then
-                GridRow1.DefaultCellStyle.Font = New Font(CjWj1Grid1.Font.Name, CjWj1Grid1.Font.Size, _
+                If zo_BoldFont Is Nothing Then
+                    zo_BoldFont = New Font(CjWj1Grid1.Font.Name, CjWj1Grid1.Font.Size, _
                         FontStyle.Bold)
+                End If
+                GridRow1.DefaultCellStyle.Font = zo_BoldFont
             End If
         Catch ex As Exception
         End Try
@@ -631,7 +640,8 @@ Partial Public Class forFileMana_
         Dim nNowRecNu As Integer
 
         If zn_wj1ViewCount > 0 Then
-            If zn_PageNu_cur = 0 OrElse Wj8RowV.Item("PageRecNu_n") = 0 Then
+            If zn_PageNu_cur = 0 OrElse Wj8RowV.Item("PageRecNu_n") = 0 OrElse _
+                    (wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bmc").ToString.Trim = "998") Then
                 nNowRecNu = zn_RowPosition + 1
                 nAllRecCount = zn_wj1ViewCount
             Else
@@ -1490,10 +1500,15 @@ DeleNext:
             End If
         Next
 
-        ' With lRefresh False, DelSeleDtView removes the rows in place; with more than 99 keys it
-        ' reloads instead, which for 998 calls z_FrashSq again.
+        ' With lRefresh False, DelSeleDtView removes the rows in place; the keys are passed in
+        ' groups of at most 99 so it never reloads.
         If (Not (aBpbh Is Nothing OrElse aBpbh.Length = 0)) Then
-            DelSeleDtView(aBpbh, False)
+            Dim nStart As Integer
+            For nStart = 0 To aBpbh.Length - 1 Step 99
+                Dim aPart(Math.Min(98, aBpbh.Length - 1 - nStart)) As String
+                Array.Copy(aBpbh, nStart, aPart, 0, aPart.Length)
+                DelSeleDtView(aPart, False)
+            Next
         End If
 
         oWj1Table.AcceptChanges()

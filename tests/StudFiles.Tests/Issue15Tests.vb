@@ -176,6 +176,23 @@ Public Class Issue15Tests
     End Sub
 
     <Fact>
+    Public Sub BookmarksOfMoreThan99DeletedRecordsAreAllRemovedFromTheList()
+        ' More bookmarks than DelSeleDtView takes at once (99), then their source records are deleted.
+        For nx As Integer = 1 To 100
+            AddRecord(nx.ToString, "学生" & nx, "")
+        Next
+        Dim oMana As forFileManager = OpenManager("--NO")
+        claDatumBusi.AddReco_Sq(oMana.Wj8RowV, claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002").DefaultView)
+        Assert.Equal(100, claDatumBusi.GetJlTable("wj1_1", "Select * From wj1_1").Rows.Count)
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Delete From wj1_002"}, Enums.DatumOperDetail.enm2_DdWj))
+        ' Table 998 drops every bookmark whose record is gone, and returns.
+        modGloba2.shaSearUnique = "--NO"
+        oMana.z_ChangeXxk(1, "998", "")
+        Assert.Equal(0, oMana.wj1View.Count)
+        Assert.Equal(0, claDatumBusi.GetJlTable("wj1_1", "Select * From wj1_1").Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub ReminderWindowShowsTheRecordsThatAreDue()
         ' The table gets a title and a reminder date (表字段 → 添加 → 字符型/日期型), two records, one due.
         Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"ALTER TABLE wj1_002 ADD " & DataBase.Wj1FNameType("WJ1_C01", 120),
