@@ -157,6 +157,7 @@ Public Class forFileProperty
             za_JfdyVal = z_PutJfdyVal(oTable_903)
         Else
             oTable_903 = Nothing
+            za_JfdyVal = Nothing
         End If
         Call Me.z_PropertySet(oTable_903)
 
@@ -225,10 +226,10 @@ Public Class forFileProperty
 
                     ElseIf cFdChangJh.ToUpper = "WJ1_Csh".ToUpper Then '生产商
                         Loc_cjsc = wj1Row(cFdChangJh).Trim '生产商
-                        ' A trailing ";" is added to both sides so that only a whole entry
-                        ' matches. With Yhname "ab" and a list holding "abc", "abc;" does not
-                        ' contain "ab;", so the checkbox is still offered.
-                        If Loc_Yhname <> "" AndAlso (Loc_cjsc + ";").IndexOf(Loc_Yhname + ";") < 0 Then
+                        ' The list is split on ";" and each entry trimmed, so that only a whole
+                        ' entry matches. With Yhname "ab" and a list holding "abc" or "xab", no
+                        ' entry equals "ab", so the checkbox is still offered.
+                        If Loc_Yhname <> "" AndAlso Array.IndexOf(Array.ConvertAll(Loc_cjsc.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
                             zo_cheChanSh = New cjCheckBox
                             ' zl_cheChanSh carries the last checked state over to the next record.
                             zo_cheChanSh.Checked = zl_cheChanSh
@@ -286,7 +287,7 @@ Public Class forFileProperty
 
                 lcFdChangJh = "WJ1_Csh"
                 lEdit = wj1Row(lcFdChangJh).Trim '生产商
-                If (lEdit + ";").IndexOf(Loc_Yhname + ";") < 0 Then
+                If Array.IndexOf(Array.ConvertAll(lEdit.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
                     If lEdit = "" Then
                         lNewEdit = Loc_Yhname
                     Else
@@ -377,7 +378,11 @@ Public Class forFileProperty
 
             ' Wj1_903 rows are written only after the main update succeeded.
             If lChangeJfdy Then
-                Call z_ChangeTable_903(za_JfdyVal, lJfdyMc, lJfdyVal, l_Ctrl2TexBut2)
+                Dim lErr903 As String = z_ChangeTable_903(za_JfdyVal, lJfdyMc, lJfdyVal, l_Ctrl2TexBut2)
+                If lErr903 <> "" Then
+                    lnC = -1
+                    MessageBox.Show("更新源表操作没有成功！" & vbCrLf & lErr903, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
             End If
 
             If zo_forFileMana Is forFileManaRemind Then '是初次提醒对话框
@@ -746,6 +751,7 @@ GBIG_NEXT:
         Else
             If cSqlCondi <> "" Then
                 Dim j As Integer = claDatumBusi.ChangeTable(wj8RowV, cSqlCondi)
+                If j < 0 Then Return "Wj1_903 删除有误！"
             End If
 
             If l_HasAddSql Then

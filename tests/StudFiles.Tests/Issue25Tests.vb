@@ -128,6 +128,30 @@ Public Class Issue25Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FeeProjectReachedByNextKeepsItsItemsWhenSaved()
+        Dim oFee As DataRowView = NewFeeLibrary()
+        Dim cPaid As String = AddRow(oFee, "002", "WJ1_C81", "S001", "WJ1_C82", "Ann", "WJ1_C83", "2026秋")
+        AddRow(oFee, "903", "bmc_p", "002", "rqsj_p", cPaid, "WJ1_C01", "学费", "WJ1_I02", 5000)
+        Dim aProjects As String() = {"2026春", "2026秋"}.Select(Function(c) AddRow(oFee, "403", "WJ1_C83", c, "WJ1_C84", "缴费记录", "WJ1_T03", Now)).ToArray
+        For Each cRqsj As String In aProjects
+            AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "书费", "WJ1_I02", 300)
+        Next
+        ' 修改数据 of the payment (its items loaded) open beside the manager, the manager turned to 交费项目, 下一个, 保存.
+        claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        Using oMana As New forFileManager, oForm As New forFileProperty(oMana)
+            oMana.Show()
+            Application.DoEvents()
+            oForm.Show()
+            Application.DoEvents()
+            oMana.CjXxk_FlCombo1.DelegDeliver(2, "403", "", 0)
+            CType(oForm.Controls.Find("butNext", True)(0), Button).PerformClick()
+            Assert.Equal("403", oForm.wj1Row("bmc").ToString.Trim)
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Equal({1, 1}, aProjects.Select(Function(c) claDatumBus_st.z_GetWj1_903(oFee, "403", c).Rows.Count).ToArray)
+    End Sub
+
     Private Shared Function Descendants(ByVal oCtrl As Control) As IEnumerable(Of Control)
         Return oCtrl.Controls.Cast(Of Control).SelectMany(Function(o) {o}.Concat(Descendants(o)))
     End Function
