@@ -597,6 +597,16 @@ Public Class forFilesIn
                 If l_CRqsj_in <> "" Then
                     l_De_wj1c = z_DelSameRqsj(zo_Wj8RowV, "Wj1_" & zc_Bmc & "c", l_CRqsj_in, k_Blob_1c)
                 End If
+                ' Child rows of the ignored records are dropped as well.
+                If k_Blob_1c IsNot Nothing AndAlso l_Ig_W1 > 0 Then
+                    For Each k_RowC As DataRow In k_Blob_1c.Select()
+                        Dim lc_Rqsj_c As String = k_RowC("rqsj_1c").ToString.Trim.Replace("'", "''")
+                        If lc_Xz_InRqsj.Contains("'" & lc_Rqsj_c & "'") AndAlso lk_Wj1_c.Select("rqsj='" & lc_Rqsj_c & "'").Length = 0 Then
+                            k_RowC.Delete()
+                        End If
+                    Next
+                    k_Blob_1c.AcceptChanges()
+                End If
 
                 For Each k_RowVar_a In lk_Wj1_c.Rows
                     Dim lc_Rqsj As String
@@ -625,6 +635,7 @@ Public Class forFilesIn
             claDatumBusi.Wj1cAddFromTb(zo_Wj8RowV, zc_Bmc, k_Blob_1c)
         Else
             lc_Xzfsfj_xxInRqsj = lc_Xzfsfj_xxInRqsj & lc_Hf & vbCrLf
+            nIsCom = -1
         End If
         ' The unpacked temp folder is removed on this path as well as on every early return above.
         modFileSystem.FileSysOperation(lc_UniPath, "", DatumOperDetail.删除文件夹, False)
@@ -662,6 +673,7 @@ Public Class forFilesIn
             modThreadMdi.z_EndShowDia(Chr(13) & Chr(10) & lc_Note, 0)
         Else
             forThreadMdi.z_close()
+            nIsCom = 0
         End If
         '
         If lc_Xzfsfj_xxInRqsj <> "" Then
@@ -807,7 +819,7 @@ Public Class forFilesIn
         k_Table = claDatumBusi.GetXxkTable(cTbName, oWj8RowV, lc_Sql)
         If k_Table Is Nothing OrElse k_Table.Rows.Count <= 0 Then
             Return 0
-        ElseIf k_Table.Rows.Count >= oTable0.Rows.Count Then
+        ElseIf cZd = "rqsj" AndAlso k_Table.Rows.Count >= oTable0.Rows.Count Then
             oTable0.Rows.Clear()
             oTable0.AcceptChanges()
             Return k_Table.Rows.Count
@@ -1744,6 +1756,10 @@ Public Class forFilesIn
 
         Dim lc_Mtime As String = claDatumBusi.GetServPara(zo_Wj8RowV("xxklj").ToString.Trim, ServerPara.服务器时间)
         If lc_Mtime Is Nothing Then
+            If Not l_Book Is Nothing Then
+                l_Book.close(False, , )
+                l_Book = Nothing
+            End If
             modNoWaitMess.NoShow(zo_WaitMess)
             MessageBox.Show(cFile & Chr(13) & Chr(10) & "操作有误：可能是数据源网络不通！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0

@@ -157,6 +157,29 @@ Public Class Issue17Tests
         Assert.Equal(2, claDatumBusi.GetXxkTable("wj1_002c", oLib2, "Select * From wj1_002c Where wbnr_1c Like '%的成绩%'").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub IgnoredRecordBringsNoAttachmentRowsWhileNewRecordKeepsItsOwn()
+        Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
+        Dim cPackage As String = zc_Root & "/学生.lihe"
+        Using oMana As forFileMana_ = Manager(StudLib)
+            Assert.True(modFilesOut.z_OutputLihe(StudLib, oMana.wj1View.ToTable.DefaultView, cPackage, True, False, False, oMana) > 0)
+        End Using
+        ' 张三 is already in the target, with fewer (none) or more (two) attachment rows than the package has for him;
+        ' 李四 is new. 输入文件 → Lihe压缩包, 忽略记录标识相同的记录: 张三 is left as he was, 李四 comes with his row.
+        For Each nOld As Integer In {0, 2}
+            Dim oLib2 As DataRowView = NewLibrary("新信息库" & nOld)
+            Dim aSql As New List(Of String) From {"Insert Into wj1_002 (rqsj, bmc, WJ1_C82) Values ('" & aRqsj(0) & "', '002', '张三')"}
+            For i As Integer = 1 To nOld
+                aSql.Add("Insert Into wj1_002c (uniquekey, rqsj_1c, wjmc_1c) Values ('old" & i & "', '" & aRqsj(0) & "', '旧" & i & ".txt')")
+            Next
+            aSql.ForEach(Sub(c) claDatumBusi.ChangeTable(oLib2, c))
+            Using oForm As forFilesIn = FilesIn(oLib2)
+                Assert.Equal(1, Call_(oForm, "z_InputLihe", cPackage))
+            End Using
+            Assert.Equal({nOld, 1}, aRqsj.Select(Function(c) claDatumBusi.GetXxkTable("wj1_002c", oLib2, "Select * From wj1_002c Where rqsj_1c='" & c & "'").Rows.Count).ToArray)
+        Next
+    End Sub
+
     ''' <summary>A cell of the first sheet of an .xls, read through the program's Excel stand-in.</summary>
     Private Function Cells(ByVal cFile As String) As String()
         Dim oExcel As Object = CreateObject("Excel.Application")
