@@ -221,7 +221,7 @@ Public Class forKeyFdGrid
             Dim lwj5View_row As DataRowView = claDatumBusi.GetWj5RowV(loXmFlCMStrip.zo_Wj5View, cBmc)
             Me.Text = Me.Wj8RowV.Item("xxkmc").Trim + "－" + lwj5View_row.Item("bxm").Trim
 
-            If Me.zc_Bmc = "001" Then '编码或问卷名
+            If cBmc = "001" Then '编码或问卷名
                 Dim lc_xmmc As String = loXmFlCMStrip.zc_xmmc
                 MessageBox.Show("本操作不支持‘" + lwj5View_row.Item("bxm").Trim + "’！，需选择指定‘" + lc_xmmc + "’。", "提示", MessageBoxButtons.OK)
                 Exit Sub
