@@ -206,6 +206,11 @@ Public Class forPackTable
 
 
         cErr = claDatumBusi.ChangeTable(oWj8RowV, aSql, DatumOperDetail.清理)
+        If Not String.IsNullOrEmpty(cErr) Then
+            MessageBox.Show("清理信息库 " & oWj8RowV.Item("xxkmc").ToString.Trim & " 操作有误！" & vbCrLf & vbCrLf & cErr, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
+            Return 0
+        End If
     End Function
 
     Private Function PackXxk_sdf(ByVal cSjkFile As String, Optional ByVal cPwd As String = "") As Integer
@@ -226,11 +231,11 @@ Public Class forPackTable
 
         cConnectStr = DatumDea_s.GetConnectStr(cLocalConnStr, cPwd)
         Try
-            Dim oSqlCeEngine As New SqlServerCe.SqlCeEngine(cConnectStr)
+            Using oSqlCeEngine As New SqlServerCe.SqlCeEngine(cConnectStr)
 
-            oSqlCeEngine.Compact(Nothing)
+                oSqlCeEngine.Compact(Nothing)
 
-            oSqlCeEngine.Dispose()
+            End Using
         Catch ex As Exception
             MessageBox.Show("压缩数据库 " & cSjkFile & " 操作有误！" & vbCrLf & vbCrLf & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
