@@ -604,6 +604,8 @@ Public Class forSearchFile
         If zc_Bmc_c <> "" Then
             zo_SCondiVie_c = CjSCondition_a2.z_FrashSCondiView(cheChiXm.Checked)
             z_PutJstj_c()
+        Else
+            zo_SCondiVie_c = Nothing
         End If
 
         ' z_FrashSearRow blanks jsfwms and jstjms. They are rebuilt below, and GetJsfwms reads the
