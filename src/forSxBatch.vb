@@ -503,6 +503,7 @@ Public Class forSxBatch
             End If
 
         Catch oExcep As Exception
+            nResult = If(obj1 Is DBNull.Value OrElse obj2 Is DBNull.Value, DBNull.Value, Nothing)
         End Try
 
         Return nResult
@@ -630,6 +631,7 @@ Public Class forSxBatch
 
                     If oSxValue Is Nothing Then
                         MessageBox.Show("‘替换表达式’有误！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        zo_forFileMana.wj1View.Table.RejectChanges()
                         Exit Function
                     End If
 
@@ -638,7 +640,7 @@ Public Class forSxBatch
                         cDtRow_Wj1.Item("wj1mtime") = oSxDate
                     Catch oException As Exception
                         MessageBox.Show("‘替换表达式’有误！，结果值已经超出了字段值的范围。" & vbCrLf & "批处理操作被中断。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        zo_forFileMana.wj1View.Table.AcceptChanges()
+                        zo_forFileMana.wj1View.Table.RejectChanges()
                         Return nResult
                     End Try
                 End If
@@ -656,7 +658,7 @@ Public Class forSxBatch
                     cWj1Field = "wj1_" & wj8_xxk.Item("xxkbh").ToString
 
                     ReDim Preserve arrCommand2(nComLen)
-                    arrCommand2(nComLen) = "Update " & cWj1Field & " Set " & cWj1Fix & " Where rqsj='" & sRqsj.Replace("'", "''") & "'"
+                    arrCommand2(nComLen) = "Update " & cWj1Field & " Set " & cWj1Fix & If(IsXhExpr, cSxzd2, "") & " Where rqsj='" & sRqsj.Replace("'", "''") & "'"
 
                 End If
 
@@ -671,6 +673,7 @@ Public Class forSxBatch
 
                     If nResult > 0 Then '保存成功
                         arrCommand1 = Nothing : arrCommand2 = Nothing : nComLen = 0
+                        zo_forFileMana.wj1View.Table.AcceptChanges()
                     Else
                         zo_forFileMana.wj1View.Table.RejectChanges()
                         Exit Function
@@ -694,10 +697,10 @@ Public Class forSxBatch
         End If
 
         If IsHs Then
-            If My.Forms.forFileManager.wj5RowV.Item("bmc").ToString.Trim = "998" Then
-                My.Forms.forFileManager.z_FrashSq()
+            If zo_forFileMana.wj5RowV.Item("bmc").ToString.Trim = "998" Then
+                zo_forFileMana.z_FrashSq()
             Else
-                My.Forms.forFileManager.NewGridView()
+                zo_forFileMana.NewGridView()
             End If
         Else
             zo_forFileMana.wj1View.Table.AcceptChanges()
@@ -723,6 +726,7 @@ Public Class forSxBatch
             If arrCommand2 IsNot Nothing AndAlso arrCommand2.Length > 0 Then
                 cErrMsg = claDatumBusi.ChangeJlTable(arrCommand2)
                 Dim nX As Integer = 0
+                If cErrMsg <> "" Then nResult = -1
             End If
         Else
             nResult = -1
