@@ -224,7 +224,9 @@ Public Class forSystemSet
             Try
                 ' The image is loaded first, so the text box and setting change only when loading
                 ' succeeds. A failure keeps the previous picture.
+                Dim zo_OldImage As System.Drawing.Image = MainMdiForm.Panel1.BackgroundImage
                 MainMdiForm.Panel1.BackgroundImage = System.Drawing.Image.FromFile(mo_FileDialog0.FileName)
+                If zo_OldImage IsNot Nothing Then zo_OldImage.Dispose()
                 tex2PicFile.Text = mo_FileDialog0.FileName
                 claPubuni2.MainPicFile = mo_FileDialog0.FileName
             Catch ex As Exception
