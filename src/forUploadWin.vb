@@ -146,9 +146,11 @@ Public Class forUploadWin
                 z_UpLoadData()
             Else
                 zc_ErrMess += c_Err & vbCrLf
+                If zn_ChildIndex > 0 Then z_UpLoadDir()
             End If
         Else
             zc_ErrMess += "源文件不存在！" & vbCrLf
+            If zn_ChildIndex > 0 Then z_UpLoadDir()
         End If
         If zl_IgnoreErr = False AndAlso zc_ErrMess <> "" Then
             Me.z_NoteShow(zc_ErrMess)
@@ -253,6 +255,7 @@ Public Class forUploadWin
             End If
             Exit Sub
         End If
+        If zl_CancClick Then Exit Sub
         If Not oErrExcep Is Nothing Then '意外中断时 暂停上载   处于 文件夹子文件 或单个文件时
             ' Only errors whose message starts with this text offer a resume when uploading a
             ' folder; any other error is added to zc_ErrMess.
@@ -329,7 +332,7 @@ Public Class forUploadWin
             c_RelaPath = System.IO.Path.GetDirectoryName(cRelaFile)
             ' t4 is the name shared by all pieces of this file; z_UpLoadData adds t5 and t6 for
             ' each piece.
-            c_params = "?t1=" & zc_XxkMm & "&t2=" & Me.zc_ConnPara_jh & "&t3=" & c_RelaPath & "&t4=" & zc_TmpFileName
+            c_params = "?t1=" & Uri.EscapeDataString(zc_XxkMm & "") & "&t2=" & Me.zc_ConnPara_jh & "&t3=" & Uri.EscapeDataString(c_RelaPath & "") & "&t4=" & zc_TmpFileName
             Me.zc_SplidUrl_pre = zc_WebUrl & "/fileUpload.aspx" & c_params
         Catch ex As Exception
             c_Err = "打开文件数据流有误！" & vbCrLf & ex.Message
@@ -393,7 +396,7 @@ Public Class forUploadWin
             If zn_SplidIndex < zn_SplidCount - 1 Then '尚有后续文件  暂时不添加t5
                 c_Splid_param = "&t5="
             Else    '最后一个文件块 填入t5
-                c_Splid_param = "&t5=" & Path.GetFileName(zc_RelaFile)
+                c_Splid_param = "&t5=" & Uri.EscapeDataString(Path.GetFileName(zc_RelaFile) & "")
             End If
             Dim c_EndParams As String = "&t6=" & za_UploadByte.Length.ToString
             Dim c_UploadUrl = zc_SplidUrl_pre & c_Splid_param & c_EndParams
