@@ -249,6 +249,7 @@ Public Class forWebBrowsMdi
         Dim cServDate As String = CType(claDatumBusi.GetServPara(oWj8Row.Item("xxklj").ToString.Trim, Enums.ServerPara.DateTime), String)
         If cServDate Is Nothing Then
             MessageBox.Show("网络不通！", "提示")
+            Exit Sub
         End If
         Dim dMtime As Date = cServDate
 
@@ -288,6 +289,9 @@ Public Class forWebBrowsMdi
                 nResult = 1
             Else
                 nResult = -1001
+                MessageBox.Show(oForm.Text & vbCrLf & vbCrLf & "不能连接数据源，更新操作无效！" & _
+                    vbCrLf & vbCrLf & "能是网络不通，或在数据源中该行记录已被删除。", "提示")
+                Exit Sub
             End If
         Else
             Dim cSql As String
@@ -668,7 +672,7 @@ Public Class forWebBrowsMdi
         Inherits ToolStripComboBox
 
         Public Overrides Function GetPreferredSize(ByVal constrainingSize As System.Drawing.Size) As System.Drawing.Size
-            Dim s As Size = GetPreferredSize(constrainingSize)
+            Dim s As Size = MyBase.GetPreferredSize(constrainingSize)
 
             Return s
         End Function
