@@ -459,6 +459,7 @@ Public Class forWj1bEdit
                 nReturn = 0
                 oWj1bRow.Delete()
                 butClose.Enabled = True
+                zl_Wj1bEdited = True
                 Me.Close()
                 Return nReturn
             End If
@@ -689,9 +690,14 @@ Public Class forWj1bEdit
         If oResult <> Windows.Forms.DialogResult.OK Then Return
 
         nResult = z_Wj1Drop(cSxzd)
+        If nResult <> -1 Then
+            MessageBox.Show("删除数据源表字段操作失败！，可能是连接线路不通。", "提示")
+            Return
+        End If
         Uniquekey = oWj1bRowV("uniquekey").ToString.Trim
         Bmc = oWj1bRowV("bmc").Trim
         nResult = z_Wj1bDel(Bmc, Uniquekey)
+        If nResult < 0 Then z_InsertDt(oWj1bRowV.Row, 1)
         If nResult > 0 Then
             Me.BindingContext(zo_wj1bView).RemoveAt(Me.BindingContext(zo_wj1bView).Position)
             z_ReSetSxsx(False)
@@ -802,6 +808,7 @@ Public Class forWj1bEdit
             oWj1bRowV("sx_bz") = oForm.z_GetComb1Items()
             texInitValue.Text = z_InitValue_sxbz(oWj1bRowV("sx_bz"))
         End If
+        oForm.Dispose()
     End Sub
 
     Private Sub butSxzd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSxzd.Click
@@ -820,6 +827,7 @@ Public Class forWj1bEdit
             texSxzd.Text = oForm.zc_zdmc
             oWj1bRowV("sx_zd") = oForm.zc_zdmc
         End If
+        oForm.Dispose()
     End Sub
     Private Sub BindingManagerBase_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         If butDelete.Enabled Then
