@@ -50,7 +50,7 @@ Public Class forXmChiEdit
             Exit Sub
         End If
         dllLihe_cj.modGlobal.z_CtrlsBuju_Grid(DataGridView1)
-        Z_FreshGrid(0)
+        Z_FreshGrid(zn_RowIndex)
     End Sub
 
     Protected Sub butClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butClose.Click
