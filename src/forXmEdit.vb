@@ -516,7 +516,7 @@ Public Class forXmEdit
         zc_ModBmc = Wj5Rowv("bmc").ToString.Trim
         zn_ModXxkbh = zo_Wj8RowV("xxkbh")
         Dim dlr As DialogResult
-        Dim oXmFl_form As New forXmEdit_a(zn_ModXxkbh, zc_ModBmc)
+        Using oXmFl_form As New forXmEdit_a(zn_ModXxkbh, zc_ModBmc)
         dlr = oXmFl_form.ShowDialog()
 
         If dlr = Windows.Forms.DialogResult.Cancel Then
@@ -526,6 +526,7 @@ Public Class forXmEdit
             zn_ModXxkbh = oXmFl_form.CjXxkXmCombo1.XmFl_CMStrip.zn_xxkbh
             zc_ModBmc = oXmFl_form.CjXxkXmCombo1.Bmc
         End If
+        End Using
 
         Dim cBmc As String = modXmEdit.z_GetNewBmc(zo_Wj8RowV)
 
@@ -606,7 +607,11 @@ Public Class forXmEdit
             Me.BindingContext(Me.zo_wj5View).RemoveAt(Me.BindingContext(Me.zo_wj5View).Position)
 
             z_ReSetXmsx(False)
-            z_CombXmsxSet(11)
+            If cBmc = "001" Then
+                Pan1combXmsx.Items.RemoveAt(0)
+            Else
+                z_CombXmsxSet(11)
+            End If
             ' Renumbering and AcceptChanges happen right after the delete, so a later
             ' RejectChanges from Cancel cannot bring back the deleted row or the gap.
             zo_wj5View.Table.AcceptChanges()
@@ -791,6 +796,8 @@ Public Class forXmEdit
         If nXh > 0 Then
             modUpdate.AddBmc_p(zo_Wj8RowV, "", Wj5rowV("bmc").Trim)
             Me.BindingContext(Me.zo_wj5View).RemoveAt(Me.BindingContext(Me.zo_wj5View).Position)
+            z_ReSetXmsx(False)
+            z_CombXmsxSet(11)
             zo_wj5View.Table.AcceptChanges()
             zl_Wj5Edited = True
             ' The child list is reloaded so the moved item shows up in it.
