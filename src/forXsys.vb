@@ -27,7 +27,7 @@ Public Class forXsys
 
         ' This runs before Shown loads the stored page size. While the box is still checked,
         ' paging is locked for a web-path repository.
-        If dllLihe_cj.modLiheJudge.IsWebPath(zo_Wj8RowV("xxklj")) Then
+        If zo_Wj8RowV IsNot Nothing AndAlso dllLihe_cj.modLiheJudge.IsWebPath(zo_Wj8RowV("xxklj")) Then
             If chePageSet.Checked Then chePageSet.Enabled = False
         End If
     End Sub
@@ -248,7 +248,7 @@ Public Class forXsys
         Dim oforWj1bEdi_2 As New forWj1bEdi_2(zo_Wj8RowV, cBmc, cBxm, zo_forFileMana)
         oforWj1bEdi_2.ShowDialog()
         ' This is read on confirm to choose how the data is reloaded.
-        zl_wj1bChanged = oforWj1bEdi_2.zl_Wj1bEdited
+        zl_wj1bChanged = zl_wj1bChanged OrElse oforWj1bEdi_2.zl_Wj1bEdited
     End Sub
 
     Private Sub combBz_of_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combBz_of.SelectedIndexChanged
