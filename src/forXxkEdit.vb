@@ -409,8 +409,13 @@ Public Class forXxkEdit
         End If
         ' AcceptChanges makes the new row Unchanged, so a later butCancel no longer removes it.
         ' The Wj8 insert follows only after the files, Wj6 and password steps.
-        oWj8RowV_New.Row.AcceptChanges()
         nGet = z_InsertWj8(oWj8RowV_New.Row)
+        If nGet <= 0 Then
+            butCancel_Click(New Object, New EventArgs)
+            MessageBox.Show("更新数据源操作失败！，可能是连接线路不通。", "提示")
+            Exit Sub
+        End If
+        oWj8RowV_New.Row.AcceptChanges()
         modUpdate.AddBmc_p(oWj8RowV_New)
     End Sub
 
@@ -702,7 +707,7 @@ Public Class forXxkEdit
         ' EndCurrentEdit pushes the bound control values into the row before anything below reads
         ' it.
         Me.BindingContext.Item(shaWJ8_v).EndCurrentEdit()
-        ' Save is disabled while it runs. Every early exit below must enable it again.
+        ' Save is disabled while it runs. Every early exit below must set it back to match the edit mode.
         butSave.Enabled = False
 
         Dim nGet As Integer = 0
@@ -795,7 +800,7 @@ Public Class forXxkEdit
                                 ' the message is shown.
                                 butCancel_Click(New Object, New EventArgs)
                                 MessageBox.Show(cDetErrMess, "提示")
-                                butSave.Enabled = True
+                                butSave.Enabled = butCancel.Enabled
                                 Exit Sub
                             End If
                             FileSysOperation(cOldLJ, "", DatumOperDetail.DeleteFolder, True)
@@ -1051,7 +1056,7 @@ Public Class forXxkEdit
         ' written.
         Dim cReportFi As String = shaDataConllPath & "/" & "信息库管理报告.htm"
         Dim cReportFile As String = shaDataConllPath & "/" & "信息库管理报告.files"
-        Dim cXmReportDi As String = cMc_Xxk & "管理报告.files"
+        Dim cXmReportDi As String = "信息库管理报告.files"
         Dim erroMess As String
         cOText = ""
         If File.Exists(cReportFi) Then
