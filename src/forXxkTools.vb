@@ -488,7 +488,7 @@ Public Class forXxkTools
         Me.DataGridView1.Columns.Item("xxkmc").DataPropertyName = "xxkmc"
         Me.DataGridView1.Columns.Item("xxklj").DataPropertyName = "xxklj"
         ' Clears the default selection, so only rows the user selects are cleaned.
-        DataGridView1.CurrentRow.Selected = False
+        If DataGridView1.CurrentRow IsNot Nothing Then DataGridView1.CurrentRow.Selected = False
         '
     End Sub
     Private Function z_PackXxk() As Int32
@@ -571,6 +571,10 @@ Public Class forXxkTools
         lacSql(lnJ) = "ALTER INDEX ALL ON XxkModiLog REORGANIZE"
         '
         Dim lcError As String = claDatumBusi.ChangeTable(oWj8RowV, lacSql, DatumOperDetail.BackupExtF)
+        If lcError <> "" Then
+            MessageBox.Show(lcError, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            lnReVal = 0
+        End If
         '
         Return lnReVal
     End Function
@@ -587,11 +591,11 @@ Public Class forXxkTools
         lcConnStr = dllLihe_cj.DatumDea_s.GetConnectStr(lcConnPara, cPwd)
         '
         Try
-            Dim instance As New SqlServerCe.SqlCeEngine(lcConnStr)
-            ' Passing Nothing compacts the database in place. On failure the error is shown and 0
-            ' is returned, so the caller leaves this library out of the completed list.
-            instance.Compact(Nothing)
-            instance.Dispose()
+            Using instance As New SqlServerCe.SqlCeEngine(lcConnStr)
+                ' Passing Nothing compacts the database in place. On failure the error is shown and 0
+                ' is returned, so the caller leaves this library out of the completed list.
+                instance.Compact(Nothing)
+            End Using
         Catch ex As Exception
             MessageBox.Show("压缩数据库 " & cSjkFile & " 操作有误！" & vbCrLf & vbCrLf & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return 0
@@ -655,10 +659,9 @@ Public Class forXxkTools
             Dim lcStrConn_copy As String = claDatumBusi.LocaConnPara_jh(strCopy)
             Dim lcConnStr_copy As String = dllLihe_cj.DatumDea_s.GetConnectStr(lcStrConn_copy, "")
             '
-            Dim instance As SqlServerCe.SqlCeEngine
-            instance = New SqlServerCe.SqlCeEngine(lcConnStr_cur)
-            instance.Repair(lcConnStr_copy, SqlServerCe.RepairOption.RecoverCorruptedRows)
-            instance.Dispose()
+            Using instance As New SqlServerCe.SqlCeEngine(lcConnStr_cur)
+                instance.Repair(lcConnStr_copy, SqlServerCe.RepairOption.RecoverCorruptedRows)
+            End Using
 
             ' The original is deleted and replaced only if the repaired copy exists. Otherwise the
             ' damaged file is left where it is.
