@@ -172,6 +172,7 @@ Partial Public Class forXxkXd
         ' The list index maps back to a menu item only because this loop counts exactly the same
         ' entries as z_NewXmList. Both must skip every entry that is not a ToolStripMenuItem, or
         ' the wrong item row is loaded.
+        zo_Wj5RowV = Nothing
         For Each aObject As Object In zo_XmFlCMStrip.Items
             If aObject.GetType.ToString = GetType(System.Windows.Forms.ToolStripMenuItem).ToString Then
                 nCurIndex2 += 1
