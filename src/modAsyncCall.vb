@@ -16,8 +16,8 @@ Public Class modAsyncCall
         Dim oAsyncResu As System.IAsyncResult
 
         oAsyncDeleg = New modAsyncCall_Delg(AddressOf z_ShowXxkAddLink)
-        ' The delegate is passed as the state object so the callback can call EndInvoke on it.
-        oAsyncResu = oAsyncDeleg.BeginInvoke(nShowXxkThreadId, AddressOf z_ShowXxkLinkCallback, oAsyncDeleg)
+        ' Control.BeginInvoke runs it later on the UI thread, whose MainMdiForm holds the labels and menus.
+        oAsyncResu = MainMdiForm.Panel1.BeginInvoke(oAsyncDeleg, nShowXxkThreadId)
     End Sub
     ''' <summary>
     ''' The old list is cleared first, so returning False leaves the panel and menu empty.
@@ -98,7 +98,7 @@ Public Class modAsyncCall
         Return True
     End Function
     ''' <summary>
-    ''' Runs on a pool thread through BeginInvoke.
+    ''' Runs on the UI thread through Control.BeginInvoke.
     ''' </summary>
     Public Shared Sub z_ShowXxkAddLink(ByRef nShowXxkThreadId As Integer)
         Control.CheckForIllegalCrossThreadCalls = False
