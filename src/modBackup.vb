@@ -314,7 +314,10 @@ Public Module modBackup
                     ' path is used under the backup root.
                     cMdfFile = cTableWj5 & "/" & oRow1("rqsj").Trim
                     cTargetFile = cMdfFile_mb & "/" & oRow1("rqsj").Trim
-                    cRes = z_CopyFiles(cMdfFile, cTargetFile, tBfrq1, "")
+                    Dim cRes1 As String = z_CopyFiles(cMdfFile, cTargetFile, tBfrq1, "")
+                    If cRes1.Length > 0 Then
+                        cRes = cRes & cRes1 & vbCrLf
+                    End If
                 Next
             End If
         Next
@@ -431,6 +434,7 @@ Public Module modBackup
         Else
             aryBackLog_f = Nothing
         End If
+        forBackup.Dispose()
 
         Return aryBackLog_f
     End Function
