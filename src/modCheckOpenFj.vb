@@ -53,11 +53,10 @@ Module modCheckOpenFj
             Dim dateR As DateTime = Now.AddHours(-19)
 
             ' When no keys were collected, this deletes every OpenFj record at least 19 hours old.
-            ' When keys were collected, it deletes only those keys, and only if they are also at
-            ' least 19 hours old.
+            ' When keys were collected, it also deletes those keys, whatever their age.
             cWhere = "Delete From OpenFj Where RecTime<='" & dllCommon.namDates.DateToStr_s(dateR) & "'"
             If strPKeySelect <> "" Then
-                cWhere = cWhere & " AND UniqueKey IN (" & strPKeySelect & ")"
+                cWhere = cWhere & " OR UniqueKey IN (" & strPKeySelect & ")"
             End If
 
             Dim njl_s As Integer = claDatumBusi.ChangeJlTable(cWhere)
