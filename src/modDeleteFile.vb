@@ -68,7 +68,7 @@ Public Class modDeleteFile
         If oFileManaForm.wj5RowV("bmc").ToString.Trim = "998" Then
             If nFlag = 1 Then
                 cErrMess = z_Dele2(oFileManaForm, wj8RowV, oWj1View.Table, oWaitMess, 1) '生成第一个删除记录事项 
-            Else
+            ElseIf nFlag = 2 Then
                 cErrMess = z_Dele2(oFileManaForm, wj8RowV, oWj1View.Table, oWaitMess, 2)
             End If
             If cErrMess <> "" Then
@@ -127,7 +127,12 @@ Public Class modDeleteFile
             If nFlag = 1 Then
                 cErrMess = z_Dele2(oFileManaForm, wj8RowV, oWj1View.Table, oWaitMess, 3)        '生成第一个删除记录事项
             Else
-                cErrMess = claDatumBusi.Wj1DelFromTb(wj8RowV, oWj1View, oWaitMess)
+                If cbmc = "998" Then
+                    cErrMess = z_Dele2(oFileManaForm, wj8RowV, oWj1View.Table, oWaitMess, 2)
+                End If
+                If cErrMess = "" Then
+                    cErrMess = claDatumBusi.Wj1DelFromTb(wj8RowV, oWj1View, oWaitMess)
+                End If
             End If
         End If
 
