@@ -26,12 +26,12 @@ Public Class modErrRepair
             Return -1
         End If
         z_Regsvr32 = -1
-        iTimeStart = VB.DateAndTime.Now.TimeOfDay.TotalMilliseconds
+        iTimeStart = VB.DateAndTime.Now.Ticks / TimeSpan.TicksPerMillisecond
 
         strCommand = "regsvr32.exe /s """ & cFile & """"
 
         VB.Shell(strCommand, AppWinStyle.Hide, True, iMsgInterval)
-        iTimeEnd = VB.DateAndTime.Now.TimeOfDay.TotalMilliseconds
+        iTimeEnd = VB.DateAndTime.Now.Ticks / TimeSpan.TicksPerMillisecond
         iTimeApart = iTimeEnd - iTimeStart
 
         ' Shell waits at most iMsgInterval ms, so an elapsed time at or past that limit counts as
