@@ -470,9 +470,9 @@ Public Class modFileManager
             If nCounter >= nUnit Then
                 cWhere = "Select * From " & cWj1cTab & " Where rqsj_1c IN (" & cRqsj_in & ")"
                 oWj1cTable_ok = claDatumBusi.GetXxkTable("Wj1c_2", oWj8RowV, cWhere)
-                If oWj1cTable_ok Is Nothing OrElse oWj1cTable_0.Rows.Count <= 0 Then
+                If oWj1cTable_ok Is Nothing OrElse oWj1cTable_ok.Rows.Count <= 0 Then
                     cErrRqsj = z_GetWj1cErrRqsj(oWj8RowV, cBmc1, aRqsj)
-                    If cErrRqsj IsNot Nothing Then cReturn &= cErrRqsj & vbCrLf
+                    If Not String.IsNullOrEmpty(cErrRqsj) Then cReturn &= cErrRqsj & vbCrLf
                 End If
                 ' Both batch buffers are reset together, so each batch checks only its own values.
                 cRqsj_in = ""
@@ -485,9 +485,9 @@ Public Class modFileManager
         If nCounter > 0 Then
             cWhere = "Select * From " & cWj1cTab & " Where rqsj_1c IN (" & cRqsj_in & ")"
             oWj1cTable_all = claDatumBusi.GetXxkTable("Wj1c_2", oWj8RowV, cWhere)
-            If oWj1cTable_all Is Nothing OrElse oWj1cTable_0.Rows.Count <= 0 Then
+            If oWj1cTable_all Is Nothing OrElse oWj1cTable_all.Rows.Count <= 0 Then
                 cErrRqsj = z_GetWj1cErrRqsj(oWj8RowV, cBmc1, aRqsj)
-                If cErrRqsj IsNot Nothing Then cReturn &= cErrRqsj & vbCrLf
+                If Not String.IsNullOrEmpty(cErrRqsj) Then cReturn &= cErrRqsj & vbCrLf
             End If
         End If
 
