@@ -66,6 +66,7 @@ Public Class modMsgBox_1
         oformMsgBox.ShowDialog()
         ' The choices are saved however the dialog was closed.
         z_SaveTsSet_1(nTsbh, oformMsgBox.checTsSet1.Checked, oformMsgBox.checTsSet2.Checked)
+        oformMsgBox.Dispose()
     End Sub
 
     Private Shared Sub z_SaveTsSet_1(ByVal nTsbh As Integer, ByVal lChecked1 As Boolean, ByVal lChecked2 As Boolean)
