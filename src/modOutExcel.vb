@@ -78,7 +78,7 @@ Public Class modOutExcel
 				Else
 					'到数组中查找对应的项目名称
 					lPos = Array.IndexOf(cBmc_Array, vRv("bmc").Trim())
-					If lPos > 0 Then
+					If lPos >= 0 Then
 						vRv(cXm_zdmc) = cXm_Array(lPos)
 					End If
 				End If
@@ -170,6 +170,7 @@ Public Class modOutExcel
 			modNoWaitMess.NoShow(oWaitMess)
 			Return Lo_lret
 		End Try
+		Try
 		If Not lYbFile1 Then
 			Call z_TopRowsSet(Lo_objExlapp, Lo_objExlsheet, Lo_nBeginR, cBt_1, nFlag_yb)
 		End If
@@ -210,6 +211,14 @@ Public Class modOutExcel
 		Call z_AddEndNote(Lo_objExlapp, Lo_objExlsheet, aEndNote, nEndRow)
 
 		Lo_objExlapp.ActiveWorkbook.Save()
+		Catch eError As Exception
+			MessageBox.Show("意外错误，输出操作被取消！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+			Lo_objExlapp.ActiveWorkbook.Close(False)
+			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
+			Lo_objExlsheet = Nothing
+			modNoWaitMess.NoShow(oWaitMess)
+			Return -1
+		End Try
 		modNoWaitMess.NoShow(oWaitMess)
 		Lo_lret = 1
 
@@ -310,6 +319,7 @@ Public Class modOutExcel
 			Lo_objExlapp.ActiveWorkbook.Close(False)
 			dllLihe_cj2.claExtractTex.ReleaseApp(Lo_objExlapp, Enums.FileType.Excel)
 			Lo_objExlsheet = Nothing
+			modNoWaitMess.NoShow(oWaitMess)
 			Return -1
 		End Try
 
