@@ -59,6 +59,7 @@ Public Class modSxBatch
         Dim nIsNot As Integer, cRqsj_in As String, nRowSum As Integer, nCurrSum As Integer
         Dim nChangeSum As Integer, nExcept As Integer, cMess As String, cTitle As String
         Dim oWj1Row1 As DataRow
+        Dim lstBufOld As New System.Collections.Generic.List(Of Object())
 
         If cWjfls.Length = 0 Then
             MessageBox.Show("没有选择要变更的‘文件分类’！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -105,7 +106,7 @@ Public Class modSxBatch
         For nRowSum = 0 To arrWj1Row1.Length - 1
             oWj1Row1 = arrWj1Row1(nRowSum)
             cBmc = oWj1Row1.Item("bmc").Trim
-            If cBmc_Pre = "" Then
+            If cRqsj_in = "" Then
                 cBmc_Pre = cBmc
             End If
             cRqsj = oWj1Row1.Item("rqsj").ToString.Trim()
@@ -138,6 +139,7 @@ Public Class modSxBatch
 
                     nChangeJlSum = z_UpdateFl(oWj8RowV, cBmc_Pre, cChangesI, cRqsj_in, bIs998F)
                     If nChangeJlSum <= 0 Then    '...失败
+                        z_RestoreFl(lstBufOld)
                         nChangeSum = 0
                         cRqsj_in = ""
                         ' After a failed batch the loop stops and the buffer is cleared. The final
@@ -146,6 +148,7 @@ Public Class modSxBatch
                         Exit For
 
                     Else    'Ok
+                        lstBufOld.Clear()
                         nChangeSum = 1
                         ' The row that triggered the flush becomes the first entry of the new
                         ' batch, so nChangeSum restarts at 1, not 0.
@@ -162,6 +165,7 @@ Public Class modSxBatch
 
                 ' The in-memory row gets the same values as the database, so later checks see the
                 ' new category.
+                lstBufOld.Add(New Object() {oWj1Row1, oWj1Row1.Item("wjfl"), oWj1Row1.Item("wj1mtime")})
                 oWj1Row1.Item("wjfl") = cWjfls    '...防止错判断
                 oWj1Row1.Item("wj1mtime") = dMtime    '...同上
             Else
@@ -176,6 +180,9 @@ Public Class modSxBatch
             modNoWaitMess.ShowMess("变更分类记录 " + (nIsNot + 1).ToString + "～" + nRowSum.ToString + " ", oWaitMess)
             cRqsj_in = cRqsj_in.Substring(1)
             nChangeJlSum = z_UpdateFl(oWj8RowV, cBmc_Pre, cChangesI, cRqsj_in, bIs998F)
+            If nChangeJlSum <= 0 Then
+                z_RestoreFl(lstBufOld)
+            End If
         End If
 
         '--- 删除完毕，批处理完备，记录状态
@@ -207,6 +214,14 @@ Public Class modSxBatch
         Return nChangeJlSum
     End Function
 
+    Private Shared Sub z_RestoreFl(ByVal lstOld As System.Collections.Generic.List(Of Object()))
+        For Each aOld As Object() In lstOld
+            CType(aOld(0), DataRow).Item("wjfl") = aOld(1)
+            CType(aOld(0), DataRow).Item("wj1mtime") = aOld(2)
+        Next
+        lstOld.Clear()
+    End Sub
+
     Private Shared Function z_UpdateFl(ByVal oWj8RowV1 As DataRowView, _
                                        ByVal cBmc1 As String, _
                                        ByVal cChanges1 As String, _
@@ -217,15 +232,17 @@ Public Class modSxBatch
 
         Dim cSQL_upda As String = "Update " + cWjTable1 + " Set " + cChanges1 + _
             " Where rqsj IN (" + cRqsj_jh + ")"
-        ' The second table is updated only after the first succeeds, and its result is not
-        ' checked.
+        ' The second table is updated only after the first succeeds.
         nChangeJlSum = claDatumBusi.ChangeTable(oWj8RowV1, cSQL_upda)
         If nChangeJlSum > 0 Then
             If IsSqXm Then
                 cWjTable1 = "wj1_" + oWj8RowV1("xxkbh").ToString
                 cSQL_upda = "Update " + cWjTable1 + " Set " + cChanges1 + _
                     " Where rqsj IN (" + cRqsj_jh + ")"
-                claDatumBusi.ChangeJlTable(cSQL_upda)
+                If claDatumBusi.ChangeJlTable(cSQL_upda) < 0 Then
+                    MessageBox.Show("批处理操作有误：" + vbCrLf + "可能是网络故障！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    nChangeJlSum = 0
+                End If
             End If
         Else
             MessageBox.Show("批处理操作有误：" + vbCrLf + "可能是网络故障！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -264,6 +281,7 @@ Public Class modThreadMdi
             .Activate()
             .z_GotoEnd()
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -287,6 +305,7 @@ Public Class modThreadMdi
             .Activate()
             .z_GotoEnd()
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
     Public Shared Sub z_EndShowDia(ByVal cMess As String, _
