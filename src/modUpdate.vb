@@ -315,7 +315,11 @@ Public Class modUpdate
                 sx_zd = "WJ1_C83"
                 cny = DataBase.Wj1FNameType(sx_zd, 20)
                 cSele = "ALTER TABLE " & cBmc & " Alter Column " & cny
-                nReturn = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+                If (cBmc1 = "998") Then
+                    nReturn = claDatumBusi.ChangeJlTable(cSele)
+                Else
+                    nReturn = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+                End If
                 If (nReturn = -1) Then
                     bNotZph2 = True
                 End If
@@ -1031,7 +1035,7 @@ Public Class modUpdate
             cSele = DataBase.GetCreaTbStr(cTbName)
             nReturn = claDatumBusi.ChangeJlTable(cSele)
         End If
-        Return True
+        Return (nReturn <> -1001)
     End Function
     Public Shared Function CreaJlSjk_s() As Boolean
         Dim cSdfNewPath, cNaoeFJM, cNameMDF As String
@@ -1529,6 +1533,7 @@ Public Class modUpdate
         End If
         '更改表
         nReturn2 = claDatumBusi.ChangeJlTable(cSqlCommand)
+        If nReturn2 = -1001 Then Return nReturn2
         Return 1
     End Function
     Private Shared Function z_AddZd_WJ1_C(ByVal oWj8RowV As DataRowView, ByVal cBmc As String, ByVal cZdmc As String, ByVal nZdLen As Integer, ByVal cSxmc As String) As Integer
