@@ -444,7 +444,7 @@ Public Class modXxkCMStripCrea
                         ' The lookup relies on CopyTSMItem keeping item names. If names repeat,
                         ' the first match is used.
                         oCopyTSMItem = oCopyXxkCMStrip.Items(oXxkTSMItem.Name)
-                        oCopyTSMItem.DropDown = oXmCMStrip
+                        If oXmCMStrip IsNot Nothing Then oCopyTSMItem.DropDown = oXmCMStrip
                     End If
                 End If
             End If
@@ -481,7 +481,7 @@ Public Class modXxkCMStripCrea
                             0, nFontSize)
                         XmFlCMStripEnableSet(oCopyXmFlCMStrip, nXmqx)
                         oCopyTSMItem = oCopyXxkCMStrip.Items(oXxkTSMItem.Name)
-                        oCopyTSMItem.DropDown = oCopyXmFlCMStrip
+                        If oCopyXmFlCMStrip IsNot Nothing Then oCopyTSMItem.DropDown = oCopyXmFlCMStrip
                     End If
                 End If
             End If
@@ -489,7 +489,7 @@ Public Class modXxkCMStripCrea
 
         Return oCopyXxkCMStrip
     End Function
-    Public Shared Sub XmFlCMStripEnableSet(ByVal oXmflCMStrip As claXmFlCMStrip, _
+    Public Shared Sub XmFlCMStripEnableSet(ByRef oXmflCMStrip As claXmFlCMStrip, _
             ByVal nXmqxComp As Integer)
 
         ' A threshold of 1 or less leaves every item as it is.
