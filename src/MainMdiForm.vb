@@ -464,11 +464,13 @@ Public Class MainMdiForm
     Private Sub M1XJWJ_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M1XJWJ.Click, TB1XJWJ.Click
         Dim loForm As New forFileNew()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Private Sub M1FilesIn_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M1FilesIn.Click, TB1FilesIn.Click
         Dim loForm As New forFilesIn()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Private Sub M3Refresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M3Refresh.Click, TB3Refresh.Click
@@ -490,6 +492,7 @@ Public Class MainMdiForm
     Sub M2XSYS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M2XSYS.Click, TB2XSYS.Click
         Dim loForm As New forXsys()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Sub M2WJSX_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M2WJSX.Click, TB2WJSX.Click
@@ -501,19 +504,23 @@ Public Class MainMdiForm
         Dim loForm As New forLjwjManager(forFileManager)
 
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
     Sub M2Delete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M2Delete.Click, TB2Delete.Click
         Dim loForm As New forDeleteFile()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
     Sub M2Batch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M2Batch.Click, TB2Batch.Click
         Dim loForm As New forSxBatch()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Sub M2FilesOut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles M2FilesOut.Click, TB2FilesOut.Click
         Dim loForm As New forFilesOut()
         loForm.ShowDialog()
+        loForm.Dispose()
     End Sub
 
     Public Sub M2BookMark_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M2BookMark.Click, TB2BookMark.Click

@@ -23,7 +23,7 @@ Partial Public Class claFileManaStrip
         If Object.ReferenceEquals(zo_forFileMana, forFileManager) Then
             MainMdiForm.M2XSYS_Click(sender, e)
         Else
-            Dim oforXsys As New forXsys(zo_forFileMana) : oforXsys.ShowDialog()
+            Dim oforXsys As New forXsys(zo_forFileMana) : oforXsys.ShowDialog() : oforXsys.Dispose()
         End If
     End Sub
     Private Sub z_M2WJSX(ByVal sender As Object, ByVal e As EventArgs)
@@ -32,6 +32,7 @@ Partial Public Class claFileManaStrip
         Else
             Dim oforFileProp As New forFileProperty(zo_forFileMana)
             oforFileProp.ShowDialog()
+            oforFileProp.Dispose()
         End If
     End Sub
     Private Sub z_M2LJWJ(ByVal sender As Object, ByVal e As EventArgs)
@@ -40,6 +41,7 @@ Partial Public Class claFileManaStrip
         Else
             Dim oforLjwjManager As New forLjwjManager(zo_forFileMana)
             oforLjwjManager.ShowDialog()
+            oforLjwjManager.Dispose()
         End If
     End Sub
     Private Sub z_M2Delete(ByVal sender As Object, ByVal e As EventArgs)
@@ -48,6 +50,7 @@ Partial Public Class claFileManaStrip
         Else
             Dim oForDeleteFile As New forDeleteFile(zo_forFileMana)
             oForDeleteFile.ShowDialog()
+            oForDeleteFile.Dispose()
         End If
     End Sub
     Private Sub z_M2Batch(ByVal sender As Object, ByVal e As EventArgs)
@@ -56,6 +59,7 @@ Partial Public Class claFileManaStrip
         Else
             Dim oforSxBatch As New forSxBatch(zo_forFileMana)
             oforSxBatch.ShowDialog()
+            oforSxBatch.Dispose()
         End If
     End Sub
     Private Sub z_M2FilesOut(ByVal sender As Object, ByVal e As EventArgs)
@@ -64,6 +68,7 @@ Partial Public Class claFileManaStrip
         Else
             Dim oForFilesOut As New forFilesOut(zo_forFileMana)
             oForFilesOut.ShowDialog()
+            oForFilesOut.Dispose()
         End If
     End Sub
     ''' <summary>
