@@ -1300,6 +1300,7 @@ Partial Public Class cjXxkFlCombo
 
             z_DelegSub(Me.DelegDeliver, nXxkbh, cBmc, cWjfl, nSelectMode)
         End If
+        oFlMult.Dispose()
 
     End Sub
 

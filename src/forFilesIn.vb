@@ -2003,6 +2003,7 @@ Public Class forFilesIn
                 zc_Wjfl = CjXxk_FlCombo1.Wjfl
             End If
         End If
+        lFlTreeview.Dispose()
     End Sub
     ''' <summary>
     ''' 窗体大小变化时相应的调整各控件的大小

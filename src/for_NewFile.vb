@@ -1625,6 +1625,7 @@ Public Class for_NewFile
                 wj1Row.Item("wjfl") = CjXxk_FlCombo1.Wjfl
             End If
         End If
+        oForm.Dispose()
     End Sub
 
     Private Sub for_NewFile_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
