@@ -105,6 +105,7 @@ Partial Public Class cjLabel_a
         Dim oWj2Item As Object
         ' Closing runs before the item's Click, so the choice is read from the Selected flags
         ' here. The first selected item wins.
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each MenuItem In CType(sender, ContextMenuStrip).Items
             If MenuItem.Selected Then
                 Dim jstj1 As ToolStripMenuItem = CType(MenuItem, ToolStripMenuItem)

@@ -150,6 +150,7 @@ Partial Public Class cjXxkCombo
     Private Sub Xxk_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles Xxk_CMStrip.Closing
         ' The first highlighted item at close is taken as the pick; its name after the first three
         ' characters gives the number, e.g. "Xxk12" gives 12.
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oMenuItem As Object In sender.Items
             If oMenuItem.Selected Then
                 Dim oXxkMenuItem As ToolStripMenuItem = oMenuItem

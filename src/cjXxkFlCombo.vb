@@ -467,6 +467,7 @@ Partial Public Class cjXxkFlCombo
     Private Sub Xxk_Fl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles Xxk_Fl_CMStrip.Closing
         Dim lSeleExist As Boolean = False
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each Xxk_Fl_CMStripItem As Object In DirectCast(sender, claXxkCMStrip).Items
             ' Every item in this strip must be a ToolStripMenuItem, or the cast throws.
             ' zo_XxkItem is left on the item where the loop stops, and the Closed handler
@@ -548,6 +549,7 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub zo_XmFlCMStrip_tmp_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_XmFlCMStrip_tmp.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each zo_XmItem_tmp As Object In zo_XmFlCMStrip_tmp.Items
             If zo_XmItem_tmp.Selected Then
 
@@ -621,6 +623,7 @@ Partial Public Class cjXxkFlCombo
     ''' </summary>
     Protected Sub XmFl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XmFl_CMStrip.Closing
         Dim tmp As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each tmp In DirectCast(sender, claXmFlCMStrip).Items
             If tmp.Selected Then
 
@@ -660,6 +663,7 @@ Partial Public Class cjXxkFlCombo
     ''' </summary>
     Protected Sub WjFl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles WjFl_CMStrip.Closing
         Dim tmp As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each tmp In DirectCast(sender, modXxkCMStripCrea.claFlCMStrip).Items
             If tmp.Selected Then
                 If zl_SeleFl_tmp Then
@@ -1013,6 +1017,7 @@ Partial Public Class cjXxkFlCombo
     Private Sub XxkFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XxkFlCMStrip_dd.Closing
         Dim lSeleExist As Boolean = False
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each xxkfl_CMStrip_Item As Object In DirectCast(sender, claXxkCMStrip).Items
             If Not xxkfl_CMStrip_Item.Selected Then Continue For
 
@@ -1075,6 +1080,7 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub XmFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XmFlCMStrip_dd.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each xmfl_cmstrip_item_dd As Object In DirectCast(sender, claXmFlCMStrip).Items
             If xmfl_cmstrip_item_dd.Selected Then
 
@@ -1104,6 +1110,7 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub WjFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles WjFlCMStrip_dd.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each wjfl_cmstrip_item_dd As Object In DirectCast(sender, claFlCMStrip).Items
             If wjfl_cmstrip_item_dd.Selected Then
                 ' A drop on the category combo keeps the current base and takes the table from

@@ -218,6 +218,7 @@ Public Class cjXxkXmCombo : Inherits System.Windows.Forms.UserControl
         zo_XxkItem = Nothing
         ' Closing only records the choice. A struck-out library is linked in Closed, after this
         ' menu is gone, and its table menu is shown at the cursor.
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem In DirectCast(sender, claXxkCMStrip).Items
             If oItem.Selected Then
                 zo_XxkItem = oItem
@@ -281,6 +282,7 @@ Public Class cjXxkXmCombo : Inherits System.Windows.Forms.UserControl
         End If
     End Sub
     Private Sub zo_XmFlCMStrip_tmp_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_XmFlCMStrip_tmp.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem As Object In zo_XmFlCMStrip_tmp.Items
             If oItem.Selected Then
                 zo_XmItem = oItem
@@ -298,6 +300,7 @@ Public Class cjXxkXmCombo : Inherits System.Windows.Forms.UserControl
         Call z_OpenCMStrip(XmFl_CMStrip, CjComboBox1)
     End Sub
     Protected Sub XmFl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XmFl_CMStrip.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem As Object In XmFl_CMStrip.Items
             If oItem.Selected Then
                 zo_XmItem = oItem

@@ -569,6 +569,7 @@ Public Class forWebBrowsMdi
     Private Sub zo_RowDistanceStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_RowDistanceStrip.Closing
 
         Dim n As Integer = -1
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem As Object In CType(sender, Windows.Forms.ContextMenuStrip).Items
             If oItem.Selected Then
                 ' "单倍行距" maps to n = 0 (P tags become DIV). Any other item maps to 1 (DIV tags

@@ -851,6 +851,7 @@ Public Class forWj1bEdit
         Dim cSxzd As String = ""
 
         Dim oToolStripItem As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oToolStripItem In DirectCast(sender, ContextMenuStrip).Items
             If oToolStripItem.Selected Then
                 Dim oToolStripItem1 As Object

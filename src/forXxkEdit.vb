@@ -1146,6 +1146,7 @@ Public Class forXxkEdit
 
     Private Sub zo_ModXxkStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_ModXxkStrip.Closing
         Dim oMemb As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oMemb In CType(sender, ContextMenuStrip).Items
             ' Selection is read in Closing, while the items still show which one was chosen.
             If oMemb.Selected Then
