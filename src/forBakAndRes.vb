@@ -833,6 +833,7 @@ Public Class forBakAndRes
             arrRestLog_o = Nothing
 
         End If
+        oForCR.Dispose()
 
         Return arrRestLog_o
 
