@@ -1,7 +1,6 @@
 Imports System.Data.OleDb
 Imports dllLihe_cj
 Imports dllCommon_cj
-Imports cjLihe_cj
 Imports System.Data
 Imports StudFiles.modSearCondi
 

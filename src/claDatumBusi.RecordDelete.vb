@@ -3,7 +3,7 @@ Imports dllCommon_Cj
 
 Imports dllLihe_cj2
 
-Imports Microsoft.mshtml
+Imports mshtml
 
 
 Partial Public Class claDatumBusi

@@ -1,4 +1,3 @@
-Imports StudFiles.Enums
 Imports dllLihe_cj2
 Imports dllLihe_cj2.modGloba2
 Imports dllLihe_cj
@@ -20,7 +19,6 @@ Imports StudFiles.mod_NewFile_st
 Imports StudFiles.modFileProperty_st
 Imports dllLihe_cj.modGridPara_st
 Imports StudFiles.claDatumBusi
-Imports StudFiles.claDocumBusi_st
 Imports dllLihe_cj.modUniqueId
 Imports dllLihe_cj.modAutoValue
 
