@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 15: the main panel's library links, the data manager, search, saved searches, bookmarks, reminders and refresh,
+' The main panel's library links, the data manager, search, saved searches, bookmarks, reminders and refresh,
 ' through the main window and the forms as the program joins them, on the data set's student library (table 002).
-Public Class Issue15Tests
+Public Class DataManagerTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -127,7 +127,7 @@ Public Class Issue15Tests
 
     <Fact>
     Public Sub WordAttachmentsTextIsFoundByFullTextSearch()
-        ' Issue 11: a .docx attachment's text is indexed through the Word stand-in (claExtractTex) and 全文 finds it.
+        ' A .docx attachment's text is indexed through the Word stand-in (claExtractTex) and 全文 finds it.
         AddRecord("2024001", "张三", "")
         Dim cRqsj As String = AddRecord("2024002", "李四", "")("rqsj")
         Dim oDoc As New NPOI.XWPF.UserModel.XWPFDocument

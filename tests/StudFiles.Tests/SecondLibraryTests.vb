@@ -4,7 +4,7 @@ Imports dllLihe_cj
 Imports dllLihe_cj2
 
 ' The second maker's library as the program uses it: settings kept over a restart, the template folders, the exit choice.
-Public Class Issue5Tests
+Public Class SecondLibraryTests
     Inherits DataSetBase
 
     ''' <summary>The settings file claPubuni2 uses in this process (Application.ProductName there: the program's, or under

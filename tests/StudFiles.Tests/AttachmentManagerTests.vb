@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 22, 附件管理 (forLjwjManager) on the attachments of a record: 改名, 删除 and 移出 applied on 确认, 复制 out at once;
-' on the data set's student library and on a web library of the service stand-in (stubs/LiheService, as in Issue12Tests).
-Public Class Issue22Tests
+' 附件管理 (forLjwjManager) on the attachments of a record: 改名, 删除 and 移出 applied on 确认, 复制 out at once;
+' on the data set's student library and on a web library of the service stand-in (stubs/LiheService, as in WebServiceTests).
+Public Class AttachmentManagerTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -52,7 +52,7 @@ Public Class Issue22Tests
         If lWeb Then
             Dim cServed As String = zc_Root & "/served"
             modFileSystem.FileSysOperation(StudLib("xxklj"), cServed & "/lihe/lib1", Enums.DatumOperDetail.复制文件夹_all, True)
-            Dim cExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Issue22Tests).Assembly.Location), "LiheService.exe")
+            Dim cExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(AttachmentManagerTests).Assembly.Location), "LiheService.exe")
             zo_Service = Process.Start(New ProcessStartInfo(Process.GetCurrentProcess.MainModule.FileName, """" & cExe & """ " & zn_Port & " """ & cServed & """") With {
                                        .UseShellExecute = False, .RedirectStandardOutput = True})
             Assert.StartsWith("LiheService:", zo_Service.StandardOutput.ReadLine())

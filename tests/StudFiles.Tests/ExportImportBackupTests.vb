@@ -4,10 +4,10 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Export, import, backup and restore (jobs 24, 25, 35, 37): records with attachments of the data set's student library
+' Export, import, backup and restore: records with attachments of the data set's student library
 ' go out through forFilesOut's functions and come in through forFilesIn, backups through forBakAndRes. The dialogs
 ' these jobs show on the way (choices, confirmations, the progress window's last page) are answered as a user would.
-Public Class Issue17Tests
+Public Class ExportImportBackupTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -131,7 +131,7 @@ Public Class Issue17Tests
     End Function
 
     <Fact>
-    Public Sub Job24_LihePackageCarriesRecordsAndAttachmentsIntoAnotherLibrary()
+    Public Sub LihePackageCarriesRecordsAndAttachmentsIntoAnotherLibrary()
         Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
         Dim cPackage As String = zc_Root & "/学生.lihe"
         ' 输出文件 → Lihe压缩包, with attachments, moving the records out.
@@ -195,7 +195,7 @@ Public Class Issue17Tests
     End Function
 
     <Fact>
-    Public Sub Job24_CopyIntoLibraryAttachmentsToFolderAndExcelReport()
+    Public Sub CopyIntoLibraryAttachmentsToFolderAndExcelReport()
         Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
         claDatumBusi.ChangeTable(StudLib, "Update wj1_002 Set WJ1_C82='张同学' Where rqsj='" & aRqsj(0) & "'")
         Dim oLib2 As DataRowView = NewLibrary("新信息库")
@@ -251,7 +251,7 @@ Public Class Issue17Tests
     End Function
 
     <Fact>
-    Public Sub Job35_FullBackupWithAttachmentsRestoresIntoAnotherLibrary()
+    Public Sub FullBackupWithAttachmentsRestoresIntoAnotherLibrary()
         Dim aRqsj() As String = ImportFiles(StudLib, "张三", "李四")
         Dim cBackup As String = StudLib("xxklj").ToString & "_BackUp"
         ' 备份数据: 全部备份, 包括附件, to the proposed folder <library>_BackUp.
@@ -264,7 +264,7 @@ Public Class Issue17Tests
         Assert.True(Seen("操作完毕"), String.Join(vbLf, za_Seen))
         Assert.Contains("/Slwl_fj/Ljwj_002/" & aRqsj(0) & "/张三.txt", Entries(cBackup))
         Assert.Contains("/Slwl_wj.sdf", Entries(cBackup))
-        ' Issue 8: the data set, its libraries and the backup are nested folders, no name holds "\".
+        ' The data set, its libraries and the backup are nested folders, no name holds "\".
         Assert.Empty(IO.Directory.GetFileSystemEntries(zc_Root, "*", IO.SearchOption.AllDirectories).Where(Function(c) c.Contains("\")))
         Assert.Equal("<Sjjlj>/学生档案库_BackUp", claDatumBusi.GetJlScalar("Select bfklj From wj8 Where xxkbh=1").ToString)
         Assert.True(CDate(claDatumBusi.GetJlScalar("Select bfrq From wj8 Where xxkbh=1")) > #1/1/2000#)
@@ -297,7 +297,7 @@ Public Class Issue17Tests
     End Function
 
     <Fact>
-    Public Sub Job37_AutomaticBackupFollowsNewRecordsAndAttachments()
+    Public Sub AutomaticBackupFollowsNewRecordsAndAttachments()
         ImportFiles(StudLib, "张三")
         Dim cBackup As String = AutoBackupOn()
         ' A record added afterwards, with its attachment, is repeated in the backup at once.
@@ -325,7 +325,7 @@ Public Class Issue17Tests
     End Sub
 
     <Fact>
-    Public Sub Job25_ExcelSheetOfScoresBecomesChildRecords()
+    Public Sub ExcelSheetOfScoresBecomesChildRecords()
         Dim cRqsj As String = ImportFiles(StudLib, "张三")(0)
         ' The score table 903 below table 002, with the fields the Excel表 import fills (subject WJ1_C01, score WJ1_I02).
         Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {DataBase.Wj1CreateStr(Nothing, "903"),

@@ -5,7 +5,7 @@ Imports dllLihe_cj2
 
 ' The maker's core library as the program uses it: the record table made from a wj1b field list, unique keys, a library's
 ' store (DatumBusin) and the registration check (claZchm).
-Public Class Issue4Tests
+Public Class CoreLibraryTests
     Inherits DataSetBase
 
     Private Function AddRecord(ByVal cName As String) As DataRow

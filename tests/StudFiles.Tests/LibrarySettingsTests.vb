@@ -3,10 +3,10 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 14: the library wizard, the library, table, child-table, field and category settings, the data manager's
+' The library wizard, the library, table, child-table, field and category settings, the data manager's
 ' layout, the library report and the library tools, each driven through its form as a user drives it. The dialogs a
 ' step opens are answered here (a form of a known type by its own buttons, a message box with OK, its text kept).
-Public Class Issue14Tests
+Public Class LibrarySettingsTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -183,7 +183,7 @@ Public Class Issue14Tests
     Public Sub LayoutReachesTheDataManager()
         LinkToStudents()
         Using oMana As New forFileManager
-            ' The row of an earlier search, which the manager updates first (the first open without one is issue 15's).
+            ' The row of an earlier search, which the manager updates first (the first open without one is DataManagerTests').
             oMana.zo_SearRow = modSearCondi.CreaSearRow()
             oMana.zo_SearRow("uniquekey") = "--"
             oMana.Show()

@@ -4,7 +4,7 @@ Imports dllLihe_cj
 Imports dllLihe_cj2
 
 ' The program's start: MainMdiForm shown as My.Application shows it, on a data set named in DataConllSet.ini.
-Public Class Issue9Tests
+Public Class StartTests
     Inherits DataSetBase
 
     <Fact>
@@ -22,7 +22,7 @@ Public Class Issue9Tests
         ' reads wj8 itself. Settings the start and the exit write are put back afterwards.
         modDataConll.SaveDataConll("0", 0, New String(,) {{"数据集_1", zc_DataSet}}, 2)
         modGloba2.shaWJ8_v = Nothing
-        Dim cSettings As String = Issue5Tests.SettingsFile()
+        Dim cSettings As String = SecondLibraryTests.SettingsFile()
         Dim cWas As String = If(IO.File.Exists(cSettings), IO.File.ReadAllText(cSettings), Nothing)
         Try
             Using oMain As New MainMdiForm

@@ -27,9 +27,9 @@ Friend Module DialogAnswers
     End Function
 End Module
 
-' Issue 13: data sets and start password, data-set settings, switching data set, system settings, quick toolbar.
+' Data sets and start password, data-set settings, switching data set, system settings, quick toolbar.
 ' Settings go to a config folder of the test's own; DataConllSet.ini (beside the program, here the tests' folder) is removed.
-Public Class Issue13Tests
+Public Class DataSetSettingsTests
     Inherits DataSetBase
     Implements IDisposable
     Private ReadOnly zc_Config As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -168,7 +168,7 @@ Public Class Issue13Tests
         oForm.Close()
     End Sub
 
-    ' Issue 26: the switch declined, after a rename of the loaded set.
+    ' The switch declined, after a rename of the loaded set.
     <Fact>
     Public Sub DeclinedSwitchKeepsTheLoadedSetNamed()
         Dim cOther As String = zc_Root & "/DataGroup2"

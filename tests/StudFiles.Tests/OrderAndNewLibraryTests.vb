@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 23: 信息库设置 and the column layout keep an order moved by more than one place; a library made in the same
+' 信息库设置 and the column layout keep an order moved by more than one place; a library made in the same
 ' run keeps its name and 删除 takes its folder.
-Public Class Issue23Tests
+Public Class OrderAndNewLibraryTests
     Inherits DataSetBase
 
     <Fact>

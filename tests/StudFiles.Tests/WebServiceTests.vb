@@ -6,7 +6,7 @@ Imports dllLihe_cj2
 ' The maker's web service, here the stand-in stubs/LiheService on a free port of 127.0.0.1 serving a folder of the test:
 ' the update check (帮助 → 检查更新) and a library whose path is http://… . The program finds the service only through
 ' its settings: LiheUpdatePath.ini in the current folder, the library's path.
-Public Class Issue12Tests
+Public Class WebServiceTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -32,7 +32,7 @@ Public Class Issue12Tests
 
     ''' <summary>Starts the service on zn_Port over zc_Served; it is ready once it has said so.</summary>
     Private Sub StartService()
-        Dim cExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Issue12Tests).Assembly.Location), "LiheService.exe")
+        Dim cExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(WebServiceTests).Assembly.Location), "LiheService.exe")
         zo_Service = Process.Start(New ProcessStartInfo(Process.GetCurrentProcess.MainModule.FileName, """" & cExe & """ " & zn_Port & " """ & zc_Served & """") With {
                                    .UseShellExecute = False, .RedirectStandardOutput = True})
         Assert.StartsWith("LiheService:", zo_Service.StandardOutput.ReadLine())

@@ -3,10 +3,10 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 25: the library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
-' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). Issue 30: a payment's
-' student is picked from 学生档案库. Issue 34: 修改数据 of a 交费项目 shows its 数据表, and its items grids are a display.
-Public Class Issue25Tests
+' The library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
+' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). A payment's
+' student is picked from 学生档案库. 修改数据 of a 交费项目 shows its 数据表, and its items grids are a display.
+Public Class LibraryTemplateTests
     Inherits DataSetBase
 
     Public Sub New()

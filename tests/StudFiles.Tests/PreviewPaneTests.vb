@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 24: in the data manager the attachment pane shows, its buttons inside it, and a right click on the 分类 combo
+' In the data manager the attachment pane shows, its buttons inside it, and a right click on the 分类 combo
 ' leaves no list of the combo open over the dialog it opens.
-Public Class Issue24Tests
+Public Class PreviewPaneTests
     Inherits DataSetBase
 
     <Fact>

@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 16, the record jobs: new, edit, attachments, the row menu, remark editor, delete, batch change, drag-drop and
+' The record jobs: new, edit, attachments, the row menu, remark editor, delete, batch change, drag-drop and
 ' the child-table manager, through the program's forms on the data set's student library (table 002 学生档案).
-Public Class Issue16Tests
+Public Class RecordJobTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -77,7 +77,7 @@ Public Class Issue16Tests
     End Function
 
     <Fact>
-    Public Sub Job16_NewRecordIsSavedFromTheForm()
+    Public Sub NewRecordIsSavedFromTheForm()
         Dim cRqsj As String = NewRecord("张三")
         Dim oView As DataView = Records()
         Assert.Equal(1, oView.Count)
@@ -86,7 +86,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job17_EditedRecordIsSavedBack()
+    Public Sub EditedRecordIsSavedBack()
         NewRecord("李四")
         Using oMana As forFileMana_ = Manager(), oForm As New forFileProperty(oMana)
             oForm.Show()
@@ -97,7 +97,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job18_AttachmentManagerMovesFilesInAndRefusesQuotes()
+    Public Sub AttachmentManagerMovesFilesInAndRefusesQuotes()
         Dim cRqsj As String = NewRecord("孙七")
         Dim cGood As String = zc_Root & "/成绩.txt", cBad As String = zc_Root & "/it's.txt"
         IO.File.WriteAllText(cGood, "语文 88") : IO.File.WriteAllText(cBad, "x")
@@ -147,7 +147,7 @@ Public Class Issue16Tests
     End Function
 
     <Fact>
-    Public Sub Job19_RowMenuOpensAllAttachmentsAndNotesThem()
+    Public Sub RowMenuOpensAllAttachmentsAndNotesThem()
         Using oMana As forFileMana_ = Manager()
             Dim oRow As DataRow = OpenAllAttachments(oMana)
             For n As Integer = 1 To 20
@@ -161,7 +161,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job19_MailAddressWithNoDesktopOpenerOpensNothing()
+    Public Sub MailAddressWithNoDesktopOpenerOpensNothing()
         ' The row menu's mail item (claDatumBusi.OpenLjwj) where the desktop has no opener: no error, which under Mono
         ' would end the program (the main window's exit question).
         NewRecord("赵六")
@@ -175,7 +175,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job20_ChangedAttachmentIsWrittenBack()
+    Public Sub ChangedAttachmentIsWrittenBack()
         Using oMana As forFileMana_ = Manager()
             Dim oRow As DataRow = OpenAllAttachments(oMana)
             Dim cFile As String = claDatumBusi.GetLjwjJ(StudLib, "002", oRow("rqsj")) & "/b.txt"
@@ -190,7 +190,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job21_RemarkEditorSavesToRecordAndFile()
+    Public Sub RemarkEditorSavesToRecordAndFile()
         NewRecord("赵六")
         Using oMana As forFileMana_ = Manager(), oMdi As New forWebBrowsMdi
             ' 编辑备注 (forFileMana_.OpenWjzyEdit): the window, then the record's editor in it.
@@ -207,7 +207,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job21_EditorOfARecordFormClosesFromItsMenu()
+    Public Sub EditorOfARecordFormClosesFromItsMenu()
         ' The single-note editor a record form opens (for_NewFile.z_OpenWjzyEdit): 文件 → 关闭 → its note ends the dialog.
         NewRecord("赵六")
         Using oMdi As New forWebBrowsMdi(1)
@@ -223,7 +223,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job21_EditorOfTheManagerClosesItsLastNoteWithoutError()
+    Public Sub EditorOfTheManagerClosesItsLastNoteWithoutError()
         ' 编辑备注 of the data manager, then 文件 → 关闭 → the note: its window goes, and no error reaches the program
         ' (one would end it: the main window's exit question).
         NewRecord("赵六")
@@ -242,7 +242,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job21_NoteEditedFromARecordFormComesBackIntoIt()
+    Public Sub NoteEditedFromARecordFormComesBackIntoIt()
         ' 备注 of 新增数据 (for_NewFile.z_OpenWjzyEdit): change the note, 文件 → 关闭 → its item, 是 to saving it.
         Using oForm As New forFileNew(StudLib, "002", "")
             oForm.Show()
@@ -263,7 +263,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job22_DeleteFormMovesChosenRecordsToWasteBasket()
+    Public Sub DeleteFormMovesChosenRecordsToWasteBasket()
         ' forDeleteFile: 全部记录, 移入废纸篓, 确定 (and 确定 to its question) → modDeleteFile.z_DeleteFile.
         NewRecord("王五")
         Using oMana As forFileMana_ = Manager(), oForm As New forDeleteFile(oMana)
@@ -277,7 +277,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job23_BatchChangeSetsFieldOfAllRecords()
+    Public Sub BatchChangeSetsFieldOfAllRecords()
         NewRecord("甲") : NewRecord("乙")
         Using oMana As forFileMana_ = Manager(), oForm As New forSxBatch(oMana)
             oMana.CjWj1Grid1.DataSource = oMana.wj1View
@@ -301,7 +301,7 @@ Public Class Issue16Tests
     End Class
 
     <Fact>
-    Public Sub Job26_RowsDroppedOnACategoryAreRefiled()
+    Public Sub RowsDroppedOnACategoryAreRefiled()
         NewRecord("丙") : NewRecord("丁")
         Using oMana As New DataManager
             oMana.Wj8RowV = StudLib
@@ -331,7 +331,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job28_ChildManagerAddsRowsUnderItsRecord()
+    Public Sub ChildManagerAddsRowsUnderItsRecord()
         NewRecord("钱九")
         AddChildTable("901", "奖惩记录")
         Using oMana As forFileMana_ = Manager(), oChi As New forFileManaChi
@@ -359,7 +359,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job28_ChildManagerOfTheNextRecordClosesBackIntoTheForm()
+    Public Sub ChildManagerOfTheNextRecordClosesBackIntoTheForm()
         ' 新增数据 → 下一个 (是): the form's next record opens its child manager, which hands its rows back on close.
         AddChildTable("901", "奖惩记录")
         Using oForm As New forFileNew(StudLib, "002", "")
@@ -378,7 +378,7 @@ Public Class Issue16Tests
     End Sub
 
     <Fact>
-    Public Sub Job29_ClearEmptiesTheTestGenerationLog()
+    Public Sub ClearEmptiesTheTestGenerationLog()
         ' 清除记录 is offered in the child manager of a library for 其它 use, on its 试卷生成记录表 997.
         claDatumBusi.ChangeTable(StudLib, "Update wj6 Set purpose=0")
         NewRecord("吴十")

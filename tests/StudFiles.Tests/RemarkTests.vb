@@ -5,7 +5,7 @@ Imports dllLihe_cj2
 
 ' The record remark (wjzy, HTML) in the data manager's preview and in the remark editor, on the stand-in browser engine
 ' (MONO_BROWSER_ENGINE=webkit, set by tests/run).
-Public Class Issue10Tests
+Public Class RemarkTests
     Inherits DataSetBase
 
     Private Const conRemark As String = "<P>评语：<STRONG>优</STRONG></P><P>班主任&nbsp;王老师</P>"

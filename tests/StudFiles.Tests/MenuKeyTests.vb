@@ -3,8 +3,8 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 27: the arrow keys in the library's table menu and its category menu, opened from the main panel's label.
-Public Class Issue27Tests
+' The arrow keys in the library's table menu and its category menu, opened from the main panel's label.
+Public Class MenuKeyTests
     Inherits DataSetBase
 
     ''' <summary>A key pressed while the menu is open, as Mono's message loop hands it to the menu.</summary>

@@ -3,8 +3,8 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 18: help, registration (the licence check stays in force), about.
-Public Class Issue18Tests
+' Help, registration (the licence check stays in force), about.
+Public Class HelpRegistrationAboutTests
     Inherits DataSetBase
 
     <Fact>
