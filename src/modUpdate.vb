@@ -933,14 +933,14 @@ Public Class modUpdate
 
         cTbName = "wj2"
         cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(18) NOT NULL"
-        Dim bestp4 As Integer = claDatumBusi.ChangeJlTable(cSele)
+        Dim nRet As Integer = claDatumBusi.ChangeJlTable(cSele)
         cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl Set Default ''"
-        bestp4 = claDatumBusi.ChangeJlTable(cSele)
+        nRet = claDatumBusi.ChangeJlTable(cSele)
 
         cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN flsx nVarChar(18) NOT NULL"
-        bestp4 = claDatumBusi.ChangeJlTable(cSele)
+        nRet = claDatumBusi.ChangeJlTable(cSele)
         cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN flsx Set Default ''"
-        bestp4 = claDatumBusi.ChangeJlTable(cSele)
+        nRet = claDatumBusi.ChangeJlTable(cSele)
 
         For Each oWj8RowV In shaWJ8_v
             cTbName = "wj1_" & oWj8RowV("xxkbh").ToString
@@ -948,7 +948,7 @@ Public Class modUpdate
             '数据集中
             nReturn = claDatumBusi.ChangeJlTable(cSele)
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl Set Default ''"
-            bestp4 = claDatumBusi.ChangeJlTable(cSele)
+            nRet = claDatumBusi.ChangeJlTable(cSele)
         Next
 
         Return ""
@@ -964,17 +964,17 @@ Public Class modUpdate
         If oWj8RowV("DaType_n") = SjkTYpe.sqlServer Then
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(18) NOT NULL;" & _
                     " ALTER TABLE " & cTbName & " ALTER COLUMN flsx nVarChar(18) NOT NULL"
-            Dim bestp4 As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            Dim nRet As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
         Else
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(18) NOT NULL"
-            Dim bestp4 As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            Dim nRet As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl Set Default ''"
-            bestp4 = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            nRet = claDatumBusi.ChangeTable(oWj8RowV, cSele)
 
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN flsx nVarChar(18) NOT NULL"
-            bestp4 = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            nRet = claDatumBusi.ChangeTable(oWj8RowV, cSele)
             cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN flsx Set Default ''"
-            bestp4 = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            nRet = claDatumBusi.ChangeTable(oWj8RowV, cSele)
         End If
 
         '判断信息库表
@@ -991,16 +991,16 @@ Public Class modUpdate
                 cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(62) NOT NULL"
             Else
                 cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(62) NOT NULL"
-                Dim bestp3 As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+                Dim nRet2 As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
                 cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl Set Default ''"
             End If
-            Dim bestp4 As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
+            Dim nRet As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSele)
         Next
 
         Return ""
     End Function
     Public Shared Function AddSortZd() As Integer
-        Dim cSele, cZhi As String, bestp1, bestp2, bestp3 As Integer
+        Dim cSele, cZhi As String, nRet1, nRet2, nReturn As Integer
 
         cSele = "Select Top (1) xxkmc From wj8 Where PageRecNu_n>=0"
         cZhi = claDatumBusi.GetJlScalar(cSele)
@@ -1008,15 +1008,15 @@ Public Class modUpdate
             Return 0
         End If
         cSele = "ALTER TABLE wj8 Drop COLUMN Identity_n"
-        bestp2 = claDatumBusi.ChangeJlTable(cSele)
+        nRet2 = claDatumBusi.ChangeJlTable(cSele)
         cSele = "ALTER TABLE wj8 ADD PageRecNu_n Int DEFAULT 0 NOT NULL"
-        bestp1 = claDatumBusi.ChangeJlTable(cSele)
+        nRet1 = claDatumBusi.ChangeJlTable(cSele)
         cSele = "Update wj8 Set PageRecNu_n=100 Where (CHARINDEX('http', XXKLJ) = 1)"
-        bestp3 = claDatumBusi.ChangeJlTable(cSele)
+        nReturn = claDatumBusi.ChangeJlTable(cSele)
 
         cSele = "ALTER TABLE SearRecno ADD sortzd nVarChar(17) NOT NULL DEFAULT ''"
-        bestp3 = z_ChangeJl(cSele, "SearRecno", "sortzd", 0)
-        Return bestp3
+        nReturn = z_ChangeJl(cSele, "SearRecno", "sortzd", 0)
+        Return nReturn
     End Function
     Public Shared Function CreaWj1b_sq() As Boolean
         Dim cSele, cTbName, cZhi As String
@@ -1114,67 +1114,67 @@ Public Class modUpdate
         Return True
     End Function
     Public Shared Function CreaXm_sq(ByVal oWj8RowV As DataRowView) As Integer
-        Dim cSele, wymm As String, wyname As String, bestp1 As String, nReturn As Integer, cBmc, ccma As String
+        Dim cSele, cAccessMm As String, cYhName As String, cRet As String, nReturn As Integer, cBmc, ccma As String
         Dim cSqlCommand, cKey As String, cTopComm As String
-        wyname = oWj8RowV("YhName").Trim
-        wymm = oWj8RowV("AccessMm").Trim
+        cYhName = oWj8RowV("YhName").Trim
+        cAccessMm = oWj8RowV("AccessMm").Trim
         oWj8RowV("YhName") = "db-maintainer"
         oWj8RowV("AccessMm") = "<ACCESS_PASSWORD>"
-        bestp1 = CreaXxkLog(oWj8RowV)
-        If bestp1 > 0 Then
+        cRet = CreaXxkLog(oWj8RowV)
+        If cRet > 0 Then
         Else
-            z_CreaYhz1(oWj8RowV, wyname, wymm)
-            Return bestp1
+            z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
+            Return cRet
         End If
         cKey = "998"
         ccma = "Select bmc From wj5 Where bmc='" & cKey & "'"
         cSele = claDatumBusi.GetXmTbScalar(oWj8RowV, ccma)
         If cSele IsNot Nothing Then
-            z_CreaYhz1(oWj8RowV, wyname, wymm)
+            z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
             Return 0
         End If
-        Dim ndatumsjktypethree As SjkTYpe = oWj8RowV("DaType_n")
-        cTopComm = DatumDea_.GetTopSqlComm(ndatumsjktypethree, 1)
+        Dim nDaType As SjkTYpe = oWj8RowV("DaType_n")
+        cTopComm = DatumDea_.GetTopSqlComm(nDaType, 1)
         ccma = "Select " & cTopComm & " * From wj5 Order By xmsx "
-        Dim obestp7 As DataTable = claDatumBusi.GetXxkTable("wj5", oWj8RowV, ccma)
-        If obestp7 IsNot Nothing AndAlso obestp7.Rows.Count > 0 Then
+        Dim oWj5Table As DataTable = claDatumBusi.GetXxkTable("wj5", oWj8RowV, ccma)
+        If oWj5Table IsNot Nothing AndAlso oWj5Table.Rows.Count > 0 Then
         Else
-            z_CreaYhz1(oWj8RowV, wyname, wymm)
+            z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
             Return -1
         End If
-        Dim bestp5 As DataRow = obestp7.Rows(0)
-        cSele = bestp5("bmc").Trim
+        Dim oWj5Row As DataRow = oWj5Table.Rows(0)
+        cSele = oWj5Row("bmc").Trim
         cBmc = claDatumBusi.CopyXmTb(oWj8RowV, cSele, cKey)
-        bestp5("bmc") = cKey
-        bestp5("bxm") = "书签"
-        bestp5("xmsx") = 998
-        bestp5("bkey") = UniqueStr()
+        oWj5Row("bmc") = cKey
+        oWj5Row("bxm") = "书签"
+        oWj5Row("xmsx") = 998
+        oWj5Row("bkey") = UniqueStr()
         '这里相当于依据虚拟表添加记录，所以首记录必须全有值。
-        cSqlCommand = DataBase.InsertFdValExpe(bestp5, "")
+        cSqlCommand = DataBase.InsertFdValExpe(oWj5Row, "")
         ccma = "Insert Into wj5 " & cSqlCommand
         nReturn = claDatumBusi.ChangeTable(oWj8RowV, ccma)
         If nReturn > 0 Then
         Else
-            z_CreaYhz1(oWj8RowV, wyname, wymm)
+            z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
             Return 1
         End If
         ccma = "Select bmc, xmsx, bkey From wj5 Where bmc<>'001'" & " Order By xmsx DESC"
-        obestp7 = claDatumBusi.GetXxkTable("wj5", oWj8RowV, ccma)
-        If obestp7.Rows(0)("bmc").ToString().Trim = cKey Then
-            z_CreaYhz1(oWj8RowV, wyname, wymm)
+        oWj5Table = claDatumBusi.GetXxkTable("wj5", oWj8RowV, ccma)
+        If oWj5Table.Rows(0)("bmc").ToString().Trim = cKey Then
+            z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
             Return 1
         End If
-        Dim bXmsx As Integer = obestp7.Rows.Count
+        Dim bXmsx As Integer = oWj5Table.Rows.Count
         Dim bIndex As Integer
-        For bIndex = 0 To obestp7.Rows.Count - 1
-            If obestp7.Rows(bIndex)("bmc").ToString().Trim = cKey Then
+        For bIndex = 0 To oWj5Table.Rows.Count - 1
+            If oWj5Table.Rows(bIndex)("bmc").ToString().Trim = cKey Then
             Else
                 bXmsx = bXmsx - 1
-                ccma = "Update wj5 Set xmsx=" & bXmsx.ToString & " Where bkey='" & obestp7.Rows(bIndex)("bkey").ToString.Trim & "'"
+                ccma = "Update wj5 Set xmsx=" & bXmsx.ToString & " Where bkey='" & oWj5Table.Rows(bIndex)("bkey").ToString.Trim & "'"
                 claDatumBusi.ChangeTable(oWj8RowV, ccma)
             End If
         Next
-        z_CreaYhz1(oWj8RowV, wyname, wymm)
+        z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
         Return 1
     End Function
 
@@ -1224,10 +1224,10 @@ Public Class modUpdate
         Return nReturn
     End Function
     Public Shared Function AddFlfw_i(ByVal oWj8RowV As DataRowView) As Boolean
-        Dim cSele As String, wymm, wyname As String, nReturn As Integer
+        Dim cSele As String, cAccessMm, cYhName As String, nReturn As Integer
         Dim bReturn As Boolean = True
-        wyname = oWj8RowV("YhName").Trim
-        wymm = oWj8RowV("AccessMm").Trim
+        cYhName = oWj8RowV("YhName").Trim
+        cAccessMm = oWj8RowV("AccessMm").Trim
         oWj8RowV("YhName") = "db-maintainer"
         oWj8RowV("AccessMm") = "<ACCESS_PASSWORD>"
 
@@ -1238,31 +1238,31 @@ Public Class modUpdate
         Else
             bReturn = True
         End If
-        z_CreaYhz1(oWj8RowV, wyname, wymm)
+        z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
         Return bReturn
     End Function
     Public Shared Function UpdateXmqx(ByVal oWj8RowV As DataRowView) As Boolean
-        Dim wymm, wyname As String
-        Dim bestp1, bestp2 As String, bestp3 As SjkTYpe
+        Dim cAccessMm, cYhName As String
+        Dim cSqlComm, cTopComm As String, nDaType As SjkTYpe
         Dim nReturn As Integer
         Dim bReturn As Boolean = True
-        wyname = oWj8RowV("YhName").Trim
-        wymm = oWj8RowV("AccessMm").Trim
+        cYhName = oWj8RowV("YhName").Trim
+        cAccessMm = oWj8RowV("AccessMm").Trim
         oWj8RowV("YhName") = "db-maintainer"
         oWj8RowV("AccessMm") = "<ACCESS_PASSWORD>"
-        bestp3 = oWj8RowV("DaType_n")
-        bestp2 = DatumDea_.GetTopSqlComm(bestp3, 1)
-        bestp1 = "Select " & bestp2 & " Xmqx_i" & " From YhzFwqx" & " Order By Xmqx_i Desc"
-        nReturn = claDatumBusi.GetXmTbScalar(oWj8RowV, bestp1)
+        nDaType = oWj8RowV("DaType_n")
+        cTopComm = DatumDea_.GetTopSqlComm(nDaType, 1)
+        cSqlComm = "Select " & cTopComm & " Xmqx_i" & " From YhzFwqx" & " Order By Xmqx_i Desc"
+        nReturn = claDatumBusi.GetXmTbScalar(oWj8RowV, cSqlComm)
         If nReturn = 4 Then
-            bestp1 = "Update YhzFwqx Set Xmqx_i=Xmqx_i+1 Where Xmqx_i>=3"
-            Dim bestp4 As Integer = claDatumBusi.ChangeTable(oWj8RowV, bestp1)
-            If bestp4 > 0 Then
+            cSqlComm = "Update YhzFwqx Set Xmqx_i=Xmqx_i+1 Where Xmqx_i>=3"
+            Dim nRet As Integer = claDatumBusi.ChangeTable(oWj8RowV, cSqlComm)
+            If nRet > 0 Then
             Else
                 bReturn = False
             End If
         End If
-        z_CreaYhz1(oWj8RowV, wyname, wymm)
+        z_CreaYhz1(oWj8RowV, cYhName, cAccessMm)
         Return bReturn
     End Function
     Public Shared Function CreaWj8ConnState_n() As Integer
@@ -1272,10 +1272,10 @@ Public Class modUpdate
         Return nReturn
     End Function
     Public Shared Function CreaYhz(ByVal oWj8RowV As DataRowView) As Boolean
-        Dim yhzmmall As String, yhmmallcod() As String, wymm, zsmm As String
-        Dim bestp3 As DataTable
+        Dim cYhzName As String, yhmmallcod() As String, wymm, zsmm As String
+        Dim oWjmmTable As DataTable
         Dim cSele, cGroupId, cCurGroupId, cBm, cXxkbhCode, cBmc, cYhfw, cAccessmm, cMm, cMmNote, cm2On, cYhName As String
-        Dim zzdbh, nNameMm, nYhyno As Integer, sj As Long, cncancode() As String
+        Dim nYhzNo, nNameMm, nYhyno As Integer, sj As Long, cncancode() As String
         Dim nXxkQuan, nWjdj, nXmQx, nMmFull As Integer
         Dim ncodeindex As Integer = -1
         wymm = oWj8RowV("YhName").Trim
@@ -1284,12 +1284,12 @@ Public Class modUpdate
         oWj8RowV("AccessMm") = "<ACCESS_PASSWORD>"
 
         cSele = "Select * From YhzFwqx Where 1=2"
-        Dim bestp6 As DataTable = claDatumBusi.GetXxkTable("YhzFwqx", oWj8RowV, cSele)
-        If bestp6 IsNot Nothing Then
+        Dim oYhzFwqxTable As DataTable = claDatumBusi.GetXxkTable("YhzFwqx", oWj8RowV, cSele)
+        If oYhzFwqxTable IsNot Nothing Then
             '判断是否是老版本
-            If Not bestp6.Columns.Contains("zdfw_i") Then
+            If Not oYhzFwqxTable.Columns.Contains("zdfw_i") Then
                 ModiYhzFwqx(oWj8RowV)
-            ElseIf Not bestp6.Columns.Contains("fjgl_i") Then
+            ElseIf Not oYhzFwqxTable.Columns.Contains("fjgl_i") Then
                 ModiYhzFwqx2(oWj8RowV)
             End If
             z_CreaYhz1(oWj8RowV, wymm, zsmm)
@@ -1297,20 +1297,20 @@ Public Class modUpdate
         End If
 
         cSele = "Select * From WjYhfw Where 1=2"
-        Dim bestp7 As DataTable = claDatumBusi.GetXxkTable("WjYhfw", oWj8RowV, cSele)
-        If bestp7 Is Nothing Then
+        Dim oWjYhfwTable As DataTable = claDatumBusi.GetXxkTable("WjYhfw", oWj8RowV, cSele)
+        If oWjYhfwTable Is Nothing Then
             z_CreaYhz1(oWj8RowV, wymm, zsmm)
             Return False
         End If
         cGroupId = "Unlimited"
         cSele = DataBase.GetCreaTbStr("YhzCode")
         claDatumBusi.ChangeTable(oWj8RowV, cSele)
-        yhzmmall = "管理员组"
+        cYhzName = "管理员组"
         cMmNote = "是信息库固有的用户组，该组成员对本信息库具有‘完全’操作权限，不能变更权限或删除。"
         cCurGroupId = cGroupId
 
         cBm = "GroupName, GroupNote, GroupId"
-        cAccessmm = "'" & yhzmmall & "', '" & cMmNote & "', '" & cCurGroupId & "'"
+        cAccessmm = "'" & cYhzName & "', '" & cMmNote & "', '" & cCurGroupId & "'"
         cSele = "Insert into YhzCode (" & cBm & ") Values (" & cAccessmm & ")"
         claDatumBusi.ChangeTable(oWj8RowV, cSele)
 
@@ -1320,23 +1320,23 @@ Public Class modUpdate
         claDatumBusi.ChangeTable(oWj8RowV, cSele)
         '建立信息库用户代码-用户组代码对应表
         cSele = "Select * From Wj_mm"
-        bestp3 = claDatumBusi.GetXxkTable("Wj_mm", oWj8RowV, cSele)
-        ReDim yhmmallcod(bestp3.Rows.Count - 1)
-        ReDim cncancode(bestp3.Rows.Count - 1)
+        oWjmmTable = claDatumBusi.GetXxkTable("Wj_mm", oWj8RowV, cSele)
+        ReDim yhmmallcod(oWjmmTable.Rows.Count - 1)
+        ReDim cncancode(oWjmmTable.Rows.Count - 1)
         sj = namEnvironment.UniqueLong()
-        zzdbh = 0
+        nYhzNo = 0
         ncodeindex = -1
-        For Each cancode1 As DataRow In bestp3.Rows
+        For Each cancode1 As DataRow In oWjmmTable.Rows
             ncodeindex = ncodeindex + 1
             If cancode1("AccessQx").Trim = "完全" Then
                 cCurGroupId = cGroupId
             Else
-                zzdbh = zzdbh + 1
-                yhzmmall = "用户组_" & zzdbh.ToString
+                nYhzNo = nYhzNo + 1
+                cYhzName = "用户组_" & nYhzNo.ToString
                 cMmNote = ""
-                cCurGroupId = UniqueStr2(sj + zzdbh)
+                cCurGroupId = UniqueStr2(sj + nYhzNo)
                 cBm = "GroupName, GroupNote, GroupId"
-                cAccessmm = "'" & yhzmmall & "', '" & cMmNote & "', '" & cCurGroupId & "'"
+                cAccessmm = "'" & cYhzName & "', '" & cMmNote & "', '" & cCurGroupId & "'"
                 cSele = "Insert into YhzCode (" & cBm & ") Values (" & cAccessmm & ")"
                 claDatumBusi.ChangeTable(oWj8RowV, cSele)
             End If
@@ -1359,25 +1359,25 @@ Public Class modUpdate
             cncancode(ncodeindex) = cCurGroupId
         Next
         cSele = "Select * From WjYhfw"
-        Dim bestp8 As DataTable = claDatumBusi.GetXxkTable("WjYhfw", oWj8RowV, cSele)
-        If bestp8 IsNot Nothing Then
+        Dim oWjYhfwTable2 As DataTable = claDatumBusi.GetXxkTable("WjYhfw", oWj8RowV, cSele)
+        If oWjYhfwTable2 IsNot Nothing Then
             nMmFull = 0
             cMmNote = ""
-            zzdbh = 0
+            nYhzNo = 0
             cBm = "bmc, Yhfw_m, Zdfw_m, UniqueKey, GroupId, XmQx_i, WjdjAllow_i, Yhfw_i, Zdfw_i, Fjgl_i"
-            For Each bestp5 As DataRow In bestp8.Rows
-                cXxkbhCode = bestp5("xxkmm").Trim
+            For Each oRow As DataRow In oWjYhfwTable2.Rows
+                cXxkbhCode = oRow("xxkmm").Trim
                 ncodeindex = Array.IndexOf(yhmmallcod, cXxkbhCode)
                 If ncodeindex >= 0 Then
-                    cBmc = bestp5("bmc").Trim
-                    cYhfw = bestp5("Yhfw_m").Trim
-                    cm2On = bestp5("UniqueKey").Trim
+                    cBmc = oRow("bmc").Trim
+                    cYhfw = oRow("Yhfw_m").Trim
+                    cm2On = oRow("UniqueKey").Trim
                     cCurGroupId = cncancode(ncodeindex)
-                    nXmQx = bestp5("XmQx_i")
-                    nWjdj = bestp5("WjdjAllow_i")
-                    nXxkQuan = bestp5("Yhfw_i")
+                    nXmQx = oRow("XmQx_i")
+                    nWjdj = oRow("WjdjAllow_i")
+                    nXxkQuan = oRow("Yhfw_i")
                     cSele = "'" & z_SqlText(cBmc) & "', '" & z_SqlText(cYhfw) & "', '" & z_SqlText(cMmNote) & "', '" & z_SqlText(cm2On) & "', '" & z_SqlText(cCurGroupId) & "', " & nXmQx.ToString & _
-                            ", " & nWjdj.ToString & ", " & nXxkQuan.ToString & ", " & nMmFull.ToString & ", " & zzdbh.ToString
+                            ", " & nWjdj.ToString & ", " & nXxkQuan.ToString & ", " & nMmFull.ToString & ", " & nYhzNo.ToString
                     cSele = "Insert into YhzFwqx (" & cBm & ") Values (" & cSele & ")"
                     claDatumBusi.ChangeTable(oWj8RowV, cSele)
                 End If
@@ -1440,20 +1440,20 @@ Public Class modUpdate
         nReturn = z_ChangeJl(cSele, "wj8", "DaType_n", 0)
     End Sub
     Public Shared Function ModiWj1_Wjfl(ByVal oWj8RowV As DataRowView) As String
-        Dim cSele, cSxmc, bestp3 As String, nReturn As Integer
+        Dim cSele, cSxmc, cTbName As String, nReturn As Integer
         '信息库表
         cSele = "Select bmc From wj5"
-        Dim bestp2 As DataTable = claDatumBusi.GetXxkTable("wj5", oWj8RowV, cSele)
-        If bestp2 IsNot Nothing AndAlso bestp2.Rows.Count > 0 Then
+        Dim oWj5Table As DataTable = claDatumBusi.GetXxkTable("wj5", oWj8RowV, cSele)
+        If oWj5Table IsNot Nothing AndAlso oWj5Table.Rows.Count > 0 Then
         Else
             Return ""
         End If
 
-        For Each bestp4 As DataRow In bestp2.Rows
-            cSxmc = bestp4("bmc").Trim
-            bestp3 = "wj1_" & cSxmc
-            cSele = "ALTER TABLE " & bestp3 & " ALTER COLUMN wjfl nVarChar(29) NOT NULL"
-            nReturn = ChangField(oWj8RowV, cSele, bestp3, "wjfl", 29)
+        For Each oWj5Row As DataRow In oWj5Table.Rows
+            cSxmc = oWj5Row("bmc").Trim
+            cTbName = "wj1_" & cSxmc
+            cSele = "ALTER TABLE " & cTbName & " ALTER COLUMN wjfl nVarChar(29) NOT NULL"
+            nReturn = ChangField(oWj8RowV, cSele, cTbName, "wjfl", 29)
         Next
         Return ""
     End Function
