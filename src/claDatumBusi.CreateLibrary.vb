@@ -136,9 +136,9 @@ Partial Public Class claDatumBusi
    Private Shared Function CopyXxkSetTb_m(ByVal oWj8RowV_yb As DataRowView, ByVal ConnObj2 As SqlConnection, ByVal nFlag As Integer) As String
 
       Dim cReturn As String = "", cConnPara_yb As String
-      Dim cYbMm As String
+      Dim cTbName As String
       Dim cMm_da1 As String = z_GetXxkMM(oWj8RowV_yb)
-      Dim nPeople As Integer
+      Dim nRows As Integer
       Dim dataDs_yb As DataSet
       Dim tbData_yb As DataTable
 
@@ -147,9 +147,9 @@ Partial Public Class claDatumBusi
 
       Dim objDatumBusin_yb As New dllLihe_cj.DatumBusin.DatumBusin(nXxklj_yb.cUrlDatumFile)
       Dim cMm As String, tbSort As DataTable
-      Dim cMm2 As String
+      Dim cSqlComm As String
       Dim tbData3 As DataTable
-      Dim cMm3 As String
+      Dim cTbName2 As String
       Dim Dr As DataRow
 
       Try
@@ -159,98 +159,98 @@ Partial Public Class claDatumBusi
          ' refilled, so the copy does not add to existing rows.
          If nFlag >= 1 Then
             ''将使用者添加到本单位的信息库
-            cYbMm = "YhCode"
-            cMm = "Delete From " & cYbMm
+            cTbName = "YhCode"
+            cMm = "Delete From " & cTbName
             dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cMm)
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
-            If nPeople <= 0 Then
+            nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
+            If nRows <= 0 Then
                tbData_yb = Nothing
                cReturn = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
                GoTo err_Label
             End If
             ''将使用者添加到本单位的信息库
-            cYbMm = "YhzCode"
-            cMm = "Delete From " & cYbMm
+            cTbName = "YhzCode"
+            cMm = "Delete From " & cTbName
             dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cMm)
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+            nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
 
             ''将使用者添加到本单位的信息库 权限设置
-            cYbMm = "YhzFwqx"
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            cTbName = "YhzFwqx"
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+            nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
          End If
          ''wj1b 种类
-         cYbMm = "wj1b"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj1b"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
 
          ' Only a wj1b count of zero or less stops the copy. The counts for wj1d, wj2, wj6 and wj5
          ' are not checked. Tables copied before a failure stay in the new database.
-         If nPeople <= 0 Then
+         If nRows <= 0 Then
             tbData_yb = Nothing
             cReturn = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
             GoTo err_Label
          End If
          ''wj1d 目录
-         cYbMm = "wj1d"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj1d"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
          ''wj2 子系统
-         cYbMm = "wj2"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj2"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
          ''wj6 分类
-         cYbMm = "wj6"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj6"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbData_yb)
-         cYbMm = "wj5"
+         nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbData_yb)
+         cTbName = "wj5"
          tbData_yb = Nothing
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbSort = Nothing
          Else
             tbSort = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cYbMm, tbSort)
+         nRows = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, tbSort)
 
-         cMm3 = "wj1b"
+         cTbName2 = "wj1b"
          ' This loop reads wj1b from the new database, so wj1b must be copied before this point.
          ' Each wj5 row except bmc "998" gets the two statements built by Wj1CreateStr and
          ' Wj1c_CreateStr run against the new connection.
@@ -259,12 +259,12 @@ Partial Public Class claDatumBusi
             If cMm = "998" Then
                Continue For
             End If
-            cMm2 = "Select * From " & cMm3 & " Where bmc='" & Replace(cMm, "'", "''") & "'"
-            tbData3 = dllLihe_cj.DatumDea_m.GetTable(ConnObj2, cMm2, cMm3)
-            cMm2 = DataBase.Wj1CreateStr(tbData3, cMm)
-            dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cMm2)
-            cMm2 = dllLihe_cj.DataBase.Wj1c_CreateStr(cMm)
-            dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cMm2)
+            cSqlComm = "Select * From " & cTbName2 & " Where bmc='" & Replace(cMm, "'", "''") & "'"
+            tbData3 = dllLihe_cj.DatumDea_m.GetTable(ConnObj2, cSqlComm, cTbName2)
+            cSqlComm = DataBase.Wj1CreateStr(tbData3, cMm)
+            dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSqlComm)
+            cSqlComm = dllLihe_cj.DataBase.Wj1c_CreateStr(cMm)
+            dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSqlComm)
 
          Next
 
@@ -309,19 +309,19 @@ err_Label:
    Private Shared Function CopyXxkSetTb_s(ByVal oWj8RowV_yb As DataRowView, ByVal ConnObj2 As SqlCeConnection, ByVal nFlag As Integer) As String
 
       Dim cReturn As String = "", cConnPara_yb, cMm As String
-      Dim cYbMm As String
+      Dim cTbName As String
       Dim cMm_da1 As String = z_GetXxkMM(oWj8RowV_yb)
-      Dim nPeople As Integer
+      Dim nRows As Integer
       Dim dataDs_yb As DataSet
       Dim tbData_yb As DataTable
 
       Dim nXxklj_yb As struXxkLj = SplitXxkLj(oWj8RowV_yb)
       cConnPara_yb = XxkConnPara_jh(oWj8RowV_yb)
       Dim objDatumBusin_yb As New dllLihe_cj.DatumBusin.DatumBusin(nXxklj_yb.cUrlDatumFile)
-      Dim cMm2 As String
+      Dim cSqlComm As String
       Dim tbSort As DataTable
       Dim tbData3 As DataTable
-      Dim cMm3 As String
+      Dim cTbName2 As String
       Dim Dr As DataRow
 
       ' The progress note is posted before copying starts, so the user sees the step even if the
@@ -335,97 +335,97 @@ err_Label:
          ' refilled, so the copy does not add to existing rows.
          If nFlag >= 1 Then
             ''将使用者添加到本单位的信息库
-            cYbMm = "YhCode"
-            cMm = "Delete From " & cYbMm
+            cTbName = "YhCode"
+            cMm = "Delete From " & cTbName
             dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cMm)
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
-            If nPeople <= 0 Then
+            nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
+            If nRows <= 0 Then
                tbData_yb = Nothing
                cReturn = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
                GoTo err_Label
             End If
             ''将使用者添加到本单位的信息库
-            cYbMm = "YhzCode"
-            cMm = "Delete From " & cYbMm
+            cTbName = "YhzCode"
+            cMm = "Delete From " & cTbName
             dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cMm)
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+            nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
 
             ''将使用者添加到本单位的信息库 权限设置
-            cYbMm = "YhzFwqx"
-            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+            cTbName = "YhzFwqx"
+            dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
             If dataDs_yb Is Nothing Then
                tbData_yb = Nothing
             Else
                tbData_yb = dataDs_yb.Tables(0)
             End If
-            nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+            nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
          End If
          ''wj1b 种类
-         cYbMm = "wj1b"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj1b"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
          ' Only a wj1b count of zero or less stops the copy. The counts for wj1d, wj2, wj6 and wj5
          ' are not checked. Tables copied before a failure stay in the new database.
-         If nPeople <= 0 Then
+         If nRows <= 0 Then
             tbData_yb = Nothing
             cReturn = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
             GoTo err_Label
          End If
          ''wj1d 目录
-         cYbMm = "wj1d"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj1d"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
          ''wj2 子系统
-         cYbMm = "wj2"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj2"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
+         nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
          ''wj6 分类
-         cYbMm = "wj6"
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         cTbName = "wj6"
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbData_yb = Nothing
          Else
             tbData_yb = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbData_yb)
-         cYbMm = "wj5"
+         nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbData_yb)
+         cTbName = "wj5"
          tbData_yb = Nothing
-         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cYbMm)
+         dataDs_yb = objDatumBusin_yb.DatumDealAcce_ds(cMm_da1, cConnPara_yb, "", cTbName)
          If dataDs_yb Is Nothing Then
             tbSort = Nothing
          Else
             tbSort = dataDs_yb.Tables(0)
          End If
-         nPeople = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cYbMm, tbSort)
+         nRows = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, tbSort)
 
-         cMm3 = "wj1b"
+         cTbName2 = "wj1b"
          ' This loop reads wj1b from the new database, so wj1b must be copied before this point.
          ' Each wj5 row except bmc "998" gets the two statements built by Wj1CreateStr and
          ' Wj1c_CreateStr run against the new connection.
@@ -434,12 +434,12 @@ err_Label:
             If cMm = "998" Then
                Continue For
             End If
-            cMm2 = "Select * From " & cMm3 & " Where bmc='" & Replace(cMm, "'", "''") & "'"
-            tbData3 = dllLihe_cj.DatumDea_s.GetTable(ConnObj2, cMm2, cMm3)
-            cMm2 = DataBase.Wj1CreateStr(tbData3, cMm)
-            dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cMm2)
-            cMm2 = dllLihe_cj.DataBase.Wj1c_CreateStr(cMm)
-            dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cMm2)
+            cSqlComm = "Select * From " & cTbName2 & " Where bmc='" & Replace(cMm, "'", "''") & "'"
+            tbData3 = dllLihe_cj.DatumDea_s.GetTable(ConnObj2, cSqlComm, cTbName2)
+            cSqlComm = DataBase.Wj1CreateStr(tbData3, cMm)
+            dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSqlComm)
+            cSqlComm = dllLihe_cj.DataBase.Wj1c_CreateStr(cMm)
+            dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSqlComm)
 
          Next
 
