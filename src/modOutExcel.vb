@@ -18,16 +18,16 @@ Public Class modOutExcel
 		'		cFl_zdmc 分类字段名称，保存“报销码所对应的分类说明”
 		'顺便做特殊处理：将“Wj2.flsm_jh” 改造成“Wj2.flsm”(分类说明简化到最后一个横线之后)
 		'=====================================================================================
-		Dim tdt As DataTable = oDtView.Table, ixm_zdmc_dt As DataColumn
+		Dim oTable As DataTable = oDtView.Table, ixm_zdmc_dt As DataColumn
 		Dim cBmc_Array() As String = Nothing, cXm_Array() As String = Nothing, owj5view As DataView, lenthe As Integer, i As Integer
 		Dim owj5rowview As DataRowView, cSql As String
 		Dim vAux As modXxkCMStripCrea.claXmFlCMStrip = Nothing, owj2view As DataView
 		Dim ifl_zdmcDataColumn As DataColumn
 
 		If Not cXm_zdmc Is Nothing Then
-			If Not tdt.Columns.Contains(cXm_zdmc) Then
+			If Not oTable.Columns.Contains(cXm_zdmc) Then
 				ixm_zdmc_dt = New DataColumn(cXm_zdmc, GetType(String))
-				tdt.Columns.Add(ixm_zdmc_dt)
+				oTable.Columns.Add(ixm_zdmc_dt)
 			End If
 			If cBmc = "001" Then
 				'处理全部大题
@@ -58,9 +58,9 @@ Public Class modOutExcel
 
 		owj2view = Nothing
 		If Not cFl_zdmc Is Nothing Then
-			If Not tdt.Columns.Contains(cFl_zdmc) Then
+			If Not oTable.Columns.Contains(cFl_zdmc) Then
 				ifl_zdmcDataColumn = New DataColumn(cFl_zdmc, GetType(String))
-				tdt.Columns.Add(ifl_zdmcDataColumn)
+				oTable.Columns.Add(ifl_zdmcDataColumn)
 			End If
 			'构造：《试卷-分类-码》
 			vAux = modXxkCMStripAcce.GetXmFlCMStrip(nXxkbh)
@@ -145,8 +145,8 @@ Public Class modOutExcel
 		Lo_nBeginR = 0 : Lo_nBeginC = 0
 
 		'取得Excel对象
-		Dim free As New dllLihe_cj2.claExtractTex
-		Lo_objExlapp = free.z_GetSourceApp(Enums.FileType.Excel)
+		Dim oExtractTex As New dllLihe_cj2.claExtractTex
+		Lo_objExlapp = oExtractTex.z_GetSourceApp(Enums.FileType.Excel)
 		If Lo_objExlapp Is Nothing Then
 			MessageBox.Show("没有安装 Excel 软件，不能生成报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			modNoWaitMess.NoShow(oWaitMess)
@@ -268,8 +268,8 @@ Public Class modOutExcel
 		Lo_nBeginR = 0 : Lo_nBeginC = 0
 
 		'取得Excel对象
-		Dim free As New dllLihe_cj2.claExtractTex
-		Lo_objExlapp = free.z_GetSourceApp(Enums.FileType.Excel)
+		Dim oExtractTex As New dllLihe_cj2.claExtractTex
+		Lo_objExlapp = oExtractTex.z_GetSourceApp(Enums.FileType.Excel)
 		If Lo_objExlapp Is Nothing Then
 			MessageBox.Show("没有安装 Excel 软件，不能生成报表！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 			modNoWaitMess.NoShow(oWaitMess)
@@ -587,12 +587,12 @@ Public Class modOutExcel
 		Dim xh As Integer = 0 '当前记录序号(0开始)
 		Dim nCurXh As Integer = 4 '当前Excel写入行号，从第4行开始
 		Dim nWjzyXhStar As Integer = 0 '当前大文本记录中的‘文件字段’开始写入行序号
-		Dim lastacha As Integer = 10 '每增加10行，就向进程传一次
+		Dim nNextNote As Integer = 10 '每增加10行，就向进程传一次
 		Dim nSxZdmc_Count As Integer
 
 		'记录数
 		Dim nRowCount As Integer = oDtView1.Count - 1
-		Dim yyy As Integer
+		Dim nRow As Integer
 		Dim k As Integer
 		Dim oResDt As dllLihe_cj2.claExtractTex = Nothing
 		If Not cMc_wjzy Is Nothing AndAlso oDtView1.Table.Columns.Contains("wjzy") Then
@@ -611,11 +611,11 @@ Public Class modOutExcel
 		wjzySymbl = Chr(Lo_nBeginC + nSxZdmc_Count + Lo_nEndC + 64)
 		Dim rowView1 As DataRowView
 
-		For yyy = 0 To nRowCount
+		For nRow = 0 To nRowCount
 
 			Dim item As String
 
-			rowView1 = oDtView1.Item(yyy)
+			rowView1 = oDtView1.Item(nRow)
 
 			If Not cMc_wjzy Is Nothing Then
 				nCurRow = nCurRow + 1
@@ -635,9 +635,9 @@ Public Class modOutExcel
 			' nCurXh starts at 4 and is raised before writing, so data begins on row 5, below the
 			' title row.
 			nCurXh = nCurXh + 1
-			If nCurXh >= lastacha Then
-				Call ShowMess("正在生成Excel报表文件，行数 " & lastacha.ToString() & " ...", oWaitMess)
-				lastacha = lastacha + 10
+			If nCurXh >= nNextNote Then
+				Call ShowMess("正在生成Excel报表文件，行数 " & nNextNote.ToString() & " ...", oWaitMess)
+				nNextNote = nNextNote + 10
 			End If
 
 			For k = 0 To nSxZdmc_Count - 1 '获取“可能有效的列数”
@@ -713,7 +713,7 @@ Public Class modOutExcel
 
 				' After the last record no blank row or title block is added, so the sheet does
 				' not end on an empty title.
-				If yyy <> nRowCount Then
+				If nRow <> nRowCount Then
 
 					' One blank row is left after the block and the repeated titles go on the row
 					' after it. A block ending on row 7 puts its titles on row 9 and its next data
