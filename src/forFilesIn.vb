@@ -333,16 +333,16 @@ Public Class forFilesIn
         Dim lc_tbName As String, lc_nWj1b_c As String
         lc_tbName = "wj1_" & zc_Bmc
         lc_nWj1b_c = "wj1b"
-        Dim lc_Awjjy_y() As String
-        Dim gg As Integer
-        ReDim lc_Awjjy_y(1)
+        Dim lc_SqlComm() As String
+        Dim nIndex As Integer
+        ReDim lc_SqlComm(1)
         ' "Where 1=2" returns no rows but gives the column layout. The new rows are built into
         ' this empty table and then added in one call.
-        lc_Awjjy_y(gg) = "Select * From " & lc_tbName & " Where 1=2"
-        gg += 1
-        lc_Awjjy_y(gg) = "Select * From " & lc_nWj1b_c & " Where bmc='" & zc_Bmc & "'"
+        lc_SqlComm(nIndex) = "Select * From " & lc_tbName & " Where 1=2"
+        nIndex += 1
+        lc_SqlComm(nIndex) = "Select * From " & lc_nWj1b_c & " Where bmc='" & zc_Bmc & "'"
         Dim k_DataSet As DataSet
-        k_DataSet = claDatumBusi.GetDataSet(zo_Wj8RowV, lc_Awjjy_y)
+        k_DataSet = claDatumBusi.GetDataSet(zo_Wj8RowV, lc_SqlComm)
         If k_DataSet.Tables.Contains(lc_tbName) = False OrElse k_DataSet.Tables.Contains(lc_nWj1b_c) = False Then
             MessageBox.Show("不能连接数据源，可能是线路不通。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             modFileSystem.FileSysOperation(lc_UniPath, "", DatumOperDetail.删除文件夹, False)
@@ -1205,8 +1205,8 @@ Public Class forFilesIn
             lc_FjSxZdMChc = ""
         End If
 
-        Dim lc_1csc As String = "wj1_c01"
-        If Not k_dataTable1.Columns.Contains(lc_1csc) Then lc_1csc = ""
+        Dim lc_TitleZd As String = "wj1_c01"
+        If Not k_dataTable1.Columns.Contains(lc_TitleZd) Then lc_TitleZd = ""
 
         Dim lb_IsBMc_98 As Boolean = False
         Dim lc_FileDir As String
@@ -1347,8 +1347,8 @@ Public Class forFilesIn
                 If lc_WjccZd.Length > 0 Then
                     k_RowVar.Item(lc_WjccZd) = modLiheFunc.FilenamesToWjcc(lc_Wjcc)
                 End If
-                If lc_1csc.Length > 0 Then
-                    k_RowVar.Item(lc_1csc) = lc_FileTitle
+                If lc_TitleZd.Length > 0 Then
+                    k_RowVar.Item(lc_TitleZd) = lc_FileTitle
                 End If
             End If
         Next
@@ -1595,7 +1595,7 @@ Public Class forFilesIn
         lc_Line = sr.ReadLine()
         Dim lc_RowStr As String
         Dim lc_RowStr_index_go As String
-        Dim lc_ValOo As String
+        Dim lc_FieldVal As String
         Dim lc_Child As String
         Dim lL_TabFieldIndex As Integer
         Dim lL_w As Integer
@@ -1639,19 +1639,19 @@ Public Class forFilesIn
                         lL_TabFieldIndex = lc_RowStr_index_go.IndexOf(lc_0Tab)
 
                         If lL_TabFieldIndex >= 0 Then
-                            lc_ValOo = lc_RowStr_index_go.Substring(0, lL_TabFieldIndex).Trim
+                            lc_FieldVal = lc_RowStr_index_go.Substring(0, lL_TabFieldIndex).Trim
                             lc_RowStr_index_go = namStrings.GetFgfRight(lc_RowStr_index_go, lc_0Tab).TrimEnd()
                         Else
-                            lc_ValOo = lc_RowStr_index_go.Trim
+                            lc_FieldVal = lc_RowStr_index_go.Trim
                             lc_RowStr_index_go = ""
                         End If
                         lc_Child = ZdMc_arr(lL_w, 1)
                         If lc_Child.StartsWith("WJ1_C", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = lc_ValOo
+                            lC_InRow.Item(lc_Child) = lc_FieldVal
                         ElseIf lc_Child.StartsWith("WJ1_I", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = Val(lc_ValOo)
+                            lC_InRow.Item(lc_Child) = Val(lc_FieldVal)
                         ElseIf lc_Child.StartsWith("WJ1_T", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = dllCommon_cj.namDates.StrToDate(lc_ValOo, CDate(lC_InRow.Item(lc_Child)), 1)
+                            lC_InRow.Item(lc_Child) = dllCommon_cj.namDates.StrToDate(lc_FieldVal, CDate(lC_InRow.Item(lc_Child)), 1)
                         End If
                         If lc_RowStr_index_go.Length = 0 Then Exit For
                     Next
@@ -1784,14 +1784,14 @@ Public Class forFilesIn
             Dim k_InRow As DataRow = Nothing
             Dim lL_be_3 As Integer = System.Convert.ToInt32(numRowStart.Value)
             Dim lc_Wj1c_c() As String = Nothing, lC_wj1cc_no As Integer = 0
-            Dim k_is_b As Boolean = False
+            Dim k_HasKeyCell As Boolean = False
             Dim lL_uniRow As Integer
             For lL_uniRow = 0 To 99
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value Is Nothing OrElse _
                         l_Sheet.cells(lL_be_3, lL_uniRow + 1).value Is DBNull.Value Then Exit For
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value.ToString.Trim() = "" Then Exit For
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value.ToString.Trim() = "记录标识" Then
-                    k_is_b = True
+                    k_HasKeyCell = True
                     Exit For
                 End If
                 ReDim Preserve lc_Wj1c_c(lC_wj1cc_no)
@@ -1799,7 +1799,7 @@ Public Class forFilesIn
                 lC_wj1cc_no += 1
             Next
 
-            If k_is_b = False Then
+            If k_HasKeyCell = False Then
                 MessageBox.Show(cFile & Chr(13) & Chr(10) & "没有找到‘记录标识’单元，可能是起始行有误！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 l_Book.close(False, , )
                 l_Book = Nothing
@@ -1987,13 +1987,13 @@ Public Class forFilesIn
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub butMultSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butMultSel.Click
-        Dim nsls As DialogResult
+        Dim nDlgResult As DialogResult
         Dim lFlTreeview As forFlMult
         Dim Wj2View As DataView
         Wj2View = modXxkCMStripAcce.GetWj2View(CjXxk_FlCombo1.XmFl_CMStrip, zc_Bmc)
         lFlTreeview = New forFlMult(Wj2View, zc_Wjfl)
-        nsls = lFlTreeview.ShowDialog
-        If nsls = Windows.Forms.DialogResult.OK Then
+        nDlgResult = lFlTreeview.ShowDialog
+        If nDlgResult = Windows.Forms.DialogResult.OK Then
             Dim lc_WjflInfo As String()
             lc_WjflInfo = lFlTreeview.FlTreeMult.z_GetCheckedWjfl()
             '更改窗口 CjXxk_FlCombo 中的‘分类’下拉框的下标 0 处的内容，改为复选的分类
