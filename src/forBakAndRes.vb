@@ -949,7 +949,7 @@ Public Class forBakAndRes
         Dim cMc_Tab As String
         Dim cInfo As String = ""
         Dim oWj5V As DataView, oTbModi As DataTable
-        Dim rota As DataRow, nLine As Integer, nRecord As Integer
+        Dim oModiRow As DataRow, nLine As Integer, nRecord As Integer
         Dim i As Integer
 
 
@@ -1036,12 +1036,12 @@ Public Class forBakAndRes
                 ' is a row position in the query result. If copying fails at row 7, "7" is saved,
                 ' and the resume skips rows 0–6 and retries row 7.
                 nLine = -1
-                For Each rota In oTbModi.Rows
+                For Each oModiRow In oTbModi.Rows
                     nLine += 1
-                    If nLine >= nRecord AndAlso rota("filenames").ToString().Length > 0 Then
+                    If nLine >= nRecord AndAlso oModiRow("filenames").ToString().Length > 0 Then
 
-                        cFromMdf = cSrcFolder & "/" + rota("rqsj").Trim()
-                        cRqsj = rota("Rqsj").Trim
+                        cFromMdf = cSrcFolder & "/" + oModiRow("rqsj").Trim()
+                        cRqsj = oModiRow("Rqsj").Trim
                         cInfo = claDatumBusi.LocaltoLjwjJ(cFromMdf, oWj8RowV, cMc_Tab, cRqsj)
 
                         If cInfo <> "" Then
@@ -1203,20 +1203,20 @@ Public Class forBakAndRes
     End Sub
 
     Private Sub but2Browse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles but2Browse.Click
-        Dim ranlj As String
-        Dim dllg As FolderBrowserDialog
+        Dim cPath As String
+        Dim oFolderDialog As FolderBrowserDialog
 
-        dllg = New FolderBrowserDialog()
-        ranlj = Me.tex2Dire.Text.Trim()
+        oFolderDialog = New FolderBrowserDialog()
+        cPath = Me.tex2Dire.Text.Trim()
 
         ' The dialog starts at the typed path only when that folder exists.
-        If System.IO.Directory.Exists(ranlj) Then
-            dllg.SelectedPath = ranlj
+        If System.IO.Directory.Exists(cPath) Then
+            oFolderDialog.SelectedPath = cPath
         End If
 
-        dllg.ShowNewFolderButton = False
-        If dllg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Me.tex2Dire.Text = dllg.SelectedPath
+        oFolderDialog.ShowNewFolderButton = False
+        If oFolderDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Me.tex2Dire.Text = oFolderDialog.SelectedPath
         End If
 
     End Sub
