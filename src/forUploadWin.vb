@@ -400,8 +400,8 @@ Public Class forUploadWin
             End If
             Dim c_EndParams As String = "&t6=" & za_UploadByte.Length.ToString
             Dim c_UploadUrl = zc_SplidUrl_pre & c_Splid_param & c_EndParams
-            Dim Gwbd As Uri = New Uri(c_UploadUrl)
-            WebClient1.UploadDataAsync(Gwbd, za_UploadByte)
+            Dim oUploadUri As Uri = New Uri(c_UploadUrl)
+            WebClient1.UploadDataAsync(oUploadUri, za_UploadByte)
             ' The flag is set only after the async call starts, so closing the form asks for
             ' confirmation only while a piece is being sent.
             zl_isBusy = True

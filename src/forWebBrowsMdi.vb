@@ -810,16 +810,16 @@ Public Class forWebBrowsMdi
         If Updating Then Exit Sub
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-        Dim nfon As Integer
+        Dim nFontSize As Integer
 
         ' With nothing selected, HTML size 1 is applied.
         If TScomSize.SelectedItem Is Nothing Then
-            nfon = 1
+            nFontSize = 1
         Else
-            nfon = CType(TScomSize.SelectedItem, FontSize).Value
+            nFontSize = CType(TScomSize.SelectedItem, FontSize).Value
         End If
 
-        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontSize", False, nfon)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontSize", False, nFontSize)
         oForm.zo_WebBrowsEdit1.z_SetLineHeight()
 
     End Sub

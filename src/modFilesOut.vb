@@ -567,9 +567,9 @@ Public Class modFilesOut
         ' Only test libraries offer the question check. Its result also lists rows without 题.doc,
         ' so those rows are skipped as well, as the closing message states.
         If enXxPurpose = Enums.XxkPurpose.试题库 Then
-            Dim dfabc As DialogResult = MessageBox.Show("是否核查‘重复试题’，并取消添加‘重复试题’的记录。", _
+            Dim nDlgResult As DialogResult = MessageBox.Show("是否核查‘重复试题’，并取消添加‘重复试题’的记录。", _
                                       "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If dfabc = Windows.Forms.DialogResult.Yes Then
+            If nDlgResult = Windows.Forms.DialogResult.Yes Then
                 cAddNote = "    核查‘重复试题’…"
                 forThreadMdi.z_AddNote(cAddNote, True)
                 Dim cErrMess_ti As String = ""
