@@ -258,11 +258,11 @@ Public Class cjWebBrowsEdit
             Dim D_HtmlText_foot As String
             D_HtmlText_head = "<BODY>"
             D_HtmlText_foot = "</BODY>"
-            Dim ichword_head As Integer = D_HtmlText.IndexOf(D_HtmlText_head, StringComparison.CurrentCultureIgnoreCase)
-            Dim ichword_foot As Integer = D_HtmlText.IndexOf(D_HtmlText_foot, StringComparison.CurrentCultureIgnoreCase)
-            If ichword_head >= 0 AndAlso ichword_foot > ichword_head Then
-                ichword_head = ichword_head + D_HtmlText_head.Length
-                Return D_HtmlText.Substring(ichword_head, ichword_foot - ichword_head)
+            Dim nHeadAt As Integer = D_HtmlText.IndexOf(D_HtmlText_head, StringComparison.CurrentCultureIgnoreCase)
+            Dim nFootAt As Integer = D_HtmlText.IndexOf(D_HtmlText_foot, StringComparison.CurrentCultureIgnoreCase)
+            If nHeadAt >= 0 AndAlso nFootAt > nHeadAt Then
+                nHeadAt = nHeadAt + D_HtmlText_head.Length
+                Return D_HtmlText.Substring(nHeadAt, nFootAt - nHeadAt)
             End If
         End If
         Return ""
