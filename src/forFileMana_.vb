@@ -458,19 +458,19 @@ Partial Public Class forFileMana_
     End Sub
 
     Protected Sub CjWj1Grid1_Sorted(ByVal sender As Object, ByVal e As System.EventArgs) Handles CjWj1Grid1.Sorted
-        Dim cguids As String
+        Dim cBpxzd As String
 
         ' The sort is saved into bpxzd as field plus _ASC or _DES, and NewGridView uses it as the
         ' sort for later loads.
-        cguids = CjWj1Grid1.SortedColumn.DataPropertyName            '取排序列编码
+        cBpxzd = CjWj1Grid1.SortedColumn.DataPropertyName            '取排序列编码
         If CjWj1Grid1.SortOrder = SortOrder.Ascending Then
-            cguids &= "_ASC"
+            cBpxzd &= "_ASC"
         Else
-            cguids &= "_DES"
+            cBpxzd &= "_DES"
         End If
 
-        If wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bpxzd").Trim <> cguids Then
-            wj5RowV.Item("bpxzd") = cguids
+        If wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bpxzd").Trim <> cBpxzd Then
+            wj5RowV.Item("bpxzd") = cBpxzd
         End If
         ' -2 forces z_FrashPrev0 to refresh the previews for the row now at the current position.
         zn_RowPosition = -2
