@@ -790,14 +790,14 @@ GBIG_NEXT:
     Private Sub butCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCopy.Click
         butCopy.Enabled = False
 
-        Dim ui_str As String = UniqueStr()
+        Dim cRqsj_new As String = UniqueStr()
 
         ' The attachment folder is copied first under the new key. If that fails, no row is
         ' created.
         If wj1Row("filenames") <> "" Then
             Dim Loc_bmc As String = wj1Row("bmc").ToString.Trim
             Dim Loc_rqsj As String = wj1Row("rqsj").ToString.Trim
-            Dim por_Rtn As String = claDatumBusi.OperLjwjJ(wj8RowV, Loc_bmc, Loc_rqsj, wj8RowV, Loc_bmc, ui_str, DatumOperDetail.路径文件_文件夹, True)
+            Dim por_Rtn As String = claDatumBusi.OperLjwjJ(wj8RowV, Loc_bmc, Loc_rqsj, wj8RowV, Loc_bmc, cRqsj_new, DatumOperDetail.路径文件_文件夹, True)
             If por_Rtn <> "" Then
                 MessageBox.Show("复制‘附件文件夹’有误！" & vbCrLf & por_Rtn, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 butCopy.Enabled = True
@@ -808,12 +808,12 @@ GBIG_NEXT:
 
         Dim oTable As DataTable = Wj1BaseTable()
         Dim Yhname As String = wj8RowV("Yhname").Trim
-        Dim ui2 As DataRow = Wj1NewRow(oTable, Yhname)
+        Dim oNewWj1Row As DataRow = Wj1NewRow(oTable, Yhname)
         ' The copied row first takes the source key, which is then replaced by the new unique key.
-        RowDataCopy(ui2, wj1Row, "") ' 复制前提不是“碎片存储方式”下的行
-        ui2("rqsj") = ui_str
+        RowDataCopy(oNewWj1Row, wj1Row, "") ' 复制前提不是“碎片存储方式”下的行
+        oNewWj1Row("rqsj") = cRqsj_new
 
-        wj1Row = ui2
+        wj1Row = oNewWj1Row
         ' Makes the copy's values the Original version, so later change checks compare against the
         ' copy.
         wj1Row.AcceptChanges()
@@ -835,7 +835,7 @@ GBIG_NEXT:
         Dim lNewWj1Row As DataRow
         ' Rebinds to the manager's row for the new key when one exists, so further edits apply to
         ' that row.
-        lNewWj1Row = zo_forFileMana.z_GetRow(ui_str)
+        lNewWj1Row = zo_forFileMana.z_GetRow(cRqsj_new)
         If Not lNewWj1Row Is Nothing Then
             wj1Row = lNewWj1Row
         End If
