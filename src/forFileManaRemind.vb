@@ -9,9 +9,9 @@ Public Class forFileManaRemind
     Private zo_SetTable As DataTable
     Private Sub forFileManaRemind_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If zn_Opera = 1 AndAlso Not wj1View Is Nothing AndAlso wj1View.Count > 0 Then
-            Dim starr1 As String = "关闭‘近期信息窗’后，手动打开的方法是：" & vbNewLine & _
+            Dim cMess As String = "关闭‘近期信息窗’后，手动打开的方法是：" & vbNewLine & _
            "在‘帮助’下拉菜单中，选择‘近期信息窗’。"
-            modMsgBox.z_ShowMsgBox(20, starr1, True)
+            modMsgBox.z_ShowMsgBox(20, cMess, True)
         End If
         ' zn_Opera is Shared, so it is reset here so the next window does not inherit this mode.
         ' The value -1, set by z_OperErr, skips saving the date.
@@ -20,9 +20,9 @@ Public Class forFileManaRemind
             ' 1/1/1900 means no refresh finished in this session, so nothing is written and the
             ' saved start date stays as it was.
             If zt_Time <> #1/1/1900# Then
-                Dim star1(0 To 0) As String
-                star1(0) = DateToStr_s(zt_Time)
-                z_PutFileManaRemind(star1)
+                Dim arrTime(0 To 0) As String
+                arrTime(0) = DateToStr_s(zt_Time)
+                z_PutFileManaRemind(arrTime)
             End If
         End If
         ' The Activated handler sets this again, so it points at this window only while the window
@@ -56,9 +56,9 @@ Public Class forFileManaRemind
 
             ContextMenuStrip1.Items("XSYS").Enabled = False
             ContextMenuStrip1.Items("Batch").Enabled = False
-            Dim starr1 As String = z_AddPreViewCtrl()
-            If starr1 <> "" Then
-                z_OperErr(starr1)
+            Dim cMess As String = z_AddPreViewCtrl()
+            If cMess <> "" Then
+                z_OperErr(cMess)
                 Exit Sub
             End If
             Call zo_DhtmlBrowse.z_Load2(Me, cjDhtmlBrowse.enuPareForm.forFileMana_)
