@@ -249,12 +249,12 @@ Partial Public Class forXxkXd
         SpliXm.SplitterDistance = CInt(SpliXm.SplitterDistance * shaSysSizeLarge / 100)     '项目、
         SpliFl.SplitterDistance = CInt(SpliFl.SplitterDistance * shaSysSizeLarge / 100)     '信息分类 的 搜索按钮
         '设置项目按钮 并调整窗体高度
-        Dim popuP2 As Integer = SpliForm.Height - SpliForm.SplitterDistance '减数（popuX X>1）*SysSize/100=popuX-TempPopuI
-        Dim TempPopuI As Integer = CInt(popuP2 * (shaSysSizeLarge / 100 - 1))
+        Dim nBottomHeight As Integer = SpliForm.Height - SpliForm.SplitterDistance '减数（popuX X>1）*SysSize/100=popuX-TempPopuI
+        Dim TempPopuI As Integer = CInt(nBottomHeight * (shaSysSizeLarge / 100 - 1))
         SpliForm.SplitterDistance -= TempPopuI           '信息分类 下部 取消 搜索按钮等 应该有的高度
         '设置信息分类、信息搜索按钮 并调整窗体宽度
-        Dim popuP4 As Integer = SpliBottom.Width - SpliBottom.SplitterDistance
-        TempPopuI = CInt(popuP4 * (shaSysSizeLarge / 100 - 1))
+        Dim nBottomWidth As Integer = SpliBottom.Width - SpliBottom.SplitterDistance
+        TempPopuI = CInt(nBottomWidth * (shaSysSizeLarge / 100 - 1))
         SpliBottom.SplitterDistance -= TempPopuI           '信息分类 下部 取消 搜索按钮等 应该有的宽度
     End Sub
 #End Region
