@@ -382,39 +382,39 @@ Public Class forKeyFdGrid
 
         Dim i As Integer
         Dim na_zdmc_Len As Integer = Me.za_Zdmc.Length
-        Dim la_fldhotoversion(na_zdmc_Len - 1, 2) As String
+        Dim la_SxZdmc(na_zdmc_Len - 1, 2) As String
 
         For i = 0 To na_zdmc_Len - 1
             If Me.za_Zdmc(i).ToUpper = "WJ1_C81" Then
-                la_fldhotoversion(i, 0) = "学号"
-                la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 2) = "18"
+                la_SxZdmc(i, 0) = "学号"
+                la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 2) = "18"
             ElseIf Me.za_Zdmc(i).ToUpper = "WJ1_C82" Then
-                la_fldhotoversion(i, 0) = "姓名"
-                la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 2) = "20"
+                la_SxZdmc(i, 0) = "姓名"
+                la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 2) = "20"
             ElseIf Me.za_Zdmc(i).ToUpper = "WJ1_C83" Then
                 If Not Me.za_Purpose Is Nothing AndAlso Me.za_Purpose(0) = Enums.XxkPurpose.缴费记录 Then
-                    la_fldhotoversion(i, 0) = "交费项目"
-                    la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                    la_fldhotoversion(i, 2) = "39"
+                    la_SxZdmc(i, 0) = "交费项目"
+                    la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                    la_SxZdmc(i, 2) = "39"
                 Else
-                    la_fldhotoversion(i, 0) = "考试编号"
-                    la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                    la_fldhotoversion(i, 2) = "22"
+                    la_SxZdmc(i, 0) = "考试编号"
+                    la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                    la_SxZdmc(i, 2) = "22"
                 End If
             ElseIf Me.za_Zdmc(i).ToUpper = "WJ1_C84" Then
-                la_fldhotoversion(i, 0) = "考试科目"
-                la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 2) = "14"
+                la_SxZdmc(i, 0) = "考试科目"
+                la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 2) = "14"
             ElseIf Not Me.za_Purpose Is Nothing AndAlso Me.za_Purpose(0) = Enums.XxkPurpose.日期不同考试合并 AndAlso Me.za_Zdmc(i).ToUpper = "WJ1_T03" Then
-                la_fldhotoversion(i, 0) = "考试日期"
-                la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 2) = "18"
+                la_SxZdmc(i, 0) = "考试日期"
+                la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 2) = "18"
             Else
-                la_fldhotoversion(i, 0) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 1) = Me.za_Zdmc(i)
-                la_fldhotoversion(i, 2) = "39"
+                la_SxZdmc(i, 0) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 1) = Me.za_Zdmc(i)
+                la_SxZdmc(i, 2) = "39"
             End If
         Next
 
@@ -423,11 +423,11 @@ Public Class forKeyFdGrid
             Me.Width = 450
         ElseIf na_zdmc_Len = 2 AndAlso Me.za_Zdmc(1).ToUpper = "WJ1_T03" Then
             Me.Width = 342
-        ElseIf na_zdmc_Len = 1 AndAlso la_fldhotoversion(0, 2) <> "39" Then
-            la_fldhotoversion(0, 2) = "39" '某些配置的sqlserveCE数据库显示的数据乱码
+        ElseIf na_zdmc_Len = 1 AndAlso la_SxZdmc(0, 2) <> "39" Then
+            la_SxZdmc(0, 2) = "39" '某些配置的sqlserveCE数据库显示的数据乱码
         End If
 
-        Return dllLihe_cj.DataBase.z_CreaWj1bView(la_fldhotoversion)
+        Return dllLihe_cj.DataBase.z_CreaWj1bView(la_SxZdmc)
     End Function
 
     Private Function Wj1NewRow(ByVal cVal1 As String, ByVal cVal2 As String) As DataRow
