@@ -73,9 +73,9 @@ Partial Public Class claDatumBusi
             End If
             Return
         Else  ' 多个附件
-            Dim frmELIU As claLjwjCMStrip = New claLjwjCMStrip(oWj1Row, oWj8RowV, claPubunit.cjFontSize, arrFileName)
-            frmELIU.Show(New Point(Cursor.Position))
-            frmELIU.Focus()
+            Dim oLjwjCMStrip As claLjwjCMStrip = New claLjwjCMStrip(oWj1Row, oWj8RowV, claPubunit.cjFontSize, arrFileName)
+            oLjwjCMStrip.Show(New Point(Cursor.Position))
+            oLjwjCMStrip.Focus()
         End If
     End Sub
 
@@ -99,12 +99,12 @@ Partial Public Class claDatumBusi
         Dim lCanModify As Boolean = True
         ' Rights are checked only for web stores. Local stores are always modifiable.
         If struLj.cUrlDatumFile.Length > 0 Then
-            Dim qxxs As dllLihe_cj.Enums.XmAccessQx = modXxkCMStripAcce.GetXmQx(oWj8RowV("xxkbh"), oWj1Row.Item("bmc").ToString.Trim)
+            Dim enXmQx As dllLihe_cj.Enums.XmAccessQx = modXxkCMStripAcce.GetXmQx(oWj8RowV("xxkbh"), oWj1Row.Item("bmc").ToString.Trim)
             ' Depends on enum order: every level at or below No_readKey is read-only. Limited
             ' allows changes only when WJ1_C99 is blank or equals the row's yhname.
-            If qxxs <= dllLihe_cj.Enums.XmAccessQx.No_readKey Then
+            If enXmQx <= dllLihe_cj.Enums.XmAccessQx.No_readKey Then
                 lCanModify = False
-            ElseIf qxxs = dllLihe_cj.Enums.XmAccessQx.Limited AndAlso oWj1Row.Table.Columns.Contains("WJ1_C99") _
+            ElseIf enXmQx = dllLihe_cj.Enums.XmAccessQx.Limited AndAlso oWj1Row.Table.Columns.Contains("WJ1_C99") _
                     AndAlso oWj1Row.Item("WJ1_C99").trim <> "" AndAlso oWj1Row.Item("WJ1_C99").trim <> oWj8RowV("yhname").trim Then
                 lCanModify = False
             End If
