@@ -816,7 +816,7 @@ ChecSizeEnd:
 
         If oWj1RowV Is Nothing Then
             zo_DhtmlBrowse.z_init("")       ' 清空显示
-            If zn_XxkPurpose <> 20 Then
+            If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                 zo_DhtmlBrowse.z_FrashChiXmGrid(Nothing, "")   ' 步子项目浏览
             End If
             ' zo_wj1cTable must already exist, so z_wj1cCrea has to run before the first clear, as
@@ -832,7 +832,7 @@ ChecSizeEnd:
                     oWj1RowV.Item("wjzy") = z_GetWjzy(Wj8RowV, oWj1RowV.Item("bmc").ToString.Trim, oWj1RowV.Item("rqsj").ToString.Trim)       '从实体表获取记录
                 End If
 
-                If zn_XxkPurpose <> 20 AndAlso zc_ChiFieldList IsNot Nothing _
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 AndAlso zc_ChiFieldList IsNot Nothing _
                                                 AndAlso TypeOf (oWj1RowV.Item("Tmp_ChiXm")) Is DBNull Then
                     oWj1RowV.Item("Tmp_ChiXm") = zo_DhtmlBrowse.z_GetChiWj1View(Wj8RowV, wj5RowV.Item("bmc_c").Trim, _
                             oWj1RowV.Item("bmc").Trim, oWj1RowV.Item("rqsj").Trim, zc_ChiFieldList, zc_ChiSortFD_jh)       '添加子项记录内容
@@ -891,7 +891,7 @@ ChecSizeEnd:
                 zo_DhtmlBrowse.z_init("无预览权限！")       ' 清空显示
             Else
                 zo_DhtmlBrowse.z_init(oWj1RowV.Item("wjzy"))       ' 设置要浏览的正文
-                If zn_XxkPurpose <> 20 Then
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                     If oWj1RowV.Item("Tmp_ChiXm") IsNot DBNull.Value Then
                         Dim oChiXm As DataView = oWj1RowV.Item("Tmp_ChiXm")
                         zo_DhtmlBrowse.z_FrashChiXmGrid(oChiXm, zc_ChiSortFD_jh)      ' 刷新子项目浏览
@@ -1541,7 +1541,7 @@ DeleNext:
         If nFlag = 1 OrElse nFlag = 3 Then
             zo_DhtmlBrowse.z_init(oWj1Row.Item("wjzy"))       ' 设置要浏览的正文
         End If
-        If zn_XxkPurpose <> 20 Then
+        If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
             If nFlag = 2 OrElse nFlag = 3 Then
                 If Not (zc_ChiBxm Is Nothing) AndAlso oWj1Row.Item("Tmp_ChiXm") IsNot DBNull.Value Then
                     Dim oChiXmView As DataView = oWj1Row.Item("Tmp_ChiXm")
@@ -1607,7 +1607,7 @@ DeleNext:
                     z_ChiXmDel()
                     Return
                 End If
-                If zn_XxkPurpose <> 20 Then
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                     zo_DhtmlBrowse.z_TabPagesAdd(oWj1bView, oCh_wj5RowV.Item("bxm").Trim)
                 End If
                 ' z_FrashPreView loads child rows with these two values; z_ChiXmDel clears
