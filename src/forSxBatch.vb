@@ -261,7 +261,7 @@ Public Class forSxBatch
         If zc_ZdmcUpp = "ROWFCOLOR" Then
             panColor.Visible = True : CjWjdj1.Visible = False : PanThbds.Visible = False
 
-            If zo_forFileMana.wj5RowV.Item("XmQx_i") >= 4 Then
+            If zo_forFileMana.wj5RowV.Item("XmQx_i") >= Enums.XmAccessQx.更改 Then
                 If panColor.Enabled = False Then panColor.Enabled = True
             Else
                 If panColor.Enabled = True Then panColor.Enabled = False

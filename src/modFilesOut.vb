@@ -20,7 +20,7 @@ Public Class modFilesOut
         enXmqx1 = modXxkCMStripAcce.GetXmQx(nXxkbh1, cBmc)
         ' Users below enum value 4 are refused before the progress window opens, so 0 is returned
         ' with nothing to close.
-        If enXmqx1 < CType(4, Enums.XmAccessQx) Then
+        If enXmqx1 < Enums.XmAccessQx.更改 Then
             MessageBox.Show("当前用户对当前数据表中的数据没有‘输出Lihe压缩包’的操作权限！", _
                             "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return 0
