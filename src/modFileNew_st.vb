@@ -6,8 +6,8 @@ Public Class modFileNew_st
     ''' </summary>
     Public Shared Function z_ClearNext(ByVal oCtrl As System.Windows.Forms.Control) As Boolean
         Dim bRet As Boolean = True
-        If oCtrl.Name = "_CtrlNewFile81-82" OrElse oCtrl.Name = "_CtrlNewFile83-84" Then
-            If oCtrl.Name = "_CtrlNewFile81-82" Then
+        If oCtrl.Name = for_NewFile.con_Ctrl2TexBut1 OrElse oCtrl.Name = for_NewFile.con_Ctrl2TexBut2 Then
+            If oCtrl.Name = for_NewFile.con_Ctrl2TexBut1 Then
             End If
         Else
             bRet = False

@@ -36,7 +36,7 @@ Public Class modFileProperty_st
     Public Shared Function z_2TexChange(ByVal oFormFileProp As forFileProperty, ByVal oCtrl As Windows.Forms.Control) As String
         Dim cFields(,) As String = New String(1, 1) {}      '最后一个是值
         Dim cRet As String = ""
-        If oCtrl.Name = "_CtrlNewFile81-82" Then
+        If oCtrl.Name = for_NewFile.con_Ctrl2TexBut1 Then
             cFields(0, 0) = "WJ1_C81"
             cFields(1, 0) = "WJ1_C82"
             cFields(0, 1) = CType(CType(oCtrl, cj2TexBut).CjTextBox1, Windows.Forms.TextBox).Text.Trim

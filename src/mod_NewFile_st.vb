@@ -16,8 +16,8 @@ Public Class mod_NewFile_st
         Dim oCol As System.Windows.Forms.Control.ControlCollection = CType(oForm_NewFile.CjPanel1, Control).Controls
         ' Only the 83-84 item box takes the number; when the panel has no such box, nothing
         ' changes.
-        If oCol.ContainsKey("_CtrlNewFile83-84") Then
-            DirectCast(oCol("_CtrlNewFile83-84"), cj2TexBut).zn_Xxkbh = nXxkbh
+        If oCol.ContainsKey(for_NewFile.con_Ctrl2TexBut2) Then
+            DirectCast(oCol(for_NewFile.con_Ctrl2TexBut2), cj2TexBut).zn_Xxkbh = nXxkbh
         End If
     End Sub
 
@@ -27,7 +27,7 @@ Public Class mod_NewFile_st
     ''' </summary>
     Public Shared Function z_GetWjzyTitle(ByVal oCtrl As System.Windows.Forms.Control) As String
         Dim cRet As String = Nothing
-        If oCtrl.Name = "_CtrlNewFile81-82" OrElse oCtrl.Name = "_CtrlNewFile83-84" Then
+        If oCtrl.Name = for_NewFile.con_Ctrl2TexBut1 OrElse oCtrl.Name = for_NewFile.con_Ctrl2TexBut2 Then
             Dim temp As String = DirectCast(DirectCast(oCtrl, cj2TexBut).CjTextBox1, Windows.Forms.TextBox).Text.Trim
             If temp <> "" Then
                 If cRet Is Nothing Then
@@ -161,7 +161,7 @@ Public Class mod_NewFile_st
             If Not oSxStru Is Nothing Then
                 ' Controls already named "_CtrlNewFile..." keep their name. As that name has no
                 ' WJ1_ prefix, DelSxCtr_ks never removes them.
-                If CStr(oSxStru.Name).StartsWith("_CtrlNewFile") Then
+                If CStr(oSxStru.Name).StartsWith(for_NewFile.con_CtrlNewFile) Then
                 Else
                     oSxStru.Name = cSxzd
                 End If
@@ -248,7 +248,7 @@ Public Class mod_NewFile_st
                 cField = "WJ1_C81"
                 cFiled2 = "WJ1_C82"
                 nLen_ftext = 10
-                DirectCast(oCtrl, cj2TexBut).Name = "_CtrlNewFile81-82"
+                DirectCast(oCtrl, cj2TexBut).Name = for_NewFile.con_Ctrl2TexBut1
             Case Else
                 If enXxkPurpose = Enums.XxkPurpose.学生档案库 Then
                 nXxkbh = oForm_NewFile.wj8RowV("xxkbh")
@@ -260,7 +260,7 @@ Public Class mod_NewFile_st
                 cFiled2 = ""
                 nLen_ftext = 20
 
-                DirectCast(oCtrl, cj2TexBut).Name = "_CtrlNewFile83-84"
+                DirectCast(oCtrl, cj2TexBut).Name = for_NewFile.con_Ctrl2TexBut2
             Else
                 nXxkbh = oForm_NewFile.wj8RowV("xxkbh")
                 cBmc = "403"
@@ -271,7 +271,7 @@ Public Class mod_NewFile_st
                 cFiled2 = ""
                 nLen_ftext = 20
 
-                DirectCast(oCtrl, cj2TexBut).Name = "_CtrlNewFile83-84"
+                DirectCast(oCtrl, cj2TexBut).Name = for_NewFile.con_Ctrl2TexBut2
             End If
         End Select
 
@@ -287,7 +287,7 @@ Public Class mod_NewFile_st
         Dim oCj2txt As cj2TexBut = oCtrl
         ' Row i holds the field name in (i,0) and its value in (i,1).
         Dim cFields(,) As String = New String(1, 1) {}      '最后一个是值
-        If oCj2txt.Name = "_CtrlNewFile81-82" Then
+        If oCj2txt.Name = for_NewFile.con_Ctrl2TexBut1 Then
             cFields(0, 0) = "WJ1_C81"
             cFields(1, 0) = "WJ1_C82"
             cFields(0, 1) = CType(oCj2txt.CjTextBox1, Windows.Forms.TextBox).Text.Trim
