@@ -100,17 +100,17 @@ Public Class DataBase2
         Return oTbR
     End Function
     ''' <summary>
-    ''' The bounds (5, 3) are upper bounds, so this is 6 rows of 4 values. The codes are written as
-    ''' literals and match WJ1_Cbt, WJ1_Cly, WJ1_Ctx, WJ1_Inddj, WJ1_Ifs and WJ1_Iminute in Wj1_tk.
+    ''' The bounds (5, 3) are upper bounds, so this is 6 rows of 4 values. The codes are
+    ''' WJ1_Cbt, WJ1_Cly, WJ1_Ctx, WJ1_Inddj, WJ1_Ifs and WJ1_Iminute of Wj1_tk.
     ''' </summary>
     Public Shared Function z_CreaWj1bView_tk() As DataView
         Dim aSxZdmc(5, 3) As String
-        aSxZdmc(0, 0) = "标题" : aSxZdmc(0, 1) = "WJ1_C01" : aSxZdmc(0, 2) = "60" : aSxZdmc(0, 3) = "123"
-        aSxZdmc(1, 0) = "来源" : aSxZdmc(1, 1) = "WJ1_C02" : aSxZdmc(1, 2) = "60" : aSxZdmc(1, 3) = "123"
-        aSxZdmc(2, 0) = "题型" : aSxZdmc(2, 1) = "WJ1_Ctx" : aSxZdmc(2, 2) = "10" : aSxZdmc(2, 3) = "80"
-        aSxZdmc(3, 0) = "难度等级" : aSxZdmc(3, 1) = "WJ1_I02" : aSxZdmc(3, 2) = "0" : aSxZdmc(3, 3) = "80"
-        aSxZdmc(4, 0) = "分数" : aSxZdmc(4, 1) = "WJ1_I03" : aSxZdmc(4, 2) = "0" : aSxZdmc(4, 3) = "80"
-        aSxZdmc(5, 0) = "用时-分钟" : aSxZdmc(5, 1) = "WJ1_I04" : aSxZdmc(5, 2) = "0" : aSxZdmc(5, 3) = "80"
+        aSxZdmc(0, 0) = "标题" : aSxZdmc(0, 1) = Wj1_tk.WJ1_Cbt : aSxZdmc(0, 2) = "60" : aSxZdmc(0, 3) = "123"
+        aSxZdmc(1, 0) = "来源" : aSxZdmc(1, 1) = Wj1_tk.WJ1_Cly : aSxZdmc(1, 2) = "60" : aSxZdmc(1, 3) = "123"
+        aSxZdmc(2, 0) = "题型" : aSxZdmc(2, 1) = Wj1_tk.WJ1_Ctx : aSxZdmc(2, 2) = "10" : aSxZdmc(2, 3) = "80"
+        aSxZdmc(3, 0) = "难度等级" : aSxZdmc(3, 1) = Wj1_tk.WJ1_Inddj : aSxZdmc(3, 2) = "0" : aSxZdmc(3, 3) = "80"
+        aSxZdmc(4, 0) = "分数" : aSxZdmc(4, 1) = Wj1_tk.WJ1_Ifs : aSxZdmc(4, 2) = "0" : aSxZdmc(4, 3) = "80"
+        aSxZdmc(5, 0) = "用时-分钟" : aSxZdmc(5, 1) = Wj1_tk.WJ1_Iminute : aSxZdmc(5, 2) = "0" : aSxZdmc(5, 3) = "80"
         Return z_CreaWj1bView(aSxZdmc)
     End Function
     ''' <summary>
