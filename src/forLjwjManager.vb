@@ -229,30 +229,30 @@ Public Class forLjwjManager
         Me.zo_LjwjTable = New DataTable("Ljwj_Table")
 
         Dim oColumn1 As DataColumn
-        oColumn1 = New DataColumn("filename", GetType(String))
+        oColumn1 = New DataColumn(struLjwjFN.FileName, GetType(String))
         zo_LjwjTable.Columns.Add(oColumn1)
 
-        oColumn1 = New DataColumn("filesize", GetType(Integer))
+        oColumn1 = New DataColumn(struLjwjFN.FileSize, GetType(Integer))
         zo_LjwjTable.Columns.Add(oColumn1)
 
-        oColumn1 = New DataColumn("moditime", GetType(Date))
+        oColumn1 = New DataColumn(struLjwjFN.ModiTime, GetType(Date))
         zo_LjwjTable.Columns.Add(oColumn1)
 
         oColumn1 = New DataColumn("oldfname", GetType(String))
         zo_LjwjTable.Columns.Add(oColumn1)
 
-        oColumn1 = New DataColumn("sourcefile", GetType(String))
+        oColumn1 = New DataColumn(struLjwjFN.Sourcefile, GetType(String))
         zo_LjwjTable.Columns.Add(oColumn1)
 
-        oColumn1 = New DataColumn("state", GetType(Integer))
+        oColumn1 = New DataColumn(struLjwjFN.State, GetType(Integer))
         zo_LjwjTable.Columns.Add(oColumn1)
 
-        oColumn1 = New DataColumn("idkey", GetType(String))
+        oColumn1 = New DataColumn(struLjwjFN.IdKey, GetType(String))
         zo_LjwjTable.Columns.Add(oColumn1)
 
         ' idkey is the key that Delete and Move out use to find rows again after the grid
         ' selection changes.
-        zo_LjwjTable.PrimaryKey = New DataColumn() {zo_LjwjTable.Columns("idkey")}
+        zo_LjwjTable.PrimaryKey = New DataColumn() {zo_LjwjTable.Columns(struLjwjFN.IdKey)}
 
     End Sub
 
