@@ -39,12 +39,12 @@ Public Class modFileProperty_st
         If oCtrl.Name = for_NewFile.con_Ctrl2TexBut1 Then
             cFields(0, 0) = "WJ1_C81"
             cFields(1, 0) = "WJ1_C82"
-            cFields(0, 1) = CType(CType(oCtrl, cj2TexBut).CjTextBox1, Windows.Forms.TextBox).Text.Trim
-            cFields(1, 1) = CType(CType(oCtrl, cj2TexBut).CjTextBox2, Windows.Forms.TextBox).Text.Trim
+            cFields(0, 1) = CType(oCtrl, cj2TexBut).CjTextBox1.Text.Trim
+            cFields(1, 1) = CType(oCtrl, cj2TexBut).CjTextBox2.Text.Trim
         Else
             cFields = New String(0, 1) {}      '最后一个是值
             cFields(0, 0) = "WJ1_C83"
-            cFields(0, 1) = CType(CType(oCtrl, cj2TexBut).CjTextBox1, Windows.Forms.TextBox).Text.Trim
+            cFields(0, 1) = CType(oCtrl, cj2TexBut).CjTextBox1.Text.Trim
         End If
 
         For index As Integer = 0 To cFields.GetLength(0) - 1
