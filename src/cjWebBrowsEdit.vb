@@ -397,11 +397,9 @@ Public Class cjWebBrowsEdit
     ''' leaves the zoom as it was.
     ''' </summary>
     Private Sub z_FontRelaSize()
-        Dim nFlag As Object
         Dim OIE As Object
         Dim i As Object
         Try
-            nFlag = Nothing
             OIE = WebBrowser1.ActiveXInstance
             i = Nothing
             OIE.ExecWB(OLECMDID.OLECMDID_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, Nothing, i)
@@ -413,15 +411,13 @@ Public Class cjWebBrowsEdit
         End Try
     End Sub
     Private Sub z_FontPercent()
-        Dim nFlag As Object
         Dim OIE As Object
         Dim Zoom As Object
 
         Try
-            nFlag = Nothing
             OIE = WebBrowser1.ActiveXInstance
             Zoom = 125 '缩放倍数
-            OIE.ExecWB(Exec.OLECMDID_OPTICAL_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, 125, Nothing)
+            OIE.ExecWB(Exec.OLECMDID_OPTICAL_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, Zoom, Nothing)
             Exit Sub
         Catch ex As Exception
             MsgBox("Error:" & ex.Message, , "cjWebBrowsEdit.z_FontPercent")

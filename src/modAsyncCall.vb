@@ -141,6 +141,5 @@ Public Class modAsyncCall
         asyncDelg = CType(ar.AsyncState, modAsyncCall_Delg)
         ' EndInvoke completes the call started in ShowXxkLink.
         asyncDelg.EndInvoke(nShowXxkThreadId, ar)
-        Dim Zz As Integer = 0
     End Sub
 End Class

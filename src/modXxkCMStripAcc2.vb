@@ -17,7 +17,6 @@ Public Class modXxkCMStripAcc2
                     For Each objb As Object In nCMSProc.Items
                         If objb.GetType.ToString = GetType(ToolStripMenuItem).ToString Then
                             Dim mnuSubItem As ToolStripMenuItem = objb
-                            Dim struserid As String = mnuSubItem.Name.Substring(2)
                             If nFlag = 1 Then
                                 mnuSubItem.Enabled = False
                                 If mnuSubItem.DropDown IsNot Nothing AndAlso mnuSubItem.DropDownItems.Count > 0 Then
