@@ -111,7 +111,7 @@ Partial Public Class cjLabel_a
                 Dim jstj1 As ToolStripMenuItem = CType(MenuItem, ToolStripMenuItem)
                 ' Item names carry a two-character prefix. A name shorter than two characters
                 ' throws.
-                zc_Bmc = jstj1.Name.ToString.Substring(2)
+                zc_Bmc = jstj1.Name.Substring(2)
 
                 If jstj1.DropDown Is Nothing = False AndAlso jstj1.DropDownItems.Count > 0 Then '是flMenu
                     zo_WjFl_CMStrip = CType(CType(MenuItem, ToolStripMenuItem).DropDown, modXxkCMStripCrea.claFlCMStrip)

@@ -302,7 +302,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem IsNot Nothing Then
             ' Table and category item names carry a two-character prefix before the code. The
             ' category prefix is "FL", as the click handler rebuilds it.
-            Bmc = oXmItem.Name.ToString.Substring(2)
+            Bmc = oXmItem.Name.Substring(2)
             CjComboBox1.Items(0) = Me.z_Combo1Text(oXmItem.Text)
         End If
     End Sub
@@ -856,7 +856,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem Is Nothing Then
             cBmc = Me.Bmc
         Else
-            cBmc = oXmItem.Name.ToString.Substring(2)
+            cBmc = oXmItem.Name.Substring(2)
             If cXxkName = "" Then
                 cXxkName = oXmItem.Text.Trim
             Else
@@ -1267,7 +1267,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem Is Nothing Then
             cBmc = Me.Bmc
         Else
-            cBmc = oXmItem.Name.ToString.Substring(2)
+            cBmc = oXmItem.Name.Substring(2)
             If cXxkName = "" Then
                 cXxkName = oXmItem.Text.Trim
             Else

@@ -184,7 +184,7 @@ Public Class cjXxkXmCombo : Inherits System.Windows.Forms.UserControl
 
         If oXmItem IsNot Nothing Then
             ' The first two characters of the item name are a prefix; the rest is the table name.
-            Me.Bmc = oXmItem.Name.ToString.Substring(2)
+            Me.Bmc = oXmItem.Name.Substring(2)
             Me.CjComboBox1.Items(0) = z_Combo1Text(oXmItem.Text)
         End If
     End Sub

@@ -60,10 +60,10 @@ Public Class cjXmCombo
                         GetType(System.Windows.Forms.ToolStripMenuItem). _
                         ToString Then
                     oMenuItem = obj
-                    If oMenuItem.Name.ToString.Length >= 2 Then
+                    If oMenuItem.Name.Length >= 2 Then
                         ' The entry code is the menu item name after its first two characters; the
                         ' length check keeps Substring(2) from throwing on shorter names.
-                        If oMenuItem.Name.ToString.Substring(2) = "001" Then
+                        If oMenuItem.Name.Substring(2) = "001" Then
                             ' Set zl_001Enabled before calling z_Load; entry 001 ignores nFlag.
                             oMenuItem.Enabled = Me.zl_001Enabled
                         Else
@@ -74,10 +74,10 @@ Public Class cjXmCombo
                         ' With an empty cBmc the first enabled entry wins, because cBmc is then
                         ' set and later entries must match it.
                         If cBmc.Length = 0 OrElse _
-                                oMenuItem.Name.ToString.Substring(2) = cBmc Then
+                                oMenuItem.Name.Substring(2) = cBmc Then
                             If oMenuItem.Enabled Then
                                 If cBmc.Length = 0 Then
-                                    cBmc = oMenuItem.Name.ToString.Substring(2)
+                                    cBmc = oMenuItem.Name.Substring(2)
                                 End If
                                 Me.zc_Bmc = cBmc
                                 Me.CjComboBox1.Items(0) = _
