@@ -1045,8 +1045,8 @@ Partial Public Class cjXxkFlCombo
                                 If Not wjfl_XmFl_CMStrip_Item.Selected Then Continue For
 
                                 Dim zo_WjflItem As ToolStripMenuItem = wjfl_XmFl_CMStrip_Item
-                                zc_Bmc_dd = zo_XmItem.Name.ToString.Substring(2)
-                                zc_Wjfl_dd = zo_WjflItem.Name.ToString.Substring(2)
+                                zc_Bmc_dd = zo_XmItem.Name.Substring(2)
+                                zc_Wjfl_dd = zo_WjflItem.Name.Substring(2)
                                 zl_Select_dd = True
 
                                 lSeleExist = True
@@ -1090,7 +1090,7 @@ Partial Public Class cjXxkFlCombo
                     For Each wjfl_XmFl_CMStrip_Item In zo_XmItem.DropDownItems
                         If wjfl_XmFl_CMStrip_Item.Selected Then
                             zn_Xxkbh_dd = XmFlCMStrip_dd.zn_xxkbh
-                            zc_Bmc_dd = zo_XmItem.Name.ToString.Substring(2)
+                            zc_Bmc_dd = zo_XmItem.Name.Substring(2)
                             zc_Wjfl_dd = wjfl_XmFl_CMStrip_Item.name.ToString.Substring(2)
 
                             zl_Select_dd = True
