@@ -258,11 +258,11 @@ Public Class cjWebBrowsEdit
             Dim D_HtmlText_foot As String
             D_HtmlText_head = "<BODY>"
             D_HtmlText_foot = "</BODY>"
-            Dim ichword_head As Integer = D_HtmlText.IndexOf(D_HtmlText_head, StringComparison.CurrentCultureIgnoreCase)
-            Dim ichword_foot As Integer = D_HtmlText.IndexOf(D_HtmlText_foot, StringComparison.CurrentCultureIgnoreCase)
-            If ichword_head >= 0 AndAlso ichword_foot > ichword_head Then
-                ichword_head = ichword_head + D_HtmlText_head.Length
-                Return D_HtmlText.Substring(ichword_head, ichword_foot - ichword_head)
+            Dim nHeadAt As Integer = D_HtmlText.IndexOf(D_HtmlText_head, StringComparison.CurrentCultureIgnoreCase)
+            Dim nFootAt As Integer = D_HtmlText.IndexOf(D_HtmlText_foot, StringComparison.CurrentCultureIgnoreCase)
+            If nHeadAt >= 0 AndAlso nFootAt > nHeadAt Then
+                nHeadAt = nHeadAt + D_HtmlText_head.Length
+                Return D_HtmlText.Substring(nHeadAt, nFootAt - nHeadAt)
             End If
         End If
         Return ""
@@ -336,6 +336,8 @@ Public Class cjWebBrowsEdit
         ' attached to it.
         WebBrowser1.DocumentText = String.Empty
         Application.DoEvents()
+        RemoveHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+        RemoveHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
         AddHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
         AddHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
         Mono.WebKit.WebDom.ExecCommand(WebBrowser1, "LiveResize", False, Nothing)  '编辑时调整图片
@@ -359,6 +361,12 @@ Public Class cjWebBrowsEdit
     End Sub
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, _
         ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        If WebBrowser1.Document IsNot Nothing Then
+            RemoveHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+            RemoveHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
+            AddHandler WebBrowser1.Document.MouseDown, AddressOf WebBrowser1_DocumentMouseDown
+            AddHandler WebBrowser1.Document.Focusing, AddressOf WebBrowser1_DocumentFocusing
+        End If
     End Sub
     Private Sub WebBrowser1_PreviewKeyDown(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs) Handles WebBrowser1.PreviewKeyDown
         If e.IsInputKey = True Then Exit Sub
@@ -389,11 +397,9 @@ Public Class cjWebBrowsEdit
     ''' leaves the zoom as it was.
     ''' </summary>
     Private Sub z_FontRelaSize()
-        Dim nFlag As Object
         Dim OIE As Object
         Dim i As Object
         Try
-            nFlag = Nothing
             OIE = WebBrowser1.ActiveXInstance
             i = Nothing
             OIE.ExecWB(OLECMDID.OLECMDID_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, Nothing, i)
@@ -405,15 +411,13 @@ Public Class cjWebBrowsEdit
         End Try
     End Sub
     Private Sub z_FontPercent()
-        Dim nFlag As Object
         Dim OIE As Object
         Dim Zoom As Object
 
         Try
-            nFlag = Nothing
             OIE = WebBrowser1.ActiveXInstance
             Zoom = 125 '缩放倍数
-            OIE.ExecWB(Exec.OLECMDID_OPTICAL_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, 125, Nothing)
+            OIE.ExecWB(Exec.OLECMDID_OPTICAL_ZOOM, ExecOpt.OLECMDEXECOPT_DONTPROMPTUSER, Zoom, Nothing)
             Exit Sub
         Catch ex As Exception
             MsgBox("Error:" & ex.Message, , "cjWebBrowsEdit.z_FontPercent")

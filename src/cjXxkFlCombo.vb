@@ -302,7 +302,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem IsNot Nothing Then
             ' Table and category item names carry a two-character prefix before the code. The
             ' category prefix is "FL", as the click handler rebuilds it.
-            Bmc = oXmItem.Name.ToString.Substring(2)
+            Bmc = oXmItem.Name.Substring(2)
             CjComboBox1.Items(0) = Me.z_Combo1Text(oXmItem.Text)
         End If
     End Sub
@@ -467,6 +467,7 @@ Partial Public Class cjXxkFlCombo
     Private Sub Xxk_Fl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles Xxk_Fl_CMStrip.Closing
         Dim lSeleExist As Boolean = False
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each Xxk_Fl_CMStripItem As Object In DirectCast(sender, claXxkCMStrip).Items
             ' Every item in this strip must be a ToolStripMenuItem, or the cast throws.
             ' zo_XxkItem is left on the item where the loop stops, and the Closed handler
@@ -548,6 +549,7 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub zo_XmFlCMStrip_tmp_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_XmFlCMStrip_tmp.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each zo_XmItem_tmp As Object In zo_XmFlCMStrip_tmp.Items
             If zo_XmItem_tmp.Selected Then
 
@@ -621,6 +623,7 @@ Partial Public Class cjXxkFlCombo
     ''' </summary>
     Protected Sub XmFl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XmFl_CMStrip.Closing
         Dim tmp As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each tmp In DirectCast(sender, claXmFlCMStrip).Items
             If tmp.Selected Then
 
@@ -660,6 +663,7 @@ Partial Public Class cjXxkFlCombo
     ''' </summary>
     Protected Sub WjFl_CMStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles WjFl_CMStrip.Closing
         Dim tmp As Object
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each tmp In DirectCast(sender, modXxkCMStripCrea.claFlCMStrip).Items
             If tmp.Selected Then
                 If zl_SeleFl_tmp Then
@@ -852,7 +856,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem Is Nothing Then
             cBmc = Me.Bmc
         Else
-            cBmc = oXmItem.Name.ToString.Substring(2)
+            cBmc = oXmItem.Name.Substring(2)
             If cXxkName = "" Then
                 cXxkName = oXmItem.Text.Trim
             Else
@@ -1013,6 +1017,7 @@ Partial Public Class cjXxkFlCombo
     Private Sub XxkFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XxkFlCMStrip_dd.Closing
         Dim lSeleExist As Boolean = False
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each xxkfl_CMStrip_Item As Object In DirectCast(sender, claXxkCMStrip).Items
             If Not xxkfl_CMStrip_Item.Selected Then Continue For
 
@@ -1040,8 +1045,8 @@ Partial Public Class cjXxkFlCombo
                                 If Not wjfl_XmFl_CMStrip_Item.Selected Then Continue For
 
                                 Dim zo_WjflItem As ToolStripMenuItem = wjfl_XmFl_CMStrip_Item
-                                zc_Bmc_dd = zo_XmItem.Name.ToString.Substring(2)
-                                zc_Wjfl_dd = zo_WjflItem.Name.ToString.Substring(2)
+                                zc_Bmc_dd = zo_XmItem.Name.Substring(2)
+                                zc_Wjfl_dd = zo_WjflItem.Name.Substring(2)
                                 zl_Select_dd = True
 
                                 lSeleExist = True
@@ -1075,6 +1080,7 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub XmFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles XmFlCMStrip_dd.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each xmfl_cmstrip_item_dd As Object In DirectCast(sender, claXmFlCMStrip).Items
             If xmfl_cmstrip_item_dd.Selected Then
 
@@ -1084,7 +1090,7 @@ Partial Public Class cjXxkFlCombo
                     For Each wjfl_XmFl_CMStrip_Item In zo_XmItem.DropDownItems
                         If wjfl_XmFl_CMStrip_Item.Selected Then
                             zn_Xxkbh_dd = XmFlCMStrip_dd.zn_xxkbh
-                            zc_Bmc_dd = zo_XmItem.Name.ToString.Substring(2)
+                            zc_Bmc_dd = zo_XmItem.Name.Substring(2)
                             zc_Wjfl_dd = wjfl_XmFl_CMStrip_Item.name.ToString.Substring(2)
 
                             zl_Select_dd = True
@@ -1104,11 +1110,14 @@ Partial Public Class cjXxkFlCombo
     End Sub
 
     Private Sub WjFlCMStrip_dd_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles WjFlCMStrip_dd.Closing
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each wjfl_cmstrip_item_dd As Object In DirectCast(sender, claFlCMStrip).Items
             If wjfl_cmstrip_item_dd.Selected Then
                 ' A drop on the category combo keeps the current base and takes the table from
                 ' the strip.
-                zn_Xxkbh_dd = Xxkbh
+                If Not zl_Select_dd Then
+                    zn_Xxkbh_dd = Xxkbh
+                End If
                 zc_Bmc_dd = WjFlCMStrip_dd.zc_bmc
                 zc_Wjfl_dd = wjfl_cmstrip_item_dd.name.ToString.Substring(2)
                 zl_Select_dd = True
@@ -1258,7 +1267,7 @@ Partial Public Class cjXxkFlCombo
         If oXmItem Is Nothing Then
             cBmc = Me.Bmc
         Else
-            cBmc = oXmItem.Name.ToString.Substring(2)
+            cBmc = oXmItem.Name.Substring(2)
             If cXxkName = "" Then
                 cXxkName = oXmItem.Text.Trim
             Else
@@ -1298,6 +1307,7 @@ Partial Public Class cjXxkFlCombo
 
             z_DelegSub(Me.DelegDeliver, nXxkbh, cBmc, cWjfl, nSelectMode)
         End If
+        oFlMult.Dispose()
 
     End Sub
 

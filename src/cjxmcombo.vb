@@ -21,6 +21,7 @@ Public Class cjXmCombo
             If Me.Xm_CMStrip.Visible Then
                 Me.Xm_CMStrip.Close()
             End If
+            Me.Xm_CMStrip.Dispose()
         End If
     End Sub
 
@@ -45,6 +46,9 @@ Public Class cjXmCombo
         ' Requires z_New to have run first: Items(0) throws on an empty list.
         Me.CjComboBox1.Items(0) = ""
 
+        If Not Xm_CMStrip Is Nothing Then
+            Xm_CMStrip.Dispose()
+        End If
         Xm_CMStrip = CopyXmFlCMStrip(nXxkbh, Me.CjComboBox1.Width, _
             Me.CjComboBox1.Font.Size)
         If Not Xm_CMStrip Is Nothing AndAlso Xm_CMStrip.Items.Count > 0 Then
@@ -56,10 +60,10 @@ Public Class cjXmCombo
                         GetType(System.Windows.Forms.ToolStripMenuItem). _
                         ToString Then
                     oMenuItem = obj
-                    If oMenuItem.Name.ToString.Length >= 2 Then
+                    If oMenuItem.Name.Length >= 2 Then
                         ' The entry code is the menu item name after its first two characters; the
                         ' length check keeps Substring(2) from throwing on shorter names.
-                        If oMenuItem.Name.ToString.Substring(2) = "001" Then
+                        If oMenuItem.Name.Substring(2) = "001" Then
                             ' Set zl_001Enabled before calling z_Load; entry 001 ignores nFlag.
                             oMenuItem.Enabled = Me.zl_001Enabled
                         Else
@@ -70,10 +74,10 @@ Public Class cjXmCombo
                         ' With an empty cBmc the first enabled entry wins, because cBmc is then
                         ' set and later entries must match it.
                         If cBmc.Length = 0 OrElse _
-                                oMenuItem.Name.ToString.Substring(2) = cBmc Then
+                                oMenuItem.Name.Substring(2) = cBmc Then
                             If oMenuItem.Enabled Then
                                 If cBmc.Length = 0 Then
-                                    cBmc = oMenuItem.Name.ToString.Substring(2)
+                                    cBmc = oMenuItem.Name.Substring(2)
                                 End If
                                 Me.zc_Bmc = cBmc
                                 Me.CjComboBox1.Items(0) = _
@@ -113,6 +117,9 @@ Public Class cjXmCombo
             Handles Xm_CMStrip.Closing
         Dim obj As Object = Nothing
 
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then
+            Exit Sub
+        End If
         ' The highlighted entry is read here, before closing clears the highlight.
         For Each obj In sender.Items
             If obj.Selected Then

@@ -53,6 +53,7 @@ Partial Public Class forFileMana_
     Public zn_XxkPurpose As dllLihe_cj.Enums.XxkPurpose = -1       '"数据管理器"程序的目的
 
     Protected zre_dragBoxFromMouseDown As Rectangle
+    Private zo_BoldFont As Font = Nothing
 
     Public zc_ChiFieldList As String
     Public zc_ChiSortFD_jh As String
@@ -71,6 +72,10 @@ Partial Public Class forFileMana_
     End Sub
 
     Protected Sub forFileMana__Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If zo_BoldFont IsNot Nothing Then
+            zo_BoldFont.Dispose()
+            zo_BoldFont = Nothing
+        End If
 
     End Sub
 
@@ -453,19 +458,19 @@ Partial Public Class forFileMana_
     End Sub
 
     Protected Sub CjWj1Grid1_Sorted(ByVal sender As Object, ByVal e As System.EventArgs) Handles CjWj1Grid1.Sorted
-        Dim cguids As String
+        Dim cBpxzd As String
 
         ' The sort is saved into bpxzd as field plus _ASC or _DES, and NewGridView uses it as the
         ' sort for later loads.
-        cguids = CjWj1Grid1.SortedColumn.DataPropertyName            '取排序列编码
+        cBpxzd = CjWj1Grid1.SortedColumn.DataPropertyName            '取排序列编码
         If CjWj1Grid1.SortOrder = SortOrder.Ascending Then
-            cguids &= "_ASC"
+            cBpxzd &= "_ASC"
         Else
-            cguids &= "_DES"
+            cBpxzd &= "_DES"
         End If
 
-        If wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bpxzd").Trim <> cguids Then
-            wj5RowV.Item("bpxzd") = cguids
+        If wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bpxzd").Trim <> cBpxzd Then
+            wj5RowV.Item("bpxzd") = cBpxzd
         End If
         ' -2 forces z_FrashPrev0 to refresh the previews for the row now at the current position.
         zn_RowPosition = -2
@@ -582,6 +587,7 @@ Partial Public Class forFileMana_
             Dim xForm As New forLjwjManager(Me)
 
             xForm.ShowDialog()
+            xForm.Dispose()
         ElseIf nFlag = 8 Then
             OpenLjwj()
         End If
@@ -619,8 +625,11 @@ Partial Public Class forFileMana_
             End If
 
             If oWj1RowV.Row.Table.Columns.Contains("Tmp_FonStyle") AndAlso oWj1RowV.Item("Tmp_FonStyle") = 1 Then
-                GridRow1.DefaultCellStyle.Font = New Font(CjWj1Grid1.Font.Name, CjWj1Grid1.Font.Size, _
+                If zo_BoldFont Is Nothing Then
+                    zo_BoldFont = New Font(CjWj1Grid1.Font.Name, CjWj1Grid1.Font.Size, _
                         FontStyle.Bold)
+                End If
+                GridRow1.DefaultCellStyle.Font = zo_BoldFont
             End If
         Catch ex As Exception
         End Try
@@ -631,7 +640,8 @@ Partial Public Class forFileMana_
         Dim nNowRecNu As Integer
 
         If zn_wj1ViewCount > 0 Then
-            If zn_PageNu_cur = 0 OrElse Wj8RowV.Item("PageRecNu_n") = 0 Then
+            If zn_PageNu_cur = 0 OrElse Wj8RowV.Item("PageRecNu_n") = 0 OrElse _
+                    (wj5RowV IsNot Nothing AndAlso wj5RowV.Item("bmc").ToString.Trim = "998") Then
                 nNowRecNu = zn_RowPosition + 1
                 nAllRecCount = zn_wj1ViewCount
             Else
@@ -806,7 +816,7 @@ ChecSizeEnd:
 
         If oWj1RowV Is Nothing Then
             zo_DhtmlBrowse.z_init("")       ' 清空显示
-            If zn_XxkPurpose <> 20 Then
+            If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                 zo_DhtmlBrowse.z_FrashChiXmGrid(Nothing, "")   ' 步子项目浏览
             End If
             ' zo_wj1cTable must already exist, so z_wj1cCrea has to run before the first clear, as
@@ -822,7 +832,7 @@ ChecSizeEnd:
                     oWj1RowV.Item("wjzy") = z_GetWjzy(Wj8RowV, oWj1RowV.Item("bmc").ToString.Trim, oWj1RowV.Item("rqsj").ToString.Trim)       '从实体表获取记录
                 End If
 
-                If zn_XxkPurpose <> 20 AndAlso zc_ChiFieldList IsNot Nothing _
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 AndAlso zc_ChiFieldList IsNot Nothing _
                                                 AndAlso TypeOf (oWj1RowV.Item("Tmp_ChiXm")) Is DBNull Then
                     oWj1RowV.Item("Tmp_ChiXm") = zo_DhtmlBrowse.z_GetChiWj1View(Wj8RowV, wj5RowV.Item("bmc_c").Trim, _
                             oWj1RowV.Item("bmc").Trim, oWj1RowV.Item("rqsj").Trim, zc_ChiFieldList, zc_ChiSortFD_jh)       '添加子项记录内容
@@ -881,7 +891,7 @@ ChecSizeEnd:
                 zo_DhtmlBrowse.z_init("无预览权限！")       ' 清空显示
             Else
                 zo_DhtmlBrowse.z_init(oWj1RowV.Item("wjzy"))       ' 设置要浏览的正文
-                If zn_XxkPurpose <> 20 Then
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                     If oWj1RowV.Item("Tmp_ChiXm") IsNot DBNull.Value Then
                         Dim oChiXm As DataView = oWj1RowV.Item("Tmp_ChiXm")
                         zo_DhtmlBrowse.z_FrashChiXmGrid(oChiXm, zc_ChiSortFD_jh)      ' 刷新子项目浏览
@@ -1490,10 +1500,15 @@ DeleNext:
             End If
         Next
 
-        ' With lRefresh False, DelSeleDtView removes the rows in place; with more than 99 keys it
-        ' reloads instead, which for 998 calls z_FrashSq again.
+        ' With lRefresh False, DelSeleDtView removes the rows in place; the keys are passed in
+        ' groups of at most 99 so it never reloads.
         If (Not (aBpbh Is Nothing OrElse aBpbh.Length = 0)) Then
-            DelSeleDtView(aBpbh, False)
+            Dim nStart As Integer
+            For nStart = 0 To aBpbh.Length - 1 Step 99
+                Dim aPart(Math.Min(98, aBpbh.Length - 1 - nStart)) As String
+                Array.Copy(aBpbh, nStart, aPart, 0, aPart.Length)
+                DelSeleDtView(aPart, False)
+            Next
         End If
 
         oWj1Table.AcceptChanges()
@@ -1526,7 +1541,7 @@ DeleNext:
         If nFlag = 1 OrElse nFlag = 3 Then
             zo_DhtmlBrowse.z_init(oWj1Row.Item("wjzy"))       ' 设置要浏览的正文
         End If
-        If zn_XxkPurpose <> 20 Then
+        If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
             If nFlag = 2 OrElse nFlag = 3 Then
                 If Not (zc_ChiBxm Is Nothing) AndAlso oWj1Row.Item("Tmp_ChiXm") IsNot DBNull.Value Then
                     Dim oChiXmView As DataView = oWj1Row.Item("Tmp_ChiXm")
@@ -1592,7 +1607,7 @@ DeleNext:
                     z_ChiXmDel()
                     Return
                 End If
-                If zn_XxkPurpose <> 20 Then
+                If zn_XxkPurpose <> Enums.XxkPurpose.临时文件 Then
                     zo_DhtmlBrowse.z_TabPagesAdd(oWj1bView, oCh_wj5RowV.Item("bxm").Trim)
                 End If
                 ' z_FrashPreView loads child rows with these two values; z_ChiXmDel clears

@@ -1,4 +1,3 @@
-Imports StudFiles.Enums
 Imports dllLihe_cj2
 Imports dllLihe_cj2.modGloba2
 Imports dllLihe_cj
@@ -20,7 +19,6 @@ Imports StudFiles.mod_NewFile_st
 Imports StudFiles.modFileProperty_st
 Imports dllLihe_cj.modGridPara_st
 Imports StudFiles.claDatumBusi
-Imports StudFiles.claDocumBusi_st
 Imports dllLihe_cj.modUniqueId
 Imports dllLihe_cj.modAutoValue
 
@@ -157,6 +155,7 @@ Public Class forFileProperty
             za_JfdyVal = z_PutJfdyVal(oTable_903)
         Else
             oTable_903 = Nothing
+            za_JfdyVal = Nothing
         End If
         Call Me.z_PropertySet(oTable_903)
 
@@ -225,10 +224,10 @@ Public Class forFileProperty
 
                     ElseIf cFdChangJh.ToUpper = "WJ1_Csh".ToUpper Then '生产商
                         Loc_cjsc = wj1Row(cFdChangJh).Trim '生产商
-                        ' A trailing ";" is added to both sides so that only a whole entry
-                        ' matches. With Yhname "ab" and a list holding "abc", "abc;" does not
-                        ' contain "ab;", so the checkbox is still offered.
-                        If Loc_Yhname <> "" AndAlso (Loc_cjsc + ";").IndexOf(Loc_Yhname + ";") < 0 Then
+                        ' The list is split on ";" and each entry trimmed, so that only a whole
+                        ' entry matches. With Yhname "ab" and a list holding "abc" or "xab", no
+                        ' entry equals "ab", so the checkbox is still offered.
+                        If Loc_Yhname <> "" AndAlso Array.IndexOf(Array.ConvertAll(Loc_cjsc.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
                             zo_cheChanSh = New cjCheckBox
                             ' zl_cheChanSh carries the last checked state over to the next record.
                             zo_cheChanSh.Checked = zl_cheChanSh
@@ -286,7 +285,7 @@ Public Class forFileProperty
 
                 lcFdChangJh = "WJ1_Csh"
                 lEdit = wj1Row(lcFdChangJh).Trim '生产商
-                If (lEdit + ";").IndexOf(Loc_Yhname + ";") < 0 Then
+                If Array.IndexOf(Array.ConvertAll(lEdit.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
                     If lEdit = "" Then
                         lNewEdit = Loc_Yhname
                     Else
@@ -377,7 +376,11 @@ Public Class forFileProperty
 
             ' Wj1_903 rows are written only after the main update succeeded.
             If lChangeJfdy Then
-                Call z_ChangeTable_903(za_JfdyVal, lJfdyMc, lJfdyVal, l_Ctrl2TexBut2)
+                Dim lErr903 As String = z_ChangeTable_903(za_JfdyVal, lJfdyMc, lJfdyVal, l_Ctrl2TexBut2)
+                If lErr903 <> "" Then
+                    lnC = -1
+                    MessageBox.Show("更新源表操作没有成功！" & vbCrLf & lErr903, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
             End If
 
             If zo_forFileMana Is forFileManaRemind Then '是初次提醒对话框
@@ -746,6 +749,7 @@ GBIG_NEXT:
         Else
             If cSqlCondi <> "" Then
                 Dim j As Integer = claDatumBusi.ChangeTable(wj8RowV, cSqlCondi)
+                If j < 0 Then Return "Wj1_903 删除有误！"
             End If
 
             If l_HasAddSql Then
@@ -786,14 +790,14 @@ GBIG_NEXT:
     Private Sub butCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCopy.Click
         butCopy.Enabled = False
 
-        Dim ui_str As String = UniqueStr()
+        Dim cRqsj_new As String = UniqueStr()
 
         ' The attachment folder is copied first under the new key. If that fails, no row is
         ' created.
         If wj1Row("filenames") <> "" Then
             Dim Loc_bmc As String = wj1Row("bmc").ToString.Trim
             Dim Loc_rqsj As String = wj1Row("rqsj").ToString.Trim
-            Dim por_Rtn As String = claDatumBusi.OperLjwjJ(wj8RowV, Loc_bmc, Loc_rqsj, wj8RowV, Loc_bmc, ui_str, DatumOperDetail.路径文件_文件夹, True)
+            Dim por_Rtn As String = claDatumBusi.OperLjwjJ(wj8RowV, Loc_bmc, Loc_rqsj, wj8RowV, Loc_bmc, cRqsj_new, DatumOperDetail.路径文件_文件夹, True)
             If por_Rtn <> "" Then
                 MessageBox.Show("复制‘附件文件夹’有误！" & vbCrLf & por_Rtn, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 butCopy.Enabled = True
@@ -804,12 +808,12 @@ GBIG_NEXT:
 
         Dim oTable As DataTable = Wj1BaseTable()
         Dim Yhname As String = wj8RowV("Yhname").Trim
-        Dim ui2 As DataRow = Wj1NewRow(oTable, Yhname)
+        Dim oNewWj1Row As DataRow = Wj1NewRow(oTable, Yhname)
         ' The copied row first takes the source key, which is then replaced by the new unique key.
-        RowDataCopy(ui2, wj1Row, "") ' 复制前提不是“碎片存储方式”下的行
-        ui2("rqsj") = ui_str
+        RowDataCopy(oNewWj1Row, wj1Row, "") ' 复制前提不是“碎片存储方式”下的行
+        oNewWj1Row("rqsj") = cRqsj_new
 
-        wj1Row = ui2
+        wj1Row = oNewWj1Row
         ' Makes the copy's values the Original version, so later change checks compare against the
         ' copy.
         wj1Row.AcceptChanges()
@@ -831,7 +835,7 @@ GBIG_NEXT:
         Dim lNewWj1Row As DataRow
         ' Rebinds to the manager's row for the new key when one exists, so further edits apply to
         ' that row.
-        lNewWj1Row = zo_forFileMana.z_GetRow(ui_str)
+        lNewWj1Row = zo_forFileMana.z_GetRow(cRqsj_new)
         If Not lNewWj1Row Is Nothing Then
             wj1Row = lNewWj1Row
         End If

@@ -333,16 +333,16 @@ Public Class forFilesIn
         Dim lc_tbName As String, lc_nWj1b_c As String
         lc_tbName = "wj1_" & zc_Bmc
         lc_nWj1b_c = "wj1b"
-        Dim lc_Awjjy_y() As String
-        Dim gg As Integer
-        ReDim lc_Awjjy_y(1)
+        Dim lc_SqlComm() As String
+        Dim nIndex As Integer
+        ReDim lc_SqlComm(1)
         ' "Where 1=2" returns no rows but gives the column layout. The new rows are built into
         ' this empty table and then added in one call.
-        lc_Awjjy_y(gg) = "Select * From " & lc_tbName & " Where 1=2"
-        gg += 1
-        lc_Awjjy_y(gg) = "Select * From " & lc_nWj1b_c & " Where bmc='" & zc_Bmc & "'"
+        lc_SqlComm(nIndex) = "Select * From " & lc_tbName & " Where 1=2"
+        nIndex += 1
+        lc_SqlComm(nIndex) = "Select * From " & lc_nWj1b_c & " Where bmc='" & zc_Bmc & "'"
         Dim k_DataSet As DataSet
-        k_DataSet = claDatumBusi.GetDataSet(zo_Wj8RowV, lc_Awjjy_y)
+        k_DataSet = claDatumBusi.GetDataSet(zo_Wj8RowV, lc_SqlComm)
         If k_DataSet.Tables.Contains(lc_tbName) = False OrElse k_DataSet.Tables.Contains(lc_nWj1b_c) = False Then
             MessageBox.Show("不能连接数据源，可能是线路不通。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             modFileSystem.FileSysOperation(lc_UniPath, "", DatumOperDetail.删除文件夹, False)
@@ -597,6 +597,16 @@ Public Class forFilesIn
                 If l_CRqsj_in <> "" Then
                     l_De_wj1c = z_DelSameRqsj(zo_Wj8RowV, "Wj1_" & zc_Bmc & "c", l_CRqsj_in, k_Blob_1c)
                 End If
+                ' Child rows of the ignored records are dropped as well.
+                If k_Blob_1c IsNot Nothing AndAlso l_Ig_W1 > 0 Then
+                    For Each k_RowC As DataRow In k_Blob_1c.Select()
+                        Dim lc_Rqsj_c As String = k_RowC("rqsj_1c").ToString.Trim.Replace("'", "''")
+                        If lc_Xz_InRqsj.Contains("'" & lc_Rqsj_c & "'") AndAlso lk_Wj1_c.Select("rqsj='" & lc_Rqsj_c & "'").Length = 0 Then
+                            k_RowC.Delete()
+                        End If
+                    Next
+                    k_Blob_1c.AcceptChanges()
+                End If
 
                 For Each k_RowVar_a In lk_Wj1_c.Rows
                     Dim lc_Rqsj As String
@@ -625,6 +635,7 @@ Public Class forFilesIn
             claDatumBusi.Wj1cAddFromTb(zo_Wj8RowV, zc_Bmc, k_Blob_1c)
         Else
             lc_Xzfsfj_xxInRqsj = lc_Xzfsfj_xxInRqsj & lc_Hf & vbCrLf
+            nIsCom = -1
         End If
         ' The unpacked temp folder is removed on this path as well as on every early return above.
         modFileSystem.FileSysOperation(lc_UniPath, "", DatumOperDetail.删除文件夹, False)
@@ -662,6 +673,7 @@ Public Class forFilesIn
             modThreadMdi.z_EndShowDia(Chr(13) & Chr(10) & lc_Note, 0)
         Else
             forThreadMdi.z_close()
+            nIsCom = 0
         End If
         '
         If lc_Xzfsfj_xxInRqsj <> "" Then
@@ -807,7 +819,7 @@ Public Class forFilesIn
         k_Table = claDatumBusi.GetXxkTable(cTbName, oWj8RowV, lc_Sql)
         If k_Table Is Nothing OrElse k_Table.Rows.Count <= 0 Then
             Return 0
-        ElseIf k_Table.Rows.Count >= oTable0.Rows.Count Then
+        ElseIf cZd = "rqsj" AndAlso k_Table.Rows.Count >= oTable0.Rows.Count Then
             oTable0.Rows.Clear()
             oTable0.AcceptChanges()
             Return k_Table.Rows.Count
@@ -1193,8 +1205,8 @@ Public Class forFilesIn
             lc_FjSxZdMChc = ""
         End If
 
-        Dim lc_1csc As String = "wj1_c01"
-        If Not k_dataTable1.Columns.Contains(lc_1csc) Then lc_1csc = ""
+        Dim lc_TitleZd As String = "wj1_c01"
+        If Not k_dataTable1.Columns.Contains(lc_TitleZd) Then lc_TitleZd = ""
 
         Dim lb_IsBMc_98 As Boolean = False
         Dim lc_FileDir As String
@@ -1335,8 +1347,8 @@ Public Class forFilesIn
                 If lc_WjccZd.Length > 0 Then
                     k_RowVar.Item(lc_WjccZd) = modLiheFunc.FilenamesToWjcc(lc_Wjcc)
                 End If
-                If lc_1csc.Length > 0 Then
-                    k_RowVar.Item(lc_1csc) = lc_FileTitle
+                If lc_TitleZd.Length > 0 Then
+                    k_RowVar.Item(lc_TitleZd) = lc_FileTitle
                 End If
             End If
         Next
@@ -1583,7 +1595,7 @@ Public Class forFilesIn
         lc_Line = sr.ReadLine()
         Dim lc_RowStr As String
         Dim lc_RowStr_index_go As String
-        Dim lc_ValOo As String
+        Dim lc_FieldVal As String
         Dim lc_Child As String
         Dim lL_TabFieldIndex As Integer
         Dim lL_w As Integer
@@ -1627,19 +1639,19 @@ Public Class forFilesIn
                         lL_TabFieldIndex = lc_RowStr_index_go.IndexOf(lc_0Tab)
 
                         If lL_TabFieldIndex >= 0 Then
-                            lc_ValOo = lc_RowStr_index_go.Substring(0, lL_TabFieldIndex).Trim
+                            lc_FieldVal = lc_RowStr_index_go.Substring(0, lL_TabFieldIndex).Trim
                             lc_RowStr_index_go = namStrings.GetFgfRight(lc_RowStr_index_go, lc_0Tab).TrimEnd()
                         Else
-                            lc_ValOo = lc_RowStr_index_go.Trim
+                            lc_FieldVal = lc_RowStr_index_go.Trim
                             lc_RowStr_index_go = ""
                         End If
                         lc_Child = ZdMc_arr(lL_w, 1)
                         If lc_Child.StartsWith("WJ1_C", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = lc_ValOo
+                            lC_InRow.Item(lc_Child) = lc_FieldVal
                         ElseIf lc_Child.StartsWith("WJ1_I", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = Val(lc_ValOo)
+                            lC_InRow.Item(lc_Child) = Val(lc_FieldVal)
                         ElseIf lc_Child.StartsWith("WJ1_T", StringComparison.CurrentCultureIgnoreCase) Then
-                            lC_InRow.Item(lc_Child) = dllCommon_cj.namDates.StrToDate(lc_ValOo, CDate(lC_InRow.Item(lc_Child)), 1)
+                            lC_InRow.Item(lc_Child) = dllCommon_cj.namDates.StrToDate(lc_FieldVal, CDate(lC_InRow.Item(lc_Child)), 1)
                         End If
                         If lc_RowStr_index_go.Length = 0 Then Exit For
                     Next
@@ -1744,6 +1756,10 @@ Public Class forFilesIn
 
         Dim lc_Mtime As String = claDatumBusi.GetServPara(zo_Wj8RowV("xxklj").ToString.Trim, ServerPara.服务器时间)
         If lc_Mtime Is Nothing Then
+            If Not l_Book Is Nothing Then
+                l_Book.close(False, , )
+                l_Book = Nothing
+            End If
             modNoWaitMess.NoShow(zo_WaitMess)
             MessageBox.Show(cFile & Chr(13) & Chr(10) & "操作有误：可能是数据源网络不通！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
@@ -1768,14 +1784,14 @@ Public Class forFilesIn
             Dim k_InRow As DataRow = Nothing
             Dim lL_be_3 As Integer = System.Convert.ToInt32(numRowStart.Value)
             Dim lc_Wj1c_c() As String = Nothing, lC_wj1cc_no As Integer = 0
-            Dim k_is_b As Boolean = False
+            Dim k_HasKeyCell As Boolean = False
             Dim lL_uniRow As Integer
             For lL_uniRow = 0 To 99
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value Is Nothing OrElse _
                         l_Sheet.cells(lL_be_3, lL_uniRow + 1).value Is DBNull.Value Then Exit For
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value.ToString.Trim() = "" Then Exit For
                 If l_Sheet.cells(lL_be_3, lL_uniRow + 1).value.ToString.Trim() = "记录标识" Then
-                    k_is_b = True
+                    k_HasKeyCell = True
                     Exit For
                 End If
                 ReDim Preserve lc_Wj1c_c(lC_wj1cc_no)
@@ -1783,7 +1799,7 @@ Public Class forFilesIn
                 lC_wj1cc_no += 1
             Next
 
-            If k_is_b = False Then
+            If k_HasKeyCell = False Then
                 MessageBox.Show(cFile & Chr(13) & Chr(10) & "没有找到‘记录标识’单元，可能是起始行有误！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 l_Book.close(False, , )
                 l_Book = Nothing
@@ -1971,13 +1987,13 @@ Public Class forFilesIn
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub butMultSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butMultSel.Click
-        Dim nsls As DialogResult
+        Dim nDlgResult As DialogResult
         Dim lFlTreeview As forFlMult
         Dim Wj2View As DataView
         Wj2View = modXxkCMStripAcce.GetWj2View(CjXxk_FlCombo1.XmFl_CMStrip, zc_Bmc)
         lFlTreeview = New forFlMult(Wj2View, zc_Wjfl)
-        nsls = lFlTreeview.ShowDialog
-        If nsls = Windows.Forms.DialogResult.OK Then
+        nDlgResult = lFlTreeview.ShowDialog
+        If nDlgResult = Windows.Forms.DialogResult.OK Then
             Dim lc_WjflInfo As String()
             lc_WjflInfo = lFlTreeview.FlTreeMult.z_GetCheckedWjfl()
             '更改窗口 CjXxk_FlCombo 中的‘分类’下拉框的下标 0 处的内容，改为复选的分类
@@ -1987,6 +2003,7 @@ Public Class forFilesIn
                 zc_Wjfl = CjXxk_FlCombo1.Wjfl
             End If
         End If
+        lFlTreeview.Dispose()
     End Sub
     ''' <summary>
     ''' 窗体大小变化时相应的调整各控件的大小

@@ -249,6 +249,7 @@ Public Class forWebBrowsMdi
         Dim cServDate As String = CType(claDatumBusi.GetServPara(oWj8Row.Item("xxklj").ToString.Trim, Enums.ServerPara.DateTime), String)
         If cServDate Is Nothing Then
             MessageBox.Show("网络不通！", "提示")
+            Exit Sub
         End If
         Dim dMtime As Date = cServDate
 
@@ -288,6 +289,9 @@ Public Class forWebBrowsMdi
                 nResult = 1
             Else
                 nResult = -1001
+                MessageBox.Show(oForm.Text & vbCrLf & vbCrLf & "不能连接数据源，更新操作无效！" & _
+                    vbCrLf & vbCrLf & "能是网络不通，或在数据源中该行记录已被删除。", "提示")
+                Exit Sub
             End If
         Else
             Dim cSql As String
@@ -565,6 +569,7 @@ Public Class forWebBrowsMdi
     Private Sub zo_RowDistanceStrip_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles zo_RowDistanceStrip.Closing
 
         Dim n As Integer = -1
+        If e.CloseReason <> ToolStripDropDownCloseReason.ItemClicked Then Exit Sub
         For Each oItem As Object In CType(sender, Windows.Forms.ContextMenuStrip).Items
             If oItem.Selected Then
                 ' "单倍行距" maps to n = 0 (P tags become DIV). Any other item maps to 1 (DIV tags
@@ -668,7 +673,7 @@ Public Class forWebBrowsMdi
         Inherits ToolStripComboBox
 
         Public Overrides Function GetPreferredSize(ByVal constrainingSize As System.Drawing.Size) As System.Drawing.Size
-            Dim s As Size = GetPreferredSize(constrainingSize)
+            Dim s As Size = MyBase.GetPreferredSize(constrainingSize)
 
             Return s
         End Function
@@ -805,16 +810,16 @@ Public Class forWebBrowsMdi
         If Updating Then Exit Sub
 
         Dim oForm As forWebBrowsEdit = CType(Me.ActiveMdiChild, forWebBrowsEdit)
-        Dim nfon As Integer
+        Dim nFontSize As Integer
 
         ' With nothing selected, HTML size 1 is applied.
         If TScomSize.SelectedItem Is Nothing Then
-            nfon = 1
+            nFontSize = 1
         Else
-            nfon = CType(TScomSize.SelectedItem, FontSize).Value
+            nFontSize = CType(TScomSize.SelectedItem, FontSize).Value
         End If
 
-        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontSize", False, nfon)
+        Mono.WebKit.WebDom.ExecCommand(oForm.zo_WebBrowsEdit1.WebBrowser1, "FontSize", False, nFontSize)
         oForm.zo_WebBrowsEdit1.z_SetLineHeight()
 
     End Sub

@@ -3,9 +3,9 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 15: the main panel's library links, the data manager, search, saved searches, bookmarks, reminders and refresh,
+' The main panel's library links, the data manager, search, saved searches, bookmarks, reminders and refresh,
 ' through the main window and the forms as the program joins them, on the data set's student library (table 002).
-Public Class Issue15Tests
+Public Class DataManagerTests
     Inherits DataSetBase
     Implements IDisposable
 
@@ -127,7 +127,7 @@ Public Class Issue15Tests
 
     <Fact>
     Public Sub WordAttachmentsTextIsFoundByFullTextSearch()
-        ' Issue 11: a .docx attachment's text is indexed through the Word stand-in (claExtractTex) and 全文 finds it.
+        ' A .docx attachment's text is indexed through the Word stand-in (claExtractTex) and 全文 finds it.
         AddRecord("2024001", "张三", "")
         Dim cRqsj As String = AddRecord("2024002", "李四", "")("rqsj")
         Dim oDoc As New NPOI.XWPF.UserModel.XWPFDocument
@@ -173,6 +173,23 @@ Public Class Issue15Tests
         oMana.z_ChangeXxk(1, "998", "")
         Assert.Equal("张三丰", GridNames(oMana))
         Assert.False(Forms.MainMdiForm.M2BookMark.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub BookmarksOfMoreThan99DeletedRecordsAreAllRemovedFromTheList()
+        ' More bookmarks than DelSeleDtView takes at once (99), then their source records are deleted.
+        For nx As Integer = 1 To 100
+            AddRecord(nx.ToString, "学生" & nx, "")
+        Next
+        Dim oMana As forFileManager = OpenManager("--NO")
+        claDatumBusi.AddReco_Sq(oMana.Wj8RowV, claDatumBusi.GetXxkTable("wj1_002", StudLib, "Select * From wj1_002").DefaultView)
+        Assert.Equal(100, claDatumBusi.GetJlTable("wj1_1", "Select * From wj1_1").Rows.Count)
+        Assert.Equal("", claDatumBusi.ChangeTable(StudLib, {"Delete From wj1_002"}, Enums.DatumOperDetail.enm2_DdWj))
+        ' Table 998 drops every bookmark whose record is gone, and returns.
+        modGloba2.shaSearUnique = "--NO"
+        oMana.z_ChangeXxk(1, "998", "")
+        Assert.Equal(0, oMana.wj1View.Count)
+        Assert.Equal(0, claDatumBusi.GetJlTable("wj1_1", "Select * From wj1_1").Rows.Count)
     End Sub
 
     <Fact>

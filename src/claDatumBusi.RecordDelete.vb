@@ -3,7 +3,7 @@ Imports dllCommon_Cj
 
 Imports dllLihe_cj2
 
-Imports Microsoft.mshtml
+Imports mshtml
 
 
 Partial Public Class claDatumBusi
@@ -25,7 +25,7 @@ Partial Public Class claDatumBusi
 
         Dim cAllErrMess As String = ""
         If oWj1Table Is Nothing OrElse oWj1Table.Rows.Count <= 0 Then
-            Return 0
+            Return ""
         End If
 
         Dim cTableNameWj1 As String = ""	'文件1表名

@@ -3,10 +3,10 @@ Imports StudFiles
 Imports dllLihe_cj
 Imports dllLihe_cj2
 
-' Issue 25: the library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
-' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). Issue 30: a payment's
-' student is picked from 学生档案库. Issue 34: 修改数据 of a 交费项目 shows its 数据表, and its items grids are a display.
-Public Class Issue25Tests
+' The library templates carry what their callers read — 学费管理库 the 交费项目 table 403 with its items 903
+' (the key box of 缴费记录, the Excel表 import), 基本型信息库 the 试卷生成记录表 997 (清除记录). A payment's
+' student is picked from 学生档案库. 修改数据 of a 交费项目 shows its 数据表, and its items grids are a display.
+Public Class LibraryTemplateTests
     Inherits DataSetBase
 
     Public Sub New()
@@ -126,6 +126,30 @@ Public Class Issue25Tests
                 Assert.Equal({"学费", "书费"}, oGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("WJ1_C01").Value.ToString).ToArray)
             Next
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub FeeProjectReachedByNextKeepsItsItemsWhenSaved()
+        Dim oFee As DataRowView = NewFeeLibrary()
+        Dim cPaid As String = AddRow(oFee, "002", "WJ1_C81", "S001", "WJ1_C82", "Ann", "WJ1_C83", "2026秋")
+        AddRow(oFee, "903", "bmc_p", "002", "rqsj_p", cPaid, "WJ1_C01", "学费", "WJ1_I02", 5000)
+        Dim aProjects As String() = {"2026春", "2026秋"}.Select(Function(c) AddRow(oFee, "403", "WJ1_C83", c, "WJ1_C84", "缴费记录", "WJ1_T03", Now)).ToArray
+        For Each cRqsj As String In aProjects
+            AddRow(oFee, "903", "bmc_p", "403", "rqsj_p", cRqsj, "WJ1_C01", "书费", "WJ1_I02", 300)
+        Next
+        ' 修改数据 of the payment (its items loaded) open beside the manager, the manager turned to 交费项目, 下一个, 保存.
+        claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
+        Using oMana As New forFileManager, oForm As New forFileProperty(oMana)
+            oMana.Show()
+            Application.DoEvents()
+            oForm.Show()
+            Application.DoEvents()
+            oMana.CjXxk_FlCombo1.DelegDeliver(2, "403", "", 0)
+            CType(oForm.Controls.Find("butNext", True)(0), Button).PerformClick()
+            Assert.Equal("403", oForm.wj1Row("bmc").ToString.Trim)
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Equal({1, 1}, aProjects.Select(Function(c) claDatumBus_st.z_GetWj1_903(oFee, "403", c).Rows.Count).ToArray)
     End Sub
 
     Private Shared Function Descendants(ByVal oCtrl As Control) As IEnumerable(Of Control)
