@@ -136,10 +136,4 @@ Public Class modAsyncCall
         Return
 
     End Sub
-    Public Shared Sub z_ShowXxkLinkCallback(ByVal ar As IAsyncResult)
-        Dim asyncDelg As modAsyncCall_Delg
-        asyncDelg = CType(ar.AsyncState, modAsyncCall_Delg)
-        ' EndInvoke completes the call started in ShowXxkLink.
-        asyncDelg.EndInvoke(nShowXxkThreadId, ar)
-    End Sub
 End Class
