@@ -224,10 +224,7 @@ Public Class forFileProperty
 
                     ElseIf cFdChangJh.ToUpper = "WJ1_Csh".ToUpper Then '生产商
                         Loc_cjsc = wj1Row(cFdChangJh).Trim '生产商
-                        ' The list is split on ";" and each entry trimmed, so that only a whole
-                        ' entry matches. With Yhname "ab" and a list holding "abc" or "xab", no
-                        ' entry equals "ab", so the checkbox is still offered.
-                        If Loc_Yhname <> "" AndAlso Array.IndexOf(Array.ConvertAll(Loc_cjsc.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
+                        If Loc_Yhname <> "" AndAlso Not z_HasEntry(Loc_cjsc, Loc_Yhname) Then
                             zo_cheChanSh = New cjCheckBox
                             ' zl_cheChanSh carries the last checked state over to the next record.
                             zo_cheChanSh.Checked = zl_cheChanSh
@@ -285,7 +282,7 @@ Public Class forFileProperty
 
                 lcFdChangJh = "WJ1_Csh"
                 lEdit = wj1Row(lcFdChangJh).Trim '生产商
-                If Array.IndexOf(Array.ConvertAll(lEdit.Split(";"c), Function(s As String) s.Trim), Loc_Yhname) < 0 Then
+                If Not z_HasEntry(lEdit, Loc_Yhname) Then
                     If lEdit = "" Then
                         lNewEdit = Loc_Yhname
                     Else
@@ -701,6 +698,13 @@ GBIG_NEXT:
         Return False
     End Function
 
+    ''' <summary>
+    ''' True when cName is a whole entry of the ";" list cList, its entries trimmed. With cName "ab", a list
+    ''' holding "abc" or "xab" gives False.
+    ''' </summary>
+    Private Shared Function z_HasEntry(ByVal cList As String, ByVal cName As String) As Boolean
+        Return Array.IndexOf(Array.ConvertAll(cList.Split(";"c), Function(s As String) s.Trim), cName) >= 0
+    End Function
     Private Function z_ChangeTable_903(ByVal aJfdyVal_old() As Double, ByVal aJfdyMc() As String, ByVal aJfdyVal_new() As Double, ByVal l_Ctrl2TexBut2 As Boolean) As String
         Dim bRet As String = ""
 
