@@ -27,7 +27,7 @@ Public Class AttachmentManagerTests
     ''' <summary>The user's answer to the program's dialogs: the target typed into 改名 / 移出 / 复制, else 确定/是 (否 to
     ''' opening the target), noting what was asked; transfer windows are left to finish.</summary>
     Private Sub Answer()
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+        For Each oForm As Form In ShownDialogs()
             If TypeOf oForm Is forDownloadWin OrElse TypeOf oForm Is forUploadWin Then Continue For
             If TypeOf oForm Is forGetFName Then CType(oForm, forGetFName).texTarget.Text = zc_Target
             If TypeOf oForm Is forGetFName2 Then CType(oForm, forGetFName2).texTarget.Text = zc_Target

@@ -12,7 +12,7 @@ Friend Module DialogAnswers
         Dim aSeen As New List(Of String), oDone As New HashSet(Of Form)
         Using oTimer As New Timer With {.Interval = 100}
             AddHandler oTimer.Tick, Sub()
-                                        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible AndAlso Not oDone.Contains(o)).ToList
+                                        For Each oForm As Form In ShownDialogs().Where(Function(o) o.Visible AndAlso Not oDone.Contains(o)).ToList
                                             oDone.Add(oForm)
                                             ' Mono's message box keeps its text in msgbox_text.
                                             Dim oText = oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -24,6 +24,13 @@ Friend Module DialogAnswers
             oStep()
         End Using
         Return aSeen
+    End Function
+
+    ''' <summary>The modal dialogs, their Load through (Mono's shown_raised): a user answers none still
+    ''' loading, and one whose Load pumps messages would otherwise be closed from inside it.</summary>
+    Public Function ShownDialogs() As List(Of Form)
+        Dim oShown As Reflection.FieldInfo = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso CBool(oShown.GetValue(o))).ToList
     End Function
 End Module
 

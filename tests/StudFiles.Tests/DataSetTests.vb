@@ -23,7 +23,7 @@ Public MustInherit Class DataSetBase
 
     Protected Sub New()
         AddHandler zo_Watch.Tick, Sub()
-                                      For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+                                      For Each oForm As Form In ShownDialogs()
                                           zc_Dialogs &= "[" & oForm.Text & "] " : oForm.Close()
                                       Next
                                   End Sub
@@ -92,7 +92,7 @@ Public MustInherit Class DataSetBase
     Protected Sub AnswerDialogs()
         AddHandler zo_Answer.Tick,
             Sub()
-                For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.Visible).ToList
+                For Each oForm As Form In ShownDialogs().Where(Function(o) o.Visible)
                     If zo_Answers.ContainsKey(oForm.GetType) Then
                         zo_Answers(oForm.GetType)(oForm)
                     ElseIf oForm.GetType.Name = "MessageBoxForm" Then

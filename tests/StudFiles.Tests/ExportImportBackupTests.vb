@@ -37,7 +37,7 @@ Public Class ExportImportBackupTests
 
     ''' <summary>Presses the first button of zc_Press on a modal dialog and notes what it said.</summary>
     Private Sub z_Answer(ByVal sender As Object, ByVal e As EventArgs)
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+        For Each oForm As Form In ShownDialogs()
             Dim oText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim cText As String = If(oText IsNot Nothing, CStr(oText.GetValue(oForm)),
                 String.Join(" ", oForm.Controls.OfType(Of TextBoxBase).Select(Function(o) o.Text)))

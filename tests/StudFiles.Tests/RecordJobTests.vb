@@ -22,7 +22,7 @@ Public Class RecordJobTests
 
     ''' <summary>The user's answer to the program's dialogs: a file name in a file dialog, else 确定/是, noting what was asked.</summary>
     Private Sub Answer()
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList
+        For Each oForm As Form In ShownDialogs()
             If zo_OnDialog(oForm) Then Continue For
             If oForm.GetType.Name = "DialogForm" Then     ' Mono's file dialog
                 Dim aCtrls As Control() = All(oForm)
