@@ -277,11 +277,11 @@ Module modLjwjManager
             ' All added files go to Wj1cAddFromFiles in one call.
             claDatumBusi.Wj1cAddFromFiles(oWj8RowV, cBmc, aNewSource, aNewFj, oEPoint)
         End If
-        ' When nFlag1 is 1, every path in aSourceFile is deleted, including ones that were skipped
-        ' or failed.
-        If nFlag1 = 1 Then
-            For i As Integer = 0 To aSourceFile.Length - 1
-                FileSysOperation(aSourceFile(i), "", dllLihe_cj.Enums.DatumOperDetail.DeleteOut, True)
+        ' When nFlag1 is 1, the files that were added are deleted. Ones that were skipped or failed
+        ' stay where they are.
+        If nFlag1 = 1 AndAlso Not aNewFj Is Nothing Then
+            For i As Integer = 0 To aNewFj.Length - 1
+                FileSysOperation(aNewFj(i), "", dllLihe_cj.Enums.DatumOperDetail.DeleteOut, True)
             Next
         End If
     End Function
@@ -394,7 +394,7 @@ Module modLjwjManager
         '再处理新添加或新建的附件
         aSourceFj = namArrays.StrToArr(cAddFiles_jh, False)
         ' Files from cAddFiles_jh are removed after adding only when IsMove is set. Files in
-        ' aTempNewFj are always removed.
+        ' aTempNewFj are always removed once added.
         If IsMove = True Then
             nFlag1 = 1
         Else
