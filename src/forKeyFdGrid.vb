@@ -454,12 +454,13 @@ Public Class forKeyFdGrid
         loWj1Row.Item(za_Zdmc(0)) = cVal1
         If Me.za_Zdmc.Length > 1 Then loWj1Row.Item(za_Zdmc(1)) = cVal2
 
-        cCurrddtt = CDate(claDatumBusi.GetServPara(Me.Wj8RowV.Item("xxklj").ToString.Trim, dllLihe_cj.Enums.ServerPara.g台服务器系统时间))
+        cCurrddtt = claDatumBusi.GetServPara(Me.Wj8RowV.Item("xxklj").ToString.Trim, dllLihe_cj.Enums.ServerPara.g台服务器系统时间)
 
-        If cCurrddtt Is Nothing Then
+        If cCurrddtt Is Nothing OrElse cCurrddtt = "" Then
             MessageBox.Show("网络不通！", "forKeyFdGrid.Wj1NewRow --提示2", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End If
+        cCurrddtt = CDate(cCurrddtt)
         loWj1Row.Item("wj1mtime") = cCurrddtt
 
         Return loWj1Row

@@ -713,11 +713,12 @@ Public Class for_NewFile
         Dim nRet As Integer
         Dim nReturn As Integer = 0
 
-        cTime = CStr(CDate(claDatumBusi.GetServPara(wj8RowV.Item("xxklj").ToString.Trim, Enums.ServerPara.ServTime)))
-        If cTime Is Nothing Then
+        cTime = CStr(claDatumBusi.GetServPara(wj8RowV.Item("xxklj").ToString.Trim, Enums.ServerPara.ServTime))
+        If cTime Is Nothing OrElse cTime = "" Then
             MessageBox.Show("网络不通！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Hand)
             Return -1
         End If
+        cTime = CStr(CDate(cTime))
         ' The server time is used for wj1mtime and for every automatic create, modify and save
         ' time, so all of them hold the same value.
         wj1Row.Item("wj1mtime") = cTime
@@ -755,6 +756,7 @@ Public Class for_NewFile
             End If
         Else
             MessageBox.Show("更新源表操作没有成功！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            nReturn = -1
         End If
 
         Return nReturn
