@@ -703,8 +703,8 @@ Public Class MainMdiForm
     End Sub
 
     ''' <summary>
-    ''' Runs on a worker thread. Turning off the cross-thread check applies to the whole process and
-    ''' lets this code change Panel1 labels and menus directly.
+    ''' Runs on a worker thread. Turning off the cross-thread check applies to the whole process. The
+    ''' Panel1 labels, menus and library rows are changed on the window's thread, through Invoke.
     ''' </summary>
     Public Sub z_ShowXxkAddLink()
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
@@ -764,7 +764,7 @@ Public Class MainMdiForm
         ' These are reset last so that Timer1_Tick and z_ShowXxkNew can tell the pass has
         ' finished.
         zl_AsyncXxkLink = True
-        M4News.Enabled = True
+        Me.Invoke(Sub() M4News.Enabled = True)
     End Sub
 
     ''' <summary>
