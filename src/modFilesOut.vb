@@ -698,8 +698,9 @@ Public Class modFilesOut
                 ' its attachment and child lists belong to the table named in cBmc_p_sou.
                 If cBmc_p_sou <> oWj1Row_sou("bmc").Trim Then
                     ' Local-to-web batches are not split by table code; z_OutputXxk4 packages rows
-                    ' of several tables in one file.
-                    If Not IsLocalToWeb Then
+                    ' of several tables in one file. A batch just flushed, or one whose rows were all
+                    ' ignored, leaves nothing to write.
+                    If Not IsLocalToWeb AndAlso oWj1Table_o.Rows.Count > 0 Then
                         cError = z_OutputXxk3(nWj1cCount, IsLocalToWeb, oWj8RowV1, cBmc_p_sou, _
                                               arrWj1cRqsj, nFjCount_new, nFjCount_old, enXmqx0, _
                                               oWj1Table_o, nAddCount, oWj8RowV0, cBmc0, _
@@ -961,7 +962,8 @@ Public Class modFilesOut
             nAddCount1 += oWj1Table0.Rows.Count
             nAddResult = z_Wj1Add(oWj8RowV0, oWj1Table0, _
                            Nothing, nAddCount1)
-            ' A batch with no rows also returns 0 and is treated as a failure here.
+            ' A batch with no rows also returns 0 and is treated as a failure here, so callers
+            ' pass only batches that hold rows.
             If nAddResult <= 0 Then
                 cError = "添加数据有误，当前操作被终止！"
                 Exit For
@@ -1251,6 +1253,10 @@ Public Class modFilesOut
                         cSql_wj1c_all = cSql_wj1c & cSql_wj1c_wh & cSql_wj1c_wh0 & _
                                               cRqsj_ti_in & ")"
                         oWj1cTable_ti = claDatumBusi.GetXxkTable("Wj1c", oWj8RowV1, cSql_wj1c_all)
+                        If oWj1cTable_ti Is Nothing Then
+                            cErrMess = "核查重复试题 时出现意外错误！"
+                            Return Nothing
+                        End If
                         cTemp = z_RepeTiChec2(oWj8RowV0, cBmc0, oWj1cTable_ti, nFj, cErrMess)
                         ' nFj counts the text rows fetched so far, so z_RepeTiChec2 numbers its
                         ' progress after the earlier ones.
@@ -1282,6 +1288,10 @@ Public Class modFilesOut
                     cSql_wj1c_all = cSql_wj1c & cSql_wj1c_wh & cSql_wj1c_wh0 & _
                                                cRqsj_ti_in & ")"
                     oWj1cTable_ti = claDatumBusi.GetXxkTable("Wj1c", oWj8RowV1, cSql_wj1c_all)
+                    If oWj1cTable_ti Is Nothing Then
+                        cErrMess = "核查重复试题 时出现意外错误！"
+                        Return Nothing
+                    End If
                     cTemp = z_RepeTiChec2(oWj8RowV0, cBmc0, oWj1cTable_ti, nFj, cErrMess)
                     nFj += oWj1cTable_ti.Rows.Count
                     If Not cErrMess Is Nothing AndAlso cErrMess <> "" Then
@@ -1306,6 +1316,10 @@ Public Class modFilesOut
             cSql_wj1c_all = cSql_wj1c & cSql_wj1c_wh & cSql_wj1c_wh0 & _
                                        cRqsj_ti_in & ")"
             oWj1cTable_ti = claDatumBusi.GetXxkTable("Wj1c", oWj8RowV1, cSql_wj1c_all)
+            If oWj1cTable_ti Is Nothing Then
+                cErrMess = "核查重复试题 时出现意外错误！"
+                Return Nothing
+            End If
             cTemp = z_RepeTiChec2(oWj8RowV0, cBmc0, oWj1cTable_ti, nFj, cErrMess)
             nFj += oWj1cTable_ti.Rows.Count
             If Not cErrMess Is Nothing AndAlso cErrMess <> "" Then
@@ -1717,14 +1731,16 @@ Public Class modFilesOut
         Return ""
     End Function
     ''' <summary>
-    ''' True when cPath is a folder holding, at any depth, a file larger than nSize_mb × 1,000,000
-    ''' bytes; 40 gives 40,000,000. Any other path gives False.
+    ''' True when cPath is a file, or a folder holding at any depth a file, larger than nSize_mb ×
+    ''' 1,000,000 bytes; 40 gives 40,000,000. Any other path gives False.
     ''' </summary>
     Private Shared Function z_IsLargeFile(ByVal cPath As String, ByVal nSize_mb As Integer) As Boolean
         ' The product is computed as Integer before it is widened to Long, so an nSize_mb above
         ' 2147 overflows.
         Dim nFileSize As Long = nSize_mb * 1000 * 1000
-        If System.IO.Directory.Exists(cPath) = True Then
+        If System.IO.File.Exists(cPath) = True Then
+            Return New FileInfo(cPath).Length > nFileSize
+        ElseIf System.IO.Directory.Exists(cPath) = True Then
             Dim aFjFilePath() As String = System.IO.Directory.GetFiles(cPath, _
                                 "*.*", IO.SearchOption.AllDirectories)
             If Not aFjFilePath Is Nothing AndAlso _
