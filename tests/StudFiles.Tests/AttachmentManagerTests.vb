@@ -25,7 +25,7 @@ Public Class AttachmentManagerTests
     End Sub
 
     ''' <summary>The user's answer to the program's dialogs: the target typed into 改名 / 移出 / 复制, else 确定/是 (否 to
-    ''' opening the target), noting what was asked; transfer windows are left to finish.</summary>
+    ''' opening the target and to overwriting an attachment), noting what was asked; transfer windows are left to finish.</summary>
     Private Sub Answer()
         For Each oForm As Form In ShownDialogs()
             If TypeOf oForm Is forDownloadWin OrElse TypeOf oForm Is forUploadWin Then Continue For
@@ -35,7 +35,7 @@ Public Class AttachmentManagerTests
             Dim cAsked As String = oForm.Text & If(oText Is Nothing, "", ": " & oText.GetValue(oForm))
             zc_Asked &= "[" & cAsked & "]"
             oForm.DialogResult = If(Not oForm.Controls.Cast(Of Control).Any(Function(c) c.Text = "Yes"), DialogResult.OK,
-                                    If(cAsked.Contains("是否打开目标"), DialogResult.No, DialogResult.Yes))
+                                    If(cAsked.Contains("是否打开目标") OrElse cAsked.Contains("覆盖"), DialogResult.No, DialogResult.Yes))
         Next
     End Sub
 
@@ -138,5 +138,24 @@ Public Class AttachmentManagerTests
         Assert.Equal({aNames, aNames, aNames}, Attachments(oLib))
         Assert.Equal("内容 a2.txt", IO.File.ReadAllText(zc_Root & "/out/a2.txt"))
         Assert.Contains("操作完毕", zc_Asked)
+    End Sub
+
+    <Fact>
+    Public Sub MovedInFileKeptWhenItsSameNameAttachmentIsNotOverwritten()
+        Dim oLib As DataRowView = Library(False)
+        Using oMana As forFileMana_ = Manager(oLib), oForm As New forLjwjManager(oMana)
+            oForm.Show()
+            IO.Directory.CreateDirectory(zc_Root & "/new")
+            IO.File.WriteAllText(zc_Root & "/new/a1.txt", "新内容")
+            IO.File.WriteAllText(zc_Root & "/new/a5.txt", "内容 a5.txt")
+            oForm.radiMove.Checked = True
+            oForm.CjEditBox1.AppendText(zc_Root & "/new/a1.txt" & vbCrLf & zc_Root & "/new/a5.txt" & vbCrLf)
+            oForm.butConfirm.PerformClick()
+        End Using
+        Assert.Contains("是否覆盖原附件", zc_Asked)
+        Assert.Equal("新内容", IO.File.ReadAllText(zc_Root & "/new/a1.txt"))
+        Assert.False(IO.File.Exists(zc_Root & "/new/a5.txt"))
+        Dim aNames As String() = {"a1.txt", "a2.txt", "a3.txt", "a4.txt", "a5.txt"}
+        Assert.Equal({aNames, aNames, aNames}, Attachments(oLib))
     End Sub
 End Class
