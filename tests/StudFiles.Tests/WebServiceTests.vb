@@ -125,4 +125,21 @@ Public Class WebServiceTests
         Dim oWeb As DataRowView = WebLib()
         Assert.Null(claDatumBusi.GetWj5View(oWeb))
     End Sub
+
+    <Fact>
+    Public Sub NewRecordStaysInItsFormWhenTheServiceStopsAnswering()
+        StartService()
+        Dim oWeb As DataRowView = WebLib()
+        LinkLibrary(oWeb)
+        AnswerDialogs()
+        Using oForm As New forFileNew(oWeb, "002", "")
+            oForm.Show()
+            CType(oForm.CjPanel1.Controls("WJ1_C81"), Object).z_Value("S001")
+            CType(oForm.CjPanel1.Controls("WJ1_C82"), Object).z_Value("张三")
+            zo_Service.Kill() : zo_Service.WaitForExit() : zo_Service = Nothing
+            oForm.butConfirm.PerformClick()     ' 保存关闭
+            Assert.Equal("网络不通！|", zc_Messages)
+            Assert.True(oForm.Visible)
+        End Using
+    End Sub
 End Class
