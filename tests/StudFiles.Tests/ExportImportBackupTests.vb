@@ -237,6 +237,28 @@ Public Class ExportImportBackupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BookmarksOfTwoTablesCopyOnPastTheIgnoredRowsOfTheFirst()
+        ' 张三 in table 002, 李四 in a table made from it (项目设置 → 新建), both bookmarked (加入书签).
+        Dim aRqsj() As String = ImportFiles(StudLib, "张三")
+        Dim cBmc As String = modXmEdit.z_GetNewBmc(StudLib)
+        Assert.Equal(1, modXmEdit.z_InsertDt(StudLib, modXmEdit.z_AddNewRow(claDatumBusi.GetWj5View(StudLib, "'998','999'", 0), cBmc, 0, 0), 1, "002"))
+        Dim oRow As DataRow = DataBase.Wj1NewRow(claDatumBusi.GetXxkTable("wj1_" & cBmc, StudLib, "Select * From wj1_" & cBmc & " Where 1=2"), "")
+        oRow("bmc") = cBmc : oRow("WJ1_C82") = "李四"
+        Assert.Equal(1, claDatumBusi.Wj1AddJl(StudLib, oRow))
+        claDatumBusi.AddReco_Sq(StudLib, Records(StudLib))
+        claDatumBusi.AddReco_Sq(StudLib, oRow.Table.DefaultView)
+        ' The data manager on 书签 lists 002's row first. Into table 002: 张三 is there and ignored (forFilesOu3 → 忽略),
+        ' which leaves nothing to write when the table code changes; 李四 still comes.
+        Using oMana As forFileMana_ = Manager(StudLib)
+            oMana.z_GetXmData("998", 0)
+            oMana.NewGridView(1, 0, 0)
+            Assert.Equal(2, oMana.wj1View.Count)
+            Assert.Equal(1, modFilesOut.z_OutputXxk(CInt(StudLib("xxkbh")), "002", "", True, False, False, True, oMana.zo_WaitMess, oMana))
+        End Using
+        Assert.Equal({aRqsj(0), oRow("rqsj").ToString}, Records(StudLib).Cast(Of DataRowView).Select(Function(o) o("rqsj").ToString).OrderBy(Function(c) c <> aRqsj(0)).ToArray)
+    End Sub
+
     ''' <summary>备份与恢复 opened from the main menu (modeless here), on the library oLib.</summary>
     Private Function BakAndRes(ByVal oLib As DataRowView) As forBakAndRes
         claPubuni2.CurXxkbh = CInt(oLib("xxkbh"))
